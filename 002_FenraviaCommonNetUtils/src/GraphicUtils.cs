@@ -1,0 +1,37 @@
+using System;
+using System.Drawing;
+using System.Reflection;
+using System.Windows.Forms;
+
+namespace Fenravia.Common.NetUtils
+{
+    public static class GraphicUtils
+    {
+        /// <summary>
+        /// Get icon that has an code URI address that relative to project solution
+        /// </summary>
+        /// <param name="iconName">ex:DemoApp.Resources.MyIcon.ico | TestNs.Img.Logo.jpg </param>
+        /// <returns></returns>
+        public static Icon GetEmbeddedIcon(string iconName)
+        {
+            try
+            {
+                return new Icon(System.Reflection.Assembly.GetCallingAssembly().GetManifestResourceStream(iconName));
+            }
+            catch (Exception ex)
+            {
+                MessageBox.Show(ex.Message);
+                return null;
+            }
+        }
+        /// <summary>
+        /// Get current primary screen windows scaling factor
+        /// </summary>
+        /// <returns></returns>
+        public static int GetWindowsScaling()
+        {
+            int dpiFactor = (int)(100 * Screen.PrimaryScreen.Bounds.Width / System.Windows.SystemParameters.PrimaryScreenWidth);
+            return dpiFactor;
+        }
+    }
+}

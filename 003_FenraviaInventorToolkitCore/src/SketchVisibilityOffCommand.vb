@@ -1,0 +1,32 @@
+Imports Inventor
+Imports Fenravia.InventorToolkit.Base
+
+''' <summary>
+''' Ribbon command that sets all 2D and 3D sketches to the off state in one step.
+''' </summary>
+Public Class SketchVisibilityOffCommand
+	Inherits CustomCommand
+
+	Public Sub New(ByVal cmdClientID As String, ByVal appLevel As Integer, ByVal inventorApp As Inventor.Application)
+		cmdStdIcon = My.Resources.ButtonVisibilitySketchOffSmall
+		cmdLargeIcon = My.Resources.ButtonVisibilitySketchOffLarge
+		CreateButton(1, appLevel, inventorApp, cmdDisplayName, cmdInternalName, CommandTypesEnum.kShapeEditCmdType, cmdClientID, "Select which 2D and 3D sketches to turn off in one operation...", "Select which 2D and 3D sketches to turn off in one operation...", cmdStdIcon, cmdLargeIcon, ButtonDisplayEnum.kDisplayTextInLearningMode, False)
+	End Sub
+
+	Protected Overrides Sub ButtonDefinition_OnExecute(ByVal context As Inventor.NameValueMap)
+		'called when user clicks ribbon button
+		If Level() Then
+			' An earlier run still flagged as running is stopped before this one starts.
+			If m_commandIsRunning Then
+				StopCommand()
+			End If
+			ExecuteCommand()
+		End If
+	End Sub
+
+	Overrides Sub ExecuteCommand()
+		' False selects the off state of the shared sketch visibility routine.
+		SketchVisibilityCommand.SketchesVisibility(m_application, False)
+	End Sub
+
+End Class
