@@ -1,0 +1,121 @@
+Imports System.IO
+Imports System.Threading
+Imports System.Windows.Forms
+Imports Fenravia.InventorToolkit
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The host's part in a test: the Inventor stand-in with the add-in activated, buttons clicked as a
+''' user clicks them, and the project's own dialogs answered as a user would.
+''' </summary>
+Public Class Host
+    Implements IDisposable
+
+    Public ReadOnly App As New Inventor.Application()
+    Public ReadOnly AddIn As New StandardAddInServer()
+    Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "fenravia-tests", Guid.NewGuid().ToString("N"))
+
+    ''' <summary>Texts of the message boxes the user saw, in order.</summary>
+    Public ReadOnly Messages As New List(Of String)
+
+    Private ReadOnly m_answers As New Queue(Of Action(Of Form))
+    Private m_watcher As Thread
+    Private m_stop As Boolean
+
+    Public Sub New()
+        Directory.CreateDirectory(Folder)
+        AddIn.Activate(New Inventor.ApplicationAddInSite(App), True)
+    End Sub
+
+    ''' <summary>Clicks the button of the command of that class.</summary>
+    Public Sub Click(commandClass As String)
+        Dim button As Inventor.ButtonDefinition = Nothing
+        For Each def As Inventor.ControlDefinition In App.CommandManager.ControlDefinitions
+            If def.InternalName.EndsWith("." & commandClass) Then button = CType(def, Inventor.ButtonDefinition)
+        Next
+        If button Is Nothing Then Throw New ArgumentException("No button for " & commandClass)
+        button.Execute()
+    End Sub
+
+    ''' <summary>Queues the user's answer to the next dialog that opens: a button's text, clicked.</summary>
+    Public Sub Answer(buttonText As String)
+        Answer(Sub(f) ClickButton(f, buttonText))
+    End Sub
+
+    ''' <summary>Queues an action on the next dialog that opens (run on the dialog's own thread).</summary>
+    Public Sub Answer(action As Action(Of Form))
+        SyncLock m_answers
+            m_answers.Enqueue(action)
+        End SyncLock
+        If m_watcher Is Nothing Then
+            m_watcher = New Thread(AddressOf Watch) With {.IsBackground = True}
+            m_watcher.Start()
+        End If
+    End Sub
+
+    Public Function PendingAnswers() As Integer
+        SyncLock m_answers
+            Return m_answers.Count
+        End SyncLock
+    End Function
+
+    Public Shared Sub ClickButton(form As Form, text As String)
+        Dim b As Button = FindControls(Of Button)(form).FirstOrDefault(Function(c) c.Text.Replace("&", "") = text)
+        If b Is Nothing Then Throw New InvalidOperationException("No button " & text & " on " & form.Text)
+        b.PerformClick()
+    End Sub
+
+    Public Shared Function FindControls(Of T As Control)(parent As Control) As List(Of T)
+        Dim found As New List(Of T)
+        For Each c As Control In parent.Controls
+            If TypeOf c Is T Then found.Add(CType(c, T))
+            found.AddRange(FindControls(Of T)(c))
+        Next
+        Return found
+    End Function
+
+    ''' <summary>Waits for each dialog to be shown, records a message box's text, and hands the dialog its answer.</summary>
+    Private Sub Watch()
+        Dim handled As New HashSet(Of Form)
+        While Not m_stop
+            Thread.Sleep(50)
+            Dim forms As Form()
+            Try
+                forms = Application.OpenForms.Cast(Of Form)().ToArray()
+            Catch
+                Continue While
+            End Try
+            For Each f As Form In forms
+                If handled.Contains(f) OrElse Not f.Visible OrElse Not f.Modal Then Continue For
+                Dim action As Action(Of Form) = Nothing
+                SyncLock m_answers
+                    If m_answers.Count > 0 Then action = m_answers.Dequeue()
+                End SyncLock
+                If action Is Nothing Then Exit For
+                handled.Add(f)
+                f.BeginInvoke(Sub()
+                                  Messages.Add(MessageText(f))
+                                  action(f)
+                              End Sub)
+            Next
+        End While
+    End Sub
+
+    ''' <summary>The text a message box shows (its largest label, or its own text).</summary>
+    Public Shared Function MessageText(f As Form) As String
+        Dim field = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        If field IsNot Nothing Then Return CStr(field.GetValue(f))
+        Return f.Text
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_stop = True
+        AddIn.Deactivate()
+        Try
+            Directory.Delete(Folder, True)
+        Catch
+        End Try
+    End Sub
+
+End Class
