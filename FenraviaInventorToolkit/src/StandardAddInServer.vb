@@ -38,6 +38,10 @@ Public Class StandardAddInServer
             New SketchVisibilityOnCommand(cmdClientID, AppLevel, m_inventorApplication),
             New SketchVisibilityOffCommand(cmdClientID, AppLevel, m_inventorApplication)
         }
+
+        ' The settings dialog hosts the option panels of the parts (settings.AddPanel(title, Function() New XxxOptions(...))).
+        Dim settings As New SettingsCommand(cmdClientID, AppLevel, m_inventorApplication)
+        m_commands.Add(settings)
     End Sub
 
     Public Sub Deactivate() Implements Inventor.ApplicationAddInServer.Deactivate
