@@ -5,6 +5,9 @@ using Inventor;
 
 public class GenerateiLogicPartsCommand : CustomCommand
 {
+    // The command generates every member by the values of its factory's key parameters, not by part number.
+    private const bool byPartNumberID = false;
+
     public GenerateiLogicPartsCommand(string cmdClientID, int appLevel, Inventor.Application inventorApp)
     {
         //icon resources

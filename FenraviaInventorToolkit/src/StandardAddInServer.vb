@@ -36,7 +36,9 @@ Public Class StandardAddInServer
 
         m_commands = New List(Of CustomCommand) From {
             New SketchVisibilityOnCommand(cmdClientID, AppLevel, m_inventorApplication),
-            New SketchVisibilityOffCommand(cmdClientID, AppLevel, m_inventorApplication)
+            New SketchVisibilityOffCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New FlagiLogicPartCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New GenerateiLogicPartsCommand(cmdClientID, AppLevel, m_inventorApplication)
         }
 
         ' The settings dialog hosts the option panels of the parts (settings.AddPanel(title, Function() New XxxOptions(...))).

@@ -102,6 +102,21 @@ namespace Inventor
             }
         }
 
+        /// <summary>Makes the occurrence (or every occurrence of the same file) refer to another file.</summary>
+        public void Replace(string fileName, bool replaceAll)
+        {
+            string full = Path.GetFullPath(fileName);
+            Parent.Doc.app.Documents.Resolve(full);
+            string old = referencedFileName;
+            foreach (ComponentOccurrence o in Parent.Occurrences)
+            {
+                if (o != this && !(replaceAll && string.Equals(o.referencedFileName, old, StringComparison.OrdinalIgnoreCase))) continue;
+                ComponentOccurrence occ = o;
+                occ.referencedFileName = full;
+                Undo.Record(() => occ.referencedFileName = old);
+            }
+        }
+
         public void Delete()
         {
             Parent.Occurrences.Remove(this);

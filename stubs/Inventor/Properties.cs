@@ -16,17 +16,8 @@ namespace Inventor
             AddItem(new PropertySet("Inventor Document Summary Information", "Document Summary Information", "{D5CDD502-2E9C-101B-9397-08002B2CF9AE}",
                 new[] { "Category", "Manager", "Company" }, new[] { 2, 14, 15 }));
             AddItem(new PropertySet("Design Tracking Properties", "Design Tracking Properties", "{32853F0F-3444-11D1-9E93-0060B03C1CA6}",
-                new[] { "Creation Time", "Part Number", "Project", "Cost Center", "Checked By", "Date Checked", "Engr Approved By",
-                        "Engr Date Approved", "User Status", "Material", "Part Property Revision Id", "Catalog Web Link", "Part Icon",
-                        "Description", "Vendor", "Document SubType", "Document SubType Name", "Proxy Refresh Date", "Mfg Approved By",
-                        "Mfg Date Approved", "Cost", "Standard", "Design Status", "Designer", "Engineer", "Authority", "Parameterized Template",
-                        "Template Row", "External Property Revision Id", "Standard Revision", "Manufacturer", "Standards Organization",
-                        "Language", "Defer Updates", "Size Designation", "Categories", "Stock Number", "Weld Material", "Mass", "SurfaceArea",
-                        "Volume", "Density", "Valid MassProps", "Flat Pattern Width", "Flat Pattern Length", "Flat Pattern Area",
-                        "Sheet Metal Rule", "Last Updated With", "Sheet Metal Width", "Sheet Metal Length", "Sheet Metal Area",
-                        "Material Identifier", "Appearance", "Flat Pattern Defer Update" },
-                new[] { 4, 5, 7, 9, 10, 11, 12, 13, 17, 20, 21, 23, 28, 29, 30, 31, 32, 34, 35, 36, 37, 38, 40, 41, 42, 43, 44, 45,
-                        46, 47, 48, 49, 50, 51, 52, 56, 55, 57, 58, 59, 60, 61, 62, 63, 64, 65, 66, 67, 68, 69, 70, 71, 72, 73 }));
+                new[] { "Creation Time", "Part Number", "Project", "Cost Center", "Checked By", "Date Checked", "Engr Approved By", "Engr Date Approved", "User Status", "Material", "Part Property Revision Id", "Catalog Web Link", "Part Icon", "Description", "Vendor", "Document SubType", "Document SubType Name", "Proxy Refresh Date", "Mfg Approved By", "Mfg Date Approved", "Cost", "Standard", "Design Status", "Designer", "Engineer", "Authority", "Parameterized Template", "Template Row", "External Property Revision Id", "Standard Revision", "Manufacturer", "Standards Organization", "Language", "Defer Updates", "Size Designation", "Stock Number", "Categories", "Weld Material", "Mass", "SurfaceArea", "Volume", "Density", "Valid MassProps", "Flat Pattern Width", "Flat Pattern Length", "Flat Pattern Area", "Sheet Metal Rule", "Last Updated With", "Sheet Metal Width", "Sheet Metal Length", "Sheet Metal Area", "Material Identifier", "Appearance", "Flat Pattern Defer Update" },
+                new[] { 4, 5, 7, 9, 10, 11, 12, 13, 17, 20, 21, 23, 28, 29, 30, 31, 32, 33, 34, 35, 36, 37, 40, 41, 42, 43, 44, 45, 46, 47, 48, 49, 50, 51, 52, 55, 56, 57, 58, 59, 60, 61, 62, 63, 64, 65, 66, 67, 68, 69, 70, 71, 72, 73 }));
             AddItem(new PropertySet("Inventor User Defined Properties", "User Defined Properties", "{D5CDD505-2E9C-101B-9397-08002B2CF9AE}",
                 new string[0], new int[0]));
         }

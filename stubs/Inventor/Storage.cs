@@ -1,10 +1,12 @@
 // Stand-in for Inventor's API: how the stand-in keeps a document on disk. The plainest serialisation
-// of the document's own state: every field of the stand-in's objects, through BinaryFormatter with a
-// surrogate, leaving out the application, event handlers and fields marked NonSerialized.
+// of the document's own state: the object graph below the document, field by field (object
+// identity kept), leaving out the application, event handlers and fields marked NonSerialized.
+// Hash-based collections keyed by objects don't survive a reload: saved state keeps lists.
 using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Reflection;
+using System.Runtime.CompilerServices;
 using System.Runtime.Serialization;
 using System.Runtime.Serialization.Formatters.Binary;
 
@@ -12,59 +14,107 @@ namespace Inventor
 {
     internal static class Storage
     {
+        [Serializable] private struct Ref { public int Id; }
+        [Serializable] private sealed class Rec { public string Type; public string[] Names; public object[] Values; public int Length = -1; }
+
         internal static void Write(Document doc, string fileName)
         {
             Directory.CreateDirectory(Path.GetDirectoryName(fileName));
-            using (var s = System.IO.File.Create(fileName)) Formatter().Serialize(s, doc);
+            var ids = new Dictionary<object, int>(new IdentityComparer());
+            var objects = new List<object>();
+            var records = new List<Rec>();
+            Func<object, object> encode = null;
+            Func<object, int> refer = o =>
+            {
+                if (!ids.TryGetValue(o, out int id)) { id = objects.Count; ids[o] = id; objects.Add(o); records.Add(null); }
+                return id;
+            };
+            encode = v =>
+            {
+                if (v == null || v is Delegate || v is Application) return null;
+                Type t = v.GetType();
+                if (IsLeaf(t)) return v;
+                if (t.IsValueType) return Record(v, encode);
+                return new Ref { Id = refer(v) };
+            };
+            refer(doc);
+            for (int i = 0; i < objects.Count; i++)
+            {
+                object o = objects[i];
+                if (o is Array a)
+                {
+                    var values = new object[a.Length];
+                    for (int k = 0; k < a.Length; k++) values[k] = encode(a.GetValue(k));
+                    records[i] = new Rec { Type = a.GetType().GetElementType().AssemblyQualifiedName, Values = values, Length = a.Length };
+                }
+                else records[i] = Record(o, encode);
+            }
+            using (var s = System.IO.File.Create(fileName)) new BinaryFormatter().Serialize(s, records.ToArray());
         }
 
         internal static Document Read(string fileName)
         {
-            using (var s = System.IO.File.OpenRead(fileName)) return (Document)Formatter().Deserialize(s);
+            Rec[] records;
+            using (var s = System.IO.File.OpenRead(fileName)) records = (Rec[])new BinaryFormatter().Deserialize(s);
+            var objects = new object[records.Length];
+            for (int i = 0; i < records.Length; i++)
+            {
+                Type t = Type.GetType(records[i].Type, true);
+                objects[i] = records[i].Length >= 0 ? Array.CreateInstance(t, records[i].Length) : FormatterServices.GetUninitializedObject(t);
+            }
+            Func<object, object> decode = null;
+            decode = v =>
+            {
+                if (v is Ref r) return objects[r.Id];
+                if (v is Rec rec) { object boxed = FormatterServices.GetUninitializedObject(Type.GetType(rec.Type, true)); Fill(boxed, rec, decode); return boxed; }
+                return v;
+            };
+            for (int i = 0; i < records.Length; i++)
+            {
+                if (objects[i] is Array a) for (int k = 0; k < a.Length; k++) a.SetValue(decode(records[i].Values[k]), k);
+                else Fill(objects[i], records[i], decode);
+            }
+            return (Document)objects[0];
         }
 
-        private static BinaryFormatter Formatter()
+        private static bool IsLeaf(Type t) =>
+            t.IsPrimitive || t.IsEnum || t == typeof(string) || t == typeof(decimal) || t == typeof(DateTime) || t == typeof(Guid)
+            || t == typeof(TimeSpan) || (t.IsArray && (t.GetElementType().IsPrimitive || t.GetElementType() == typeof(string)));
+
+        private static Rec Record(object o, Func<object, object> encode)
         {
-            var selector = new SurrogateSelector();
-            selector.ChainSelector(new StubSelector());
-            return new BinaryFormatter { SurrogateSelector = selector };
+            var names = new List<string>();
+            var values = new List<object>();
+            foreach (FieldInfo f in Fields(o.GetType()))
+            {
+                names.Add(f.DeclaringType.FullName + "." + f.Name);
+                values.Add(encode(f.GetValue(o)));
+            }
+            return new Rec { Type = o.GetType().AssemblyQualifiedName, Names = names.ToArray(), Values = values.ToArray() };
         }
 
-        /// <summary>Serialises the stand-in's own types field by field.</summary>
-        private sealed class StubSelector : ISurrogateSelector, ISerializationSurrogate
+        private static void Fill(object o, Rec rec, Func<object, object> decode)
         {
-            private ISurrogateSelector next;
-            public void ChainSelector(ISurrogateSelector selector) => next = selector;
-            public ISurrogateSelector GetNextSelector() => next;
+            var byName = new Dictionary<string, FieldInfo>();
+            foreach (FieldInfo f in Fields(o.GetType())) byName[f.DeclaringType.FullName + "." + f.Name] = f;
+            for (int i = 0; i < rec.Names.Length; i++)
+                if (byName.TryGetValue(rec.Names[i], out FieldInfo f)) f.SetValue(o, decode(rec.Values[i]));
+        }
 
-            public ISerializationSurrogate GetSurrogate(Type type, StreamingContext context, out ISurrogateSelector selector)
-            {
-                selector = this;
-                return type.Assembly == typeof(Storage).Assembly && !type.IsEnum ? this : null;
-            }
+        private static IEnumerable<FieldInfo> Fields(Type t)
+        {
+            for (; t != null && t != typeof(object); t = t.BaseType)
+                foreach (FieldInfo f in t.GetFields(BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.DeclaredOnly))
+                {
+                    if (f.IsNotSerialized || typeof(Delegate).IsAssignableFrom(f.FieldType) || f.FieldType == typeof(Application)) continue;
+                    yield return f;
+                }
+        }
 
-            private static IEnumerable<FieldInfo> Fields(Type t)
-            {
-                for (; t != null && t != typeof(object); t = t.BaseType)
-                    foreach (FieldInfo f in t.GetFields(BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.DeclaredOnly))
-                    {
-                        if (f.IsNotSerialized || typeof(Delegate).IsAssignableFrom(f.FieldType) || f.FieldType == typeof(Application)) continue;
-                        yield return f;
-                    }
-            }
-
-            public void GetObjectData(object obj, SerializationInfo info, StreamingContext context)
-            {
-                foreach (FieldInfo f in Fields(obj.GetType()))
-                    info.AddValue(f.DeclaringType.Name + "." + f.Name, f.GetValue(obj), f.FieldType);
-            }
-
-            public object SetObjectData(object obj, SerializationInfo info, StreamingContext context, ISurrogateSelector selector)
-            {
-                foreach (FieldInfo f in Fields(obj.GetType()))
-                    f.SetValue(obj, info.GetValue(f.DeclaringType.Name + "." + f.Name, f.FieldType));
-                return obj;
-            }
+        private sealed class IdentityComparer : IEqualityComparer<object>
+        {
+            public new bool Equals(object x, object y) => ReferenceEquals(x, y);
+            public int GetHashCode(object o) => RuntimeHelpers.GetHashCode(o);
         }
     }
 }
