@@ -1,8 +1,8 @@
 Imports Inventor
 Imports System.Runtime.InteropServices
-Imports Fenravia.Common.Zip.Zip
+Imports ICSharpCode.SharpZipLib.Zip
 Imports System.IO
-Imports Fenravia.Common.Zip.Checksum
+Imports ICSharpCode.SharpZipLib.Checksum
 Imports Fenravia.Common.NetUtils
 Imports Fenravia.Common.InventorUtils
 Imports Microsoft.Win32
@@ -144,7 +144,7 @@ Partial Public Class PackAndGoCommand
         Try
 
             'delete existing file to avoid overwrite
-            If File.Exists(zipfilename) Then File.Delete(zipfilename)
+            If System.IO.File.Exists(zipfilename) Then System.IO.File.Delete(zipfilename)
 
             Dim zippedNamesWin As String
             Dim refFiles As HashSet(Of String)
@@ -225,7 +225,7 @@ Partial Public Class PackAndGoCommand
                     s = IO.Path.GetDirectoryName(zippedNamesWin)
                     Dim i As Integer = InStr(s, oproject)
 
-                    If i <> 0 Then
+                    If oproject <> "" AndAlso i <> 0 Then
                         ' With workspace "C:\Work" and folder "C:\Work\Parts\A", Mid starts at
                         ' 9 (length 7 plus 2, skipping the separator) and gives "Parts\A".
                         s1 = Mid(s, Len(oproject) + 2)
@@ -235,7 +235,8 @@ Partial Public Class PackAndGoCommand
                         s1 = Mid(s, 4)
                     End If
 
-                    zipfiles.fileinzipname = s1 & "\" & IO.Path.GetFileName(zippedNamesWin)
+                    ' A file directly in the workspace goes to the zip's top level.
+                    zipfiles.fileinzipname = If(s1 = "", "", s1 & "\") & IO.Path.GetFileName(zippedNamesWin)
                 Else
 
                     zipfiles.fileinzipname = IO.Path.GetFileName(zippedNamesWin)
@@ -247,7 +248,7 @@ Partial Public Class PackAndGoCommand
 
 
             Dim crc As Crc32 = New Crc32()
-            zipout = New ZipOutputStream(File.Create(zipfilename))
+            zipout = New ZipOutputStream(System.IO.File.Create(zipfilename))
             zipout.SetLevel(6)
 
             Dim fname As Zipfilenames
@@ -262,7 +263,7 @@ Partial Public Class PackAndGoCommand
                     ' thread.
                     System.Windows.Forms.Application.DoEvents()
 
-                    Dim fs As FileStream = File.OpenRead(fname.filename)
+                    Dim fs As FileStream = System.IO.File.OpenRead(fname.filename)
 
                     Dim buffer As Byte() = New Byte(CInt(fs.Length - 1)) {}
                     fs.Read(buffer, 0, buffer.Length)
@@ -287,7 +288,7 @@ Partial Public Class PackAndGoCommand
 
             Next fname
 
-            packform.Text = ""
+            packform.Txtprogress.Text = ""
             Return True
 
         Catch ex As Exception

@@ -2,6 +2,8 @@ Imports System.Runtime.InteropServices
 Imports Inventor
 Imports Fenravia.InventorToolkit.Base
 Imports Fenravia.InventorToolkit.Core
+Imports Fenravia.InventorToolkit.Drawing
+Imports Fenravia.InventorToolkit.PackAndGo
 
 ''' <summary>
 ''' The toolkit's add-in: Inventor activates it, it creates every command of every part and keeps
@@ -38,7 +40,12 @@ Public Class StandardAddInServer
             New SketchVisibilityOnCommand(cmdClientID, AppLevel, m_inventorApplication),
             New SketchVisibilityOffCommand(cmdClientID, AppLevel, m_inventorApplication),
             New FlagiLogicPartCommand(cmdClientID, AppLevel, m_inventorApplication),
-            New GenerateiLogicPartsCommand(cmdClientID, AppLevel, m_inventorApplication)
+            New GenerateiLogicPartsCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New DeleteOrphanedDimensionsCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New HideLayerSelectionCommand(cmdClientID, AppLevel, m_inventorApplication, m_changeDefinitions),
+            New OpenFromBalloonSelectionCommand(cmdClientID, AppLevel, m_inventorApplication, m_changeDefinitions),
+            New RenumberBalloonSelectionCommand(cmdClientID, AppLevel, m_inventorApplication, m_changeDefinitions),
+            New PackAndGoCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
         }
 
         ' The settings dialog hosts the option panels of the parts (settings.AddPanel(title, Function() New XxxOptions(...))).

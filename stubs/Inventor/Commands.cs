@@ -84,7 +84,7 @@ namespace Inventor
     public delegate void SelectEventsSink_OnPreSelectEventHandler(ref object PreSelectEntity, out bool DoHighlight, ref ObjectCollection MorePreSelectEntities, SelectionDeviceEnum SelectionDevice, Point ModelPosition, Point2d ViewPosition, View View);
     public delegate void SelectEventsSink_OnSelectEventHandler(ObjectsEnumerator JustSelectedEntities, SelectionDeviceEnum SelectionDevice, Point ModelPosition, Point2d ViewPosition, View View);
 
-    /// <summary>A running interaction: while started, the queued picks are handed to its select events one at a time.</summary>
+    /// <summary>A running interaction: the host hands it the user's queued picks with SelectQueued once it is set up.</summary>
     public partial class InteractionEvents : InventorObject
     {
         private readonly CommandManager manager;
@@ -103,7 +103,6 @@ namespace Inventor
         {
             Running = true;
             manager.ActiveInteractionEvents = this;
-            SelectQueued();
         }
 
         public void Stop()

@@ -124,3 +124,18 @@ namespace Inventor
         public void SaveAsInventorDWG(string fileName, bool saveCopyAs) => SaveAs(fileName, saveCopyAs);
     }
 }
+
+namespace Inventor
+{
+    public partial class Application
+    {
+        public FileLocations FileLocations { get; } = new FileLocations();
+    }
+
+    /// <summary>The active project's folders; the host sets them.</summary>
+    public partial class FileLocations : InventorObject
+    {
+        public string Workspace { get; set; } = "";
+        public string DesignDataPath { get; set; } = "";
+    }
+}

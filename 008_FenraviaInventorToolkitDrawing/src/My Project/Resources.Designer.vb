@@ -53,6 +53,18 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property renumberBalloonLarge() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("renumberBalloonLarge", resourceCulture), System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property renumberBalloonSmall() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("renumberBalloonSmall", resourceCulture), System.Drawing.Bitmap)
+            End Get
+        End Property
+
         Friend ReadOnly Property turnOffLayer() As System.Drawing.Bitmap
             Get
                 Return CType(ResourceManager.GetObject("turnOffLayer", resourceCulture), System.Drawing.Bitmap)

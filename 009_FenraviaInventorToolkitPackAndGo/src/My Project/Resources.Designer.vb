@@ -29,15 +29,15 @@ Namespace My.Resources
             End Set
         End Property
 
-        Friend ReadOnly Property ButtonPackAndGoLarge() As System.Drawing.Bitmap
+        Friend ReadOnly Property ButtonPackAndGoLarge() As System.Drawing.Icon
             Get
-                Return CType(ResourceManager.GetObject("ButtonPackAndGoLarge", resourceCulture), System.Drawing.Bitmap)
+                Return CType(ResourceManager.GetObject("ButtonPackAndGoLarge", resourceCulture), System.Drawing.Icon)
             End Get
         End Property
 
-        Friend ReadOnly Property ButtonPackAndGoSmall() As System.Drawing.Bitmap
+        Friend ReadOnly Property ButtonPackAndGoSmall() As System.Drawing.Icon
             Get
-                Return CType(ResourceManager.GetObject("ButtonPackAndGoSmall", resourceCulture), System.Drawing.Bitmap)
+                Return CType(ResourceManager.GetObject("ButtonPackAndGoSmall", resourceCulture), System.Drawing.Icon)
             End Get
         End Property
 
