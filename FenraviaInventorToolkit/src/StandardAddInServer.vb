@@ -38,6 +38,24 @@ Public Class StandardAddInServer
             New SketchVisibilityOnCommand(cmdClientID, AppLevel, m_inventorApplication),
             New SketchVisibilityOffCommand(cmdClientID, AppLevel, m_inventorApplication)
         }
+        m_commands.AddRange({
+            New WorkplaneVisibilityOnCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New WorkplaneVisibilityOffCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New WorkAxesVisibilityOnCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New WorkAxesVisibilityOffCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New WorkPointVisibilityOnCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New WorkPointVisibilityOffCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New SolidBodiesVisibilityOnCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New SolidBodiesVisibilityOffCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New SurfacesVisibilityOnCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New SurfacesVisibilityOffCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New SketchDimensionVisibilityOnCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New SketchDimensionVisibilityOffCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New ToggleEdgeDisplayCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New ResetDisplayNameCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New COGWorkpointCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New OpenExplorerCommand(cmdClientID, AppLevel, m_inventorApplication)
+        })
 
         ' The settings dialog hosts the option panels of the parts (settings.AddPanel(title, Function() New XxxOptions(...))).
         Dim settings As New SettingsCommand(cmdClientID, AppLevel, m_inventorApplication)

@@ -1,0 +1,223 @@
+// Stand-in for Inventor's API: work planes, work axes and work points of part and assembly
+// definitions (the origin ones made with the collection, hidden, as Inventor's Origin folder), their
+// proxies, and the transient planes and lines that give their geometry.
+using System;
+
+namespace Inventor
+{
+    public partial class TransientGeometry
+    {
+        public Plane CreatePlane(Point rootPoint, Vector normal) => new Plane(rootPoint.Copy(), new UnitVector(normal.X, normal.Y, normal.Z));
+        public Line CreateLine(Point rootPoint, Vector direction) => new Line(rootPoint.Copy(), direction.Copy());
+    }
+
+    public partial class Plane : InventorObject
+    {
+        public Plane(Point rootPoint, UnitVector normal) { RootPoint = rootPoint; Normal = normal; }
+        public Point RootPoint { get; set; }
+        public UnitVector Normal { get; set; }
+    }
+
+    public partial class Line : InventorObject
+    {
+        public Line(Point rootPoint, Vector direction) { RootPoint = rootPoint; Direction = direction; }
+        public Point RootPoint { get; set; }
+        public Vector Direction { get; set; }
+    }
+
+    public abstract partial class ComponentDefinition
+    {
+        private WorkPlanes workPlanes;
+        private WorkAxes workAxes;
+        private WorkPoints workPoints;
+        public WorkPlanes WorkPlanes => workPlanes ?? (workPlanes = new WorkPlanes(this));
+        public WorkAxes WorkAxes => workAxes ?? (workAxes = new WorkAxes(this));
+        public WorkPoints WorkPoints => workPoints ?? (workPoints = new WorkPoints(this));
+    }
+
+    /// <summary>What work planes, axes and points share: name, visibility, origin flag, proxy.</summary>
+    public abstract partial class WorkFeature : InventorObject
+    {
+        private bool visible = true;
+        private string name;
+        protected WorkFeature() { }
+        internal WorkFeature(ComponentDefinition parent, string name, bool origin)
+        {
+            Parent = parent; this.name = name; IsCoordinateSystemElement = origin; visible = !origin;
+        }
+
+        public virtual object Parent { get; }
+        public virtual bool IsCoordinateSystemElement { get; }
+        public virtual bool Grounded { get; set; }
+
+        public virtual string Name
+        {
+            get => name;
+            set => Undo.Set(ref name, value, v => name = v);
+        }
+
+        public virtual bool Visible
+        {
+            get => visible;
+            set => Undo.Set(ref visible, value, v => visible = v);
+        }
+    }
+
+    /// <summary>Work features of one kind: Item by number or name; AddFixed names the new one as Inventor does.</summary>
+    public abstract partial class WorkFeatures<T> : InvCollection<T> where T : WorkFeature
+    {
+        protected readonly ComponentDefinition parent;
+        protected WorkFeatures(ComponentDefinition parent) { this.parent = parent; }
+
+        protected T AddNew(Func<string, T> make, string prefix)
+        {
+            int n = 1;
+            foreach (T f in items) if (!f.IsCoordinateSystemElement) n++;
+            T it = make(prefix + n);
+            Undo.Record(() => items.Remove(it));
+            return AddItem(it);
+        }
+    }
+
+    public partial class WorkPlanes : WorkFeatures<WorkPlane>
+    {
+        internal WorkPlanes(ComponentDefinition parent) : base(parent)
+        {
+            var o = new Point(0, 0, 0);
+            AddItem(new WorkPlane(parent, "YZ Plane", new Plane(o.Copy(), new UnitVector(1, 0, 0)), true));
+            AddItem(new WorkPlane(parent, "XZ Plane", new Plane(o.Copy(), new UnitVector(0, 1, 0)), true));
+            AddItem(new WorkPlane(parent, "XY Plane", new Plane(o.Copy(), new UnitVector(0, 0, 1)), true));
+        }
+
+        public WorkPlane AddFixed(Point originPoint, UnitVector xAxis, UnitVector yAxis, bool construction = false)
+            => AddNew(n => new WorkPlane(parent, n, new Plane(originPoint.Copy(), xAxis.CrossProduct(yAxis).AsUnitVector()), false), "Work Plane");
+    }
+
+    public partial class WorkPlane : WorkFeature
+    {
+        private readonly Plane plane;
+        protected WorkPlane() { }
+        internal WorkPlane(ComponentDefinition parent, string name, Plane plane, bool origin) : base(parent, name, origin) { this.plane = plane; }
+        public override ObjectTypeEnum Type => ObjectTypeEnum.kWorkPlaneObject;
+        public virtual Plane Plane => new Plane(plane.RootPoint.Copy(), plane.Normal.AsUnitVector());
+        internal override object CreateProxy(ComponentOccurrence occurrence) => new WorkPlaneProxy(this, occurrence);
+    }
+
+    public partial class WorkPlaneProxy : WorkPlane
+    {
+        internal WorkPlaneProxy(WorkPlane native, ComponentOccurrence occurrence) { NativeObject = native; ContainingOccurrence = occurrence; }
+        public override ObjectTypeEnum Type => ObjectTypeEnum.kWorkPlaneProxyObject;
+        public WorkPlane NativeObject { get; }
+        public ComponentOccurrence ContainingOccurrence { get; }
+        public override object Parent => ContainingOccurrence.Parent;
+        public override string Name { get => NativeObject.Name; set => NativeObject.Name = value; }
+        public override bool Visible { get => NativeObject.Visible; set => NativeObject.Visible = value; }
+        public override bool IsCoordinateSystemElement => NativeObject.IsCoordinateSystemElement;
+    }
+
+    public partial class WorkAxes : WorkFeatures<WorkAxis>
+    {
+        internal WorkAxes(ComponentDefinition parent) : base(parent)
+        {
+            AddItem(new WorkAxis(parent, "X Axis", new Line(new Point(0, 0, 0), new UnitVector(1, 0, 0)), true));
+            AddItem(new WorkAxis(parent, "Y Axis", new Line(new Point(0, 0, 0), new UnitVector(0, 1, 0)), true));
+            AddItem(new WorkAxis(parent, "Z Axis", new Line(new Point(0, 0, 0), new UnitVector(0, 0, 1)), true));
+        }
+
+        public WorkAxis AddFixed(Point point, UnitVector axisVector, bool construction = false)
+            => AddNew(n => new WorkAxis(parent, n, new Line(point.Copy(), axisVector.AsUnitVector()), false), "Work Axis");
+    }
+
+    public partial class WorkAxis : WorkFeature
+    {
+        private readonly Line line;
+        protected WorkAxis() { }
+        internal WorkAxis(ComponentDefinition parent, string name, Line line, bool origin) : base(parent, name, origin) { this.line = line; }
+        public override ObjectTypeEnum Type => ObjectTypeEnum.kWorkAxisObject;
+        public virtual Line Line => new Line(line.RootPoint.Copy(), line.Direction.Copy());
+        internal override object CreateProxy(ComponentOccurrence occurrence) => new WorkAxisProxy(this, occurrence);
+    }
+
+    public partial class WorkAxisProxy : WorkAxis
+    {
+        internal WorkAxisProxy(WorkAxis native, ComponentOccurrence occurrence) { NativeObject = native; ContainingOccurrence = occurrence; }
+        public override ObjectTypeEnum Type => ObjectTypeEnum.kWorkAxisProxyObject;
+        public WorkAxis NativeObject { get; }
+        public ComponentOccurrence ContainingOccurrence { get; }
+        public override object Parent => ContainingOccurrence.Parent;
+        public override string Name { get => NativeObject.Name; set => NativeObject.Name = value; }
+        public override bool Visible { get => NativeObject.Visible; set => NativeObject.Visible = value; }
+        public override bool IsCoordinateSystemElement => NativeObject.IsCoordinateSystemElement;
+    }
+
+    public partial class WorkPoints : WorkFeatures<WorkPoint>
+    {
+        internal WorkPoints(ComponentDefinition parent) : base(parent)
+        {
+            AddItem(new WorkPoint(parent, "Center Point", new Point(0, 0, 0), true));
+        }
+
+        /// <summary>A work point fixed in space: its definition is a FixedWorkPointDef in a part, an AssemblyWorkPointDef in an assembly.</summary>
+        public WorkPoint AddFixed(Point point, bool construction = false)
+            => AddNew(n => new WorkPoint(parent, n, point.Copy(), false), "Work Point");
+    }
+
+    public partial class WorkPoint : WorkFeature
+    {
+        internal Point point;
+        protected WorkPoint() { }
+        internal WorkPoint(ComponentDefinition parent, string name, Point point, bool origin) : base(parent, name, origin) { this.point = point; }
+        public override ObjectTypeEnum Type => ObjectTypeEnum.kWorkPointObject;
+        public virtual Point Point => point.Copy();
+
+        public virtual object Definition
+        {
+            get
+            {
+                if (Parent is AssemblyComponentDefinition) return new AssemblyWorkPointDef(this);
+                return new FixedWorkPointDef(this);
+            }
+        }
+
+        internal override object CreateProxy(ComponentOccurrence occurrence) => new WorkPointProxy(this, occurrence);
+    }
+
+    public partial class WorkPointProxy : WorkPoint
+    {
+        internal WorkPointProxy(WorkPoint native, ComponentOccurrence occurrence) { NativeObject = native; ContainingOccurrence = occurrence; }
+        public override ObjectTypeEnum Type => ObjectTypeEnum.kWorkPointProxyObject;
+        public WorkPoint NativeObject { get; }
+        public ComponentOccurrence ContainingOccurrence { get; }
+        public override object Parent => ContainingOccurrence.Parent;
+        public override string Name { get => NativeObject.Name; set => NativeObject.Name = value; }
+        public override bool Visible { get => NativeObject.Visible; set => NativeObject.Visible = value; }
+        public override bool IsCoordinateSystemElement => NativeObject.IsCoordinateSystemElement;
+        public override Point Point => NativeObject.Point;
+    }
+
+    /// <summary>The definition of a part's fixed work point: setting Point moves it.</summary>
+    public partial class FixedWorkPointDef : InventorObject
+    {
+        private readonly WorkPoint owner;
+        internal FixedWorkPointDef(WorkPoint owner) { this.owner = owner; }
+        public WorkPoint Parent => owner;
+        public Point Point
+        {
+            get => owner.point.Copy();
+            set => Undo.Set(ref owner.point, value.Copy(), v => owner.point = v);
+        }
+    }
+
+    /// <summary>The definition of an assembly's work point: setting Point moves it.</summary>
+    public partial class AssemblyWorkPointDef : InventorObject
+    {
+        private readonly WorkPoint owner;
+        internal AssemblyWorkPointDef(WorkPoint owner) { this.owner = owner; }
+        public WorkPoint Parent => owner;
+        public Point Point
+        {
+            get => owner.point.Copy();
+            set => Undo.Set(ref owner.point, value.Copy(), v => owner.point = v);
+        }
+    }
+}
