@@ -39,6 +39,23 @@ Public MustInherit Class AutoBase
     Protected FileNameBuildFromiPropertiesValue As String
     Protected NotifyAfterExport As Boolean = False
     Protected OverwriteSimilar As Boolean
+    ' The document being saved, exported by a save-triggered run.
+    Protected savingDocument As Document
+    ' Each subclass's own options. No initializers: GetSettings fills them inside the base
+    ' constructor, before initializers would run.
+    Protected Quality As Integer
+    Protected AttachSTEPFile As Boolean
+    Protected ExportAnnotations As Boolean
+    Protected ExportWorkFeatures As Boolean
+    Protected Publish3d As Boolean
+    Protected AllColorsAsBlack As Boolean
+    Protected RemoveLineWeights As Boolean
+    Protected AllSheets As Boolean
+    Protected ExportBodyNames As Boolean
+    Protected SpecifiedIniFile As String
+    Protected AutoCADVersion As String
+    Protected VectorResolution As String
+    Protected STEPType As String
     'options
     Protected Const IDWRegkey As String = "Include .idw"
     Protected Const DWGRegKey As String = "Include .dwg"
@@ -56,6 +73,19 @@ Public MustInherit Class AutoBase
     Protected Const FileNameBuildFromiPropertiesValueRegKey As String = "FileNameBuildFromiPropertiesValue"
     Protected Const NotifyAfterExportRegKey As String = "NotifyAfterExport"
     Protected Const OverwriteSimilarRegKey As String = "OverwriteSimilar"
+    Protected Const QualityRegKey As String = "Quality"
+    Protected Const AttachSTEPFileRegKey As String = "AttachSTEPFile"
+    Protected Const ExportAnnotationsRegKey As String = "ExportAnnotations"
+    Protected Const ExportWorkFeaturesRegKey As String = "ExportWorkFeatures"
+    Protected Const Publish3dRegKey As String = "Publish3d"
+    Protected Const AllColorsAsBlackRegKey As String = "AllColorsAsBlack"
+    Protected Const RemoveLineWeightsRegKey As String = "RemoveLineWeights"
+    Protected Const AllSheetsRegKey As String = "AllSheets"
+    Protected Const ExportBodyNamesRegKey As String = "ExportBodyNames"
+    Protected Const SpecifiedIniFileRegKey As String = "SpecifiedIniFile"
+    Protected Const AutoCADVersionRegKey As String = "AutoCADVersion"
+    Protected Const VectorResolutionRegKey As String = "VectorResolution"
+    Protected Const STEPTypeRegKey As String = "STEPType"
     Protected helpbookmark As String = "Auto Export Help"
 
     Public Sub New(ByVal exportType As Translator.TranslatorType, regarea As String)
@@ -85,12 +115,13 @@ Public MustInherit Class AutoBase
     End Sub
 
     ''' <summary>
-    ''' Builds a new translator for the active document on every run. Subclasses call this
+    ''' Builds a new translator for the active document (the saved one on save) on every run. Subclasses call this
     ''' first, then set their own translator options, then call Translate.
     ''' </summary>
     Public Overrides Sub ExecuteCommand()
-        sourcefile = m_application.ActiveDocument.FullFileName
-        publishfile = CalcPublishName(m_application.ActiveDocument.FullFileName, m_application.ActiveDocument)
+        Dim odoc As Document = If(autosave, savingDocument, m_application.ActiveDocument)
+        sourcefile = odoc.FullFileName
+        publishfile = CalcPublishName(odoc.FullFileName, odoc)
         exportTranslator = New Translator(fileExportType, m_application) With {
             .SourceFilename = sourcefile,
             .PublishFilename = publishfile
@@ -129,7 +160,7 @@ Public MustInherit Class AutoBase
             Case DocumentTypeEnum.kAssemblyDocumentObject
                 IsValidDocument = IAM
             Case DocumentTypeEnum.kDrawingDocumentObject
-                IsValidDocument = IDW
+                IsValidDocument = If(LCase(System.IO.Path.GetExtension(DocumentObject.FullFileName)) = ".dwg", DWG, IDW)
             Case DocumentTypeEnum.kPartDocumentObject
                 IsValidDocument = IPT
             Case DocumentTypeEnum.kPresentationDocumentObject
@@ -137,6 +168,7 @@ Public MustInherit Class AutoBase
         End Select
         If IsValidDocument Then
             autosave = True
+            savingDocument = CType(DocumentObject, Document)
             If BeforeOrAfter = EventTimingEnum.kBefore Then
                 If AttachToInventorFile Then
                     ExecuteCommand()
@@ -329,7 +361,7 @@ Public MustInherit Class AutoBase
             Next
         End If
 
-        Return publishFolder + "\" + publishFileName + "." + Left(fileExportType.ToString.ToLower, 3)
+        Return publishFolder + "\" + publishFileName + "." + Translator.FileExtension(fileExportType)
     End Function
 
     ''' <summary>

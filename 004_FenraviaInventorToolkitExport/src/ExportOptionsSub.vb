@@ -4,6 +4,14 @@ Partial Public Class ExportOptionsSub
 
     ' Application object.
     Dim m_application As Inventor.Application
+    Private auto3DPDFcmd As Auto3DPDFCommand
+    Private autoDWFcmd As AutoDWFCommand
+    Private autoDWGcmd As AutoDWGCommand
+    Private autoDXFcmd As AutoDXFCommand
+    Private autoModelDWGcmd As AutoModelDWGCommand
+    Private autoPDFcmd As AutoPDFCommand
+    Private autoSATcmd As AutoSatCommand
+    Private autoSTEPcmd As AutoStepCommand
     Public Sub New(ByVal app As Inventor.Application, _3dpdfcmd As Auto3DPDFCommand, dwfcmd As AutoDWFCommand, dwgcmd As AutoDWGCommand, dxfcmd As AutoDXFCommand, modeldwgcmd As AutoModelDWGCommand, pdfcmd As AutoPDFCommand, satcmd As AutoSatCommand, stepcmd As AutoStepCommand)
 
         ' This call is required by the Windows Form Designer.

@@ -20,6 +20,7 @@ Public Class FileExportOptionsForm
     Private Title As String = "Fenravia Toolkit - Export Options"
 
     Private m_application As Inventor.Application
+    Private sendercommand As AutoBase
     Dim ToolName As String = ""
     Dim ToolNameShort As String = ""
     Private Initialized As Boolean
@@ -388,7 +389,7 @@ Public Class FileExportOptionsForm
         ToolTip1.SetToolTip(Me.RadioButtonAttachToInventorFile, "The exported " & ToolNameShort & " file will be attached to the Inventor file.")
         ToolTip1.SetToolTip(Me.CheckBoxOverwriteSimilar, "If a file With the same file extension (e.g. .pdf) Is already attached to (embedded In) the Inventor file Then it will be deleted before the New file Is attached - even If it has a different filename. Select this box to ensure that only the latest exported file Is attached, and leave this box unselected If you wish previous files to remain attached...")
 
-        ToolTip1.SetToolTip(Me.RadioButtonFileNameBuildFromiProperties, "Build a file name For the exported " & ToolNameShort & " file Using fixed text and iProperties. Please enter the iProperties In the format [Part Number]. Note If you wish the file name of the Inventor file to be included In the export file name [Filename] can be used." & vbLf & vbLf & "Standard Or custom iProperties can be used. Note that the standard iProperties will be searched first, therefore any custom properties you wish to use should Not be identically named to any standard Inventor iProperties. Note that iProperty names are Case-sensitive.")
+        ToolTip1.SetToolTip(Me.RadioButtonFileNameBuildFromiProperties, "Build a file name For the exported " & ToolNameShort & " file Using fixed text and iProperties. Please enter the iProperties In the format <Part Number>. Note If you wish the file name of the Inventor file to be included In the export file name <Filename> can be used." & vbLf & vbLf & "Standard Or custom iProperties can be used. Note that the standard iProperties will be searched first, therefore any custom properties you wish to use should Not be identically named to any standard Inventor iProperties. Note that iProperty names are Case-sensitive.")
         ToolTip1.SetToolTip(Me.RadioButtonFileNameIdentical, "File name For the exported " & ToolNameShort & " file will be identical to the Inventor file (With the file extension of .idw Or .dwg removed).")
         ToolTip1.SetToolTip(Me.RadioButtonFileNameRevision, "File name For the exported " & ToolNameShort & " file will be identical to the Inventor file (With the file extension of .idw Or .dwg removed), With a suffix of the Revision Number iProperty.")
 
@@ -977,8 +978,8 @@ Public Class FileExportOptionsForm
 
     Private Function CheckIfEntryOk(ByVal Entry As String) As Boolean
 
-        ' The class lists the characters refused in a built file name. [ and ] are not in it, so
-        ' placeholders in the [Part Number] form pass, as do backslash, period, hyphen and
+        ' The class lists the characters refused in a built file name. < and > are not in it, so
+        ' placeholders in the <Part Number> form pass, as do backslash, period, hyphen and
         ' underscore. The doubled quote is the VB escape for a single ".
         Dim pattern As String = "[`~!@#$%^&*()+={}|:;""',?/¬]"
         Dim regex As New System.Text.RegularExpressions.Regex(pattern)

@@ -9,6 +9,7 @@ Public Class SaveAsImageCommand
 	Inherits CustomCommand
 
 	Private WithEvents OFrm As SaveAsImageForm
+	Private regSection As String = "SaveAsImage"
 
 	''' <summary>
 	''' Constructor for class - all config values set in constructor
@@ -56,7 +57,7 @@ Public Class SaveAsImageCommand
 
 			OFrm.Show()
 		Catch ex As Exception
-			MsgBox("Unexpected error. Please check your inputs and contact developer if necessary." & vbLf & vbLf & "Error message:" & vbLf & vbLf & If(ex.InnerException IsNot Nothing, ex.InnerException.ToString(), ex.ToString()), MsgBoxStyle.Exclamation, "Fenravia Export BOM")
+			MsgBox("Unexpected error. Please check your inputs and contact developer if necessary." & vbLf & vbLf & "Error message:" & vbLf & vbLf & If(ex.InnerException IsNot Nothing, ex.InnerException.ToString(), ex.ToString()), MsgBoxStyle.Exclamation, "Fenravia Save As Image")
 		Finally
 			ButtonDefinition.Enabled = True
 		End Try

@@ -2,6 +2,7 @@ Imports System.Runtime.InteropServices
 Imports Inventor
 Imports Fenravia.InventorToolkit.Base
 Imports Fenravia.InventorToolkit.Core
+Imports Fenravia.InventorToolkit.Export
 
 ''' <summary>
 ''' The toolkit's add-in: Inventor activates it, it creates every command of every part and keeps
@@ -39,8 +40,21 @@ Public Class StandardAddInServer
             New SketchVisibilityOffCommand(cmdClientID, AppLevel, m_inventorApplication)
         }
 
+        ' 004 Export: the automatic exports (their options in the Export panel) and save as image.
+        Dim auto3DPDF As New Auto3DPDFCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+        Dim autoDWF As New AutoDWFCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+        Dim autoDWG As New AutoDWGCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+        Dim autoDXF As New AutoDXFCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+        Dim autoModelDWG As New AutoModelDWGCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+        Dim autoPDF As New AutoPDFCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+        Dim autoSat As New AutoSatCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+        Dim autoStep As New AutoStepCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+        m_commands.AddRange({auto3DPDF, autoDWF, autoDWG, autoDXF, autoModelDWG, autoPDF, autoSat, autoStep,
+                             New SaveAsImageCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)})
+
         ' The settings dialog hosts the option panels of the parts (settings.AddPanel(title, Function() New XxxOptions(...))).
         Dim settings As New SettingsCommand(cmdClientID, AppLevel, m_inventorApplication)
+        settings.AddPanel("Export", Function() New ExportOptionsSub(m_inventorApplication, auto3DPDF, autoDWF, autoDWG, autoDXF, autoModelDWG, autoPDF, autoSat, autoStep))
         m_commands.Add(settings)
     End Sub
 

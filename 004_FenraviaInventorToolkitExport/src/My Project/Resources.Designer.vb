@@ -119,9 +119,21 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property DWGLargeOff() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("DWGLargeOff", resourceCulture), System.Drawing.Bitmap)
+            End Get
+        End Property
+
         Friend ReadOnly Property IAMLarge() As System.Drawing.Bitmap
             Get
                 Return CType(ResourceManager.GetObject("IAMLarge", resourceCulture), System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property IAMLargeOff() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("IAMLargeOff", resourceCulture), System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -131,15 +143,33 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property IDWLargeOff() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("IDWLargeOff", resourceCulture), System.Drawing.Bitmap)
+            End Get
+        End Property
+
         Friend ReadOnly Property IPNLarge() As System.Drawing.Bitmap
             Get
                 Return CType(ResourceManager.GetObject("IPNLarge", resourceCulture), System.Drawing.Bitmap)
             End Get
         End Property
 
+        Friend ReadOnly Property IPNLargeOff() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("IPNLargeOff", resourceCulture), System.Drawing.Bitmap)
+            End Get
+        End Property
+
         Friend ReadOnly Property IPTLarge() As System.Drawing.Bitmap
             Get
                 Return CType(ResourceManager.GetObject("IPTLarge", resourceCulture), System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property IPTLargeOff() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("IPTLargeOff", resourceCulture), System.Drawing.Bitmap)
             End Get
         End Property
 
