@@ -16,12 +16,12 @@ Public Class SaveAsImageForm
     Private m_regArea As String
     Private m_command As SaveAsImageCommand
 
-    Friend WithEvents TextBoxFileName As New TextBox With {.Left = 90, .Top = 12, .Width = 300}
-    Friend WithEvents ButtonBrowse As New Button With {.Text = "...", .Left = 396, .Top = 11, .Width = 30}
-    Friend WithEvents NumericUpDownWidth As New NumericUpDown With {.Left = 90, .Top = 42, .Minimum = 16, .Maximum = 10000}
-    Friend WithEvents NumericUpDownHeight As New NumericUpDown With {.Left = 90, .Top = 72, .Minimum = 16, .Maximum = 10000}
-    Friend WithEvents ButtonSave As New Button With {.Text = "Save", .Left = 270, .Top = 105}
-    Friend WithEvents ButtonClose As New Button With {.Text = "Close", .Left = 351, .Top = 105}
+    Friend WithEvents TextBoxFileName As New TextBox With {.Name = "TextBoxFileName", .Left = 90, .Top = 12, .Width = 300}
+    Friend WithEvents ButtonBrowse As New Button With {.Name = "ButtonBrowse", .Text = "...", .Left = 396, .Top = 11, .Width = 30}
+    Friend WithEvents NumericUpDownWidth As New NumericUpDown With {.Name = "NumericUpDownWidth", .Left = 90, .Top = 42, .Minimum = 16, .Maximum = 10000}
+    Friend WithEvents NumericUpDownHeight As New NumericUpDown With {.Name = "NumericUpDownHeight", .Left = 90, .Top = 72, .Minimum = 16, .Maximum = 10000}
+    Friend WithEvents ButtonSave As New Button With {.Name = "ButtonSave", .Text = "Save", .Left = 270, .Top = 105}
+    Friend WithEvents ButtonClose As New Button With {.Name = "ButtonClose", .Text = "Close", .Left = 351, .Top = 105}
 
     Public Sub New(ByVal app As Inventor.Application, ByVal title As String, ByVal regArea As String, ByVal command As SaveAsImageCommand)
         m_application = app

@@ -116,13 +116,22 @@ namespace Inventor
     {
         private Sheets sheets;
         internal Sheet activeSheet;
-        public Sheets Sheets => sheets ?? (sheets = new Sheets(this));
+        public Sheets Sheets
+        {
+            get
+            {
+                if (sheets == null) sheets = new Sheets(this);
+                sheets.owner = this;   // owners are not saved: set again after a load
+                foreach (Sheet s in sheets.items) s.owner = this;
+                return sheets;
+            }
+        }
         public Sheet ActiveSheet => activeSheet;
     }
 
     public partial class Sheets : InvCollection<Sheet>
     {
-        private readonly DrawingDocument owner;
+        [NonSerialized] internal DrawingDocument owner;
         internal Sheets(DrawingDocument owner) { this.owner = owner; }
 
         public Sheet Add(object SheetSize = null, object SheetOrientation = null, string Name = "", object Width = null, object Height = null)
@@ -136,7 +145,7 @@ namespace Inventor
 
     public partial class Sheet : InventorObject
     {
-        private readonly DrawingDocument owner;
+        [NonSerialized] internal DrawingDocument owner;
         internal Sheet(DrawingDocument owner) { this.owner = owner; }
         public string Name { get; set; }
         public void Activate() => owner.activeSheet = this;
@@ -146,7 +155,15 @@ namespace Inventor
     public abstract partial class Document
     {
         private ReferencedOLEFileDescriptors oleFiles;
-        public ReferencedOLEFileDescriptors ReferencedOLEFileDescriptors => oleFiles ?? (oleFiles = new ReferencedOLEFileDescriptors());
+        public ReferencedOLEFileDescriptors ReferencedOLEFileDescriptors
+        {
+            get
+            {
+                if (oleFiles == null) oleFiles = new ReferencedOLEFileDescriptors();
+                foreach (ReferencedOLEFileDescriptor d in oleFiles.items) d.owner = oleFiles;   // not saved: set again after a load
+                return oleFiles;
+            }
+        }
     }
 
     public partial class ReferencedOLEFileDescriptors : InvCollection<ReferencedOLEFileDescriptor>
@@ -176,7 +193,7 @@ namespace Inventor
 
     public partial class ReferencedOLEFileDescriptor : InventorObject
     {
-        private readonly ReferencedOLEFileDescriptors owner;
+        [NonSerialized] internal ReferencedOLEFileDescriptors owner;
         internal ReferencedOLEFileDescriptor(ReferencedOLEFileDescriptors owner) { this.owner = owner; }
         public string FullFileName { get; internal set; }
         public string DisplayName => Path.GetFileName(FullFileName);

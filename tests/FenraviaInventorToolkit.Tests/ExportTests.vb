@@ -1,0 +1,163 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Inventor
+Imports Microsoft.Win32
+
+''' <summary>Export (004): the eight automatic exports, their options, export on save, save as image.</summary>
+Public Class ExportTests
+
+    Private Const RegRoot As String = "Software\Fenravia\InventorToolkit\"
+    Private Shared ReadOnly IniFile As String = Path.Combine(Path.GetTempPath(), "fenravia-tests", "acad.ini")
+
+    ''' <summary>A host with no export settings stored but the given ones (the registry outlives a test).</summary>
+    Private Shared Function NewHost(ParamArray settings As String()) As Host
+        For Each key In {"PDF3D_Translator", "AUTODWF", "AUTODWG", "DXF2_Translator", "AUTOMODELDWG", "PDF_Translator", "SAT_Translator", "STEP_Translator", "SaveAsImage"}
+            Registry.CurrentUser.DeleteSubKeyTree(RegRoot & key, False)
+        Next
+        For i = 0 To settings.Length - 1 Step 3
+            Registry.CurrentUser.CreateSubKey(RegRoot & settings(i)).SetValue(settings(i + 1), settings(i + 2))
+        Next
+        Return New Host()
+    End Function
+
+    Private Shared Function NewDocument(host As Host, kind As String, name As String) As Document
+        Dim type = If(kind = "ipt", DocumentTypeEnum.kPartDocumentObject, If(kind = "iam", DocumentTypeEnum.kAssemblyDocumentObject, DocumentTypeEnum.kDrawingDocumentObject))
+        Dim doc As Document = host.App.Documents.Add(type)
+        If TypeOf doc Is DrawingDocument Then
+            CType(doc, DrawingDocument).Sheets.Add()
+            CType(doc, DrawingDocument).Sheets.Add()
+        End If
+        doc.PropertySets.Item("Design Tracking Properties").Item("Part Number").Value = "P-100"
+        doc.PropertySets.Item("Inventor Summary Information").Item("Revision Number").Value = "B"
+        doc.SaveAs(Path.Combine(host.Folder, name & "." & kind), False)
+        Return doc
+    End Function
+
+    Private Shared Function Find(Of T As Control)(parent As Control, name As String) As T
+        Return CType(parent.Controls.Find(name, True)(0), T)
+    End Function
+
+    ''' <summary>The user opens the toolkit settings, clicks an export's Configure button on the Export panel, sets its options form and clicks OK on both.</summary>
+    Private Shared Sub Configure(host As Host, button As String, fill As Action(Of Form))
+        host.Answer(Sub(settings)
+                        Dim panel = Host.FindControls(Of UserControl)(settings).First(Function(c) c.GetType().Name = "ExportOptionsSub")
+                        Host.FindControls(Of TabControl)(settings)(0).SelectedTab = CType(panel.Parent, TabPage)
+                        Find(Of Button)(panel, button).PerformClick()
+                        Host.ClickButton(settings, "OK")
+                    End Sub)
+        host.Answer(Sub(f)
+                        fill(f)
+                        Host.ClickButton(f, "OK")
+                    End Sub)
+        host.Click("SettingsCommand")
+    End Sub
+
+    ''' <summary>Each export: its option set in its options form reaches its translator; the file lands beside the source under the same name and its own extension.</summary>
+    <Theory>
+    <InlineData("AutoPDFCommand", "ButtonOptionsDWF", "idw", "CheckBoxAllColorsAsBlack", "", "pdf", "All_Color_AS_Black=1|Sheet: Sheet:1|Sheet: Sheet:2")>
+    <InlineData("Auto3DPDFCommand", "ButtonOptions3DPDF", "ipt", "CheckBoxExportAnnotations", "", "pdf", "ExportAnnotations=1")>
+    <InlineData("AutoDWFCommand", "ButtonDWF", "idw", "CheckBoxPublish3D", "", "dwf", "Publish_3D_Models=1")>
+    <InlineData("AutoDWGCommand", "ButtonOptionsDWG", "idw", "", "", "dwg", "Export_Acad_IniFile={ini}")>
+    <InlineData("AutoDXFCommand", "ButtonOptionsDXF", "idw", "", "", "dxf", "Export_Acad_IniFile={ini}")>
+    <InlineData("AutoModelDWGCommand", "ButtonOptions3DDWG", "iam", "ComboBoxAutoCADVersion", "2013", "dwg", "DwgVersion=31")>
+    <InlineData("AutoStepCommand", "ButtonOptionsSTEP", "iam", "ComboBoxSTEPType", "AP 214", "stp", "ApplicationProtocolType=3")>
+    <InlineData("AutoSatCommand", "ButtonOptionsSAT", "ipt", "CheckBoxExportBodyNames", "", "sat", "ExportBodyNames=1")>
+    Public Sub EachExportWritesItsFileWithTheOptionsSetInItsForm(command As String, button As String, kind As String, control As String, value As String, ext As String, expected As String)
+        Directory.CreateDirectory(Path.GetDirectoryName(IniFile))
+        IO.File.WriteAllText(IniFile, "[acad]")
+        Using host = NewHost("AUTODWG", "SpecifiedIniFile", IniFile, "DXF2_Translator", "SpecifiedIniFile", IniFile)
+            Dim doc = NewDocument(host, kind, "Bracket")
+            Configure(host, button, Sub(f)
+                                        If control = "" Then Return
+                                        Dim c = Find(Of Control)(f, control)
+                                        If TypeOf c Is CheckBox Then CType(c, CheckBox).Checked = True Else CType(c, ComboBox).SelectedItem = value
+                                    End Sub)
+            host.Click(command)
+
+            Dim output = Path.Combine(host.Folder, "Bracket." & ext)
+            Assert.EndsWith("Complete.", host.App.StatusBarText)
+            Dim lines = IO.File.ReadAllLines(output)
+            Assert.Contains("Document: " & doc.FullFileName, lines)
+            For Each line In expected.Replace("{ini}", IniFile).Split("|"c)
+                Assert.Contains(line, lines)
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>Fixed folder and a name built from iProperty tags, set in the form: kept in the registry and used.</summary>
+    <Fact>
+    Public Sub ExportsToTheFixedFolderUnderTheNameBuiltFromiProperties()
+        Using host = NewHost()
+            NewDocument(host, "idw", "Bracket")
+            Dim outFolder = Path.Combine(host.Folder, "out")
+            Configure(host, "ButtonOptionsDWF", Sub(f)
+                                                    Find(Of RadioButton)(f, "RadioButtonFixedFolder").Checked = True
+                                                    Find(Of TextBox)(f, "txtFixedFolder").Text = outFolder
+                                                    Find(Of RadioButton)(f, "RadioButtonFileNameBuildFromiProperties").Checked = True
+                                                    Find(Of TextBox)(f, "TextBoxFileNameBuildFromProperties").Text = "<Part Number>_Rev<Revision Number>"
+                                                End Sub)
+            host.Click("AutoPDFCommand")
+
+            Assert.True(IO.File.Exists(Path.Combine(outFolder, "P-100_RevB.pdf")))
+            Dim key = Registry.CurrentUser.OpenSubKey(RegRoot & "PDF_Translator")
+            Assert.Equal(outFolder, key.GetValue("FixedFolder"))
+            Assert.Equal("<Part Number>_Rev<Revision Number>", key.GetValue("FileNameBuildFromiPropertiesValue"))
+        End Using
+    End Sub
+
+    ''' <summary>Saving exports the saved document (not the active one), for DWG drawings by the DWG flag, before the save when attaching, replacing the earlier attachment.</summary>
+    <Fact>
+    Public Sub SavingADocumentOfAnIncludedTypeExportsAndAttachesIt()
+        Using host = NewHost("PDF_Translator", "Include .dwg", "True", "PDF_Translator", "AttachToInventorFile", "True")
+            Dim idw = NewDocument(host, "idw", "Plate")
+            Dim dwg = NewDocument(host, "dwg", "Frame")
+            NewDocument(host, "ipt", "Active")
+            Assert.False(IO.File.Exists(Path.Combine(host.Folder, "Plate.pdf")))
+
+            dwg.Save()
+            dwg.Save()
+            Assert.True(IO.File.Exists(Path.Combine(host.Folder, "Frame.pdf")))
+            Assert.Equal(1, dwg.ReferencedOLEFileDescriptors.Count)
+            Assert.Equal("Frame.pdf", dwg.ReferencedOLEFileDescriptors.Item(1).DisplayName)
+            idw.Save()
+            Assert.False(IO.File.Exists(Path.Combine(host.Folder, "Plate.pdf")))
+        End Using
+    End Sub
+
+    ''' <summary>The options form refuses an invalid character in the name pattern: the user is told and it is dropped.</summary>
+    <Fact>
+    Public Sub TheFormRefusesAnInvalidCharacterInTheNamePattern()
+        Using host = NewHost()
+            Configure(host, "ButtonOptionsSAT", Sub(f)
+                                                    host.Answer("OK")
+                                                    Find(Of RadioButton)(f, "RadioButtonFileNameBuildFromiProperties").Checked = True
+                                                    Find(Of TextBox)(f, "TextBoxFileNameBuildFromProperties").Text = "<Part Number>?"
+                                                End Sub)
+
+            Assert.Contains("Invalid character(s)......", host.Messages)
+            Assert.Equal("<Part Number>", Registry.CurrentUser.OpenSubKey(RegRoot & "SAT_Translator").GetValue("FileNameBuildFromiPropertiesValue"))
+        End Using
+    End Sub
+
+    ''' <summary>Save as image: the form saves the active view at the asked size and keeps the choices.</summary>
+    <Fact>
+    Public Sub SaveAsImageSavesTheViewToTheNamedFile()
+        Using host = NewHost()
+            NewDocument(host, "ipt", "Bracket")
+            host.Click("SaveAsImageCommand")
+            Dim form = System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Single(Function(f) f.GetType().Name = "SaveAsImageForm")
+            Dim image = Path.Combine(host.Folder, "view.png")
+            Find(Of TextBox)(form, "TextBoxFileName").Text = image
+            Find(Of NumericUpDown)(form, "NumericUpDownWidth").Value = 320
+            Find(Of NumericUpDown)(form, "NumericUpDownHeight").Value = 200
+            Host.ClickButton(form, "Save")
+            form.Close()
+
+            Using bmp As New System.Drawing.Bitmap(image)
+                Assert.Equal(New System.Drawing.Size(320, 200), bmp.Size)
+            End Using
+            Assert.Equal(image, Registry.CurrentUser.OpenSubKey(RegRoot & "SaveAsImage").GetValue("FileName"))
+        End Using
+    End Sub
+
+End Class
