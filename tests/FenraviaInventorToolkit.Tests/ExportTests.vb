@@ -105,6 +105,22 @@ Public Class ExportTests
         End Using
     End Sub
 
+    ''' <summary>Mirror folder: the source's place under the project workspace, rebuilt under the mirror root; name with the revision.</summary>
+    <Fact>
+    Public Sub ExportsIntoTheMirroredFolderWithTheRevision()
+        Dim mirror = Path.Combine(Path.GetTempPath(), "fenravia-tests", "mirror-" & Guid.NewGuid().ToString("N"))
+        Using host = NewHost("AUTODWF", "SameFolderAsFile", "False", "AUTODWF", "MirrorFolder", mirror,
+                             "AUTODWF", "FileNameIdentical", "False", "AUTODWF", "FileNameRevision", "True")
+            host.App.DesignProjectManager.ActiveDesignProject.WorkspacePath = host.Folder
+            Dim doc = NewDocument(host, "ipt", "Bracket")
+            doc.SaveAs(Path.Combine(host.Folder, "Parts", "Bracket.ipt"), False)
+            host.Click("AutoDWFCommand")
+
+            Assert.True(IO.File.Exists(Path.Combine(mirror, "Parts", "Bracket-B.dwf")))
+        End Using
+        Directory.Delete(mirror, True)
+    End Sub
+
     ''' <summary>Saving exports the saved document (not the active one), for DWG drawings by the DWG flag, before the save when attaching, replacing the earlier attachment.</summary>
     <Fact>
     Public Sub SavingADocumentOfAnIncludedTypeExportsAndAttachesIt()
