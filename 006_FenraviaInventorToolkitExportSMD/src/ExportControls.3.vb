@@ -13,37 +13,6 @@ Partial Public Class ExportControls
 		' Add any initialization after the InitializeComponent() call.
 	End Sub
 
-	Public DXFExportPressed As Boolean = False
-	Public ExportFileFormat As String = "[Part Number[-[QTY[-Quantity"
-	Public ExportFileFormatReadable As String = ""
-	Public ExportFormatReadableDXFText As String = ""
-	Public ExportFormatDXFText As String = "[Part Number[-[QTY[-Quantity"
-
-	'DXF Layer Properties
-	Public AddTextInsideDXF As Boolean = False
-	Public SameTextAsFilename As Boolean = False
-
-	Public OuterProfileColor As String = "0,0,0"
-	Public InnerProfileColor As String = "0,0,0"
-	Public BendUpColor As String = "0,0,0"
-	Public BendDownColor As String = "0,0,0"
-
-	Public OuterProfileLineType As String = "Solid"
-	Public InnerProfileLineType As String = "Solid"
-	Public BendUpLineType As String = "Solid"
-	Public BendDownLineType As String = "Solid"
-
-	Public OuterProfileName As String = "OUTER"
-	Public InnerProfileName As String = "INNER"
-	Public BendUpName As String = "BENDUP"
-	Public BendDownName As String = "BENDDOWN"
-
-	''' <summary>
-	''' 1 means assembly folder, 2 means project workspace and 3 means a browsed folder. Other
-	''' values are reported on load.
-	''' </summary>
-	Public ExportLocationRadioBox As Integer = 1
-
 	Public WrapLength As Integer = 120
 
 	'Text Building variables

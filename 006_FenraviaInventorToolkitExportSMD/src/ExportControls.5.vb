@@ -36,7 +36,7 @@ Partial Public Class ExportControls
         DelimDict.Clear()
 
         ' So, we have a list of the delimeters that will comprise our filename.  We don't know if they actually exist or not, but using the below code, we now add them to our delim dictionary, and we don't care which of those exist in the design, so long as the code is forced to turn the entries to string.  It will also make the code more efficient as it will be doing the replace code once per data type...
-        For Each str In DelimList
+        For Each str As String In DelimList
             ' Add throws if DelimList contains the same entry twice, so its entries must be
             ' unique.
             DelimDict.Add(str, CByte(0))
@@ -196,10 +196,9 @@ Partial Public Class ExportControls
      & "Inventor User:" & m_application.UserName & (vbNewLine) _
      & "Date: " & Now() & (vbNewLine) _
      & "Total Sheet Metal Component Count: " & PartQTY & (vbNewLine) _
-     & (vbNewLine) _
-     & "Successful Count: " & FileNameCounter - ExportCountFailure & (vbNewLine) _
-     & "Failed Count:" & ExportCountFailure & (vbNewLine) _
      & (vbNewLine)
+        ' The counts go in here once the loop has made them.
+        Dim LogCountsAt As Integer = logfile.Length
 
         Dim DXFExportLog As String = ExportLocation & "\DXFExportLog.txt"
         ' The old log is removed up front because a new one is written only if the user asks to
@@ -243,7 +242,7 @@ Partial Public Class ExportControls
         & "IV_TANGENT"
         TempInvisibleLayersList = TempInvisibleLayersList _
         & "&SimplifySplines=" & SimplifySplines _
-        & "&SplineTolerance Double 0.01" _
+        & "&SplineTolerance=0.01" _
         & "&RebaseGeometry=" & RebaseGeometry _
         & "&MergeProfilesIntoPolyline=" & MergePolylines
 
@@ -471,6 +470,7 @@ Partial Public Class ExportControls
         m_application.UserInterfaceManager.UserInteractionDisabled = False
 
         Dim TotalTimeTelken As TimeSpan = Now().Subtract(TimeNow)
+        logfile = logfile.Insert(LogCountsAt, "Successful Count: " & ExportCounterSuccess & (vbNewLine) & "Failed Count:" & ExportCountFailure & (vbNewLine) & (vbNewLine))
 
 
         ' When no part was exported and none failed, none of these messages is shown.
@@ -638,7 +638,6 @@ Partial Public Class ExportControls
 
             ToolStripOpenAll = ContextMenuFailedParts.Items.Add("Open All Failed Parts (and Exit)")
             ToolStripOpenAll.Font = New Font("tahoma", 9, FontStyle.Regular, GraphicsUnit.Point, 0)
-            AddHandler ToolStripOpenAll.Click, AddressOf OpenAllFailed
         End If
     End Sub
 End Class

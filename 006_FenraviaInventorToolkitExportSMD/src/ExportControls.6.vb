@@ -564,7 +564,7 @@ Partial Public Class ExportControls
     End Sub
 
 
-    Private Sub TextBoxFreeTextDXFText_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxFreeText.Click
+    Private Sub TextBoxFreeTextDXFText_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxFreeTextDXFText.Click
         HighlightText1(sender)
     End Sub
 
@@ -655,6 +655,17 @@ Partial Public Class ExportControls
         End Try
         PerformanceStart = oTransMain
     End Function
+
+    ''' <summary>
+    ''' Ends the transaction PerformanceStart began and lets go of it, so a second call does nothing.
+    ''' </summary>
+    Public Sub PerformanceFinish(ByRef oTransMain As Transaction)
+        If oTransMain IsNot Nothing Then
+            oTransMain.End()
+            oTransMain = Nothing
+        End If
+        m_application.ScreenUpdating = True
+    End Sub
 #End Region
 
 End Class

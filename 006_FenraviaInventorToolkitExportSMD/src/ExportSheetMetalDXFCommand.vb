@@ -10,6 +10,46 @@ Imports Fenravia.Common.NetUtils
 Public Class ExportSheetMetalDXFCommand
     Inherits CustomCommand
 
+    ''' <summary>The stored settings the dialog starts from (GetSettings) and hands back on export (Setsettings).</summary>
+    Private regPath As String
+    Private ExportLocation As String
+    Private ExportFileFormat As String
+    Private ExportFileFormatReadable As String
+    Private ExportFormatReadableDXFText As String
+    Private ExportFormatDXFText As String
+    Private AddTextInsideDXF As Boolean
+    Private SameTextAsFilename As Boolean
+    Private OuterProfileVisibility As Boolean
+    Private InnerProfileVisibility As Boolean
+    Private BendUpVisibility As Boolean
+    Private BendDownVisibility As Boolean
+    Private OuterProfileColor As String
+    Private InnerProfileColor As String
+    Private BendUpColor As String
+    Private BendDownColor As String
+    Private OuterProfileLineType As String
+    Private InnerProfileLineType As String
+    Private BendUpLineType As String
+    Private BendDownLineType As String
+    Private OuterProfileName As String
+    Private InnerProfileName As String
+    Private BendUpName As String
+    Private BendDownName As String
+    Private MergePolylines As Boolean
+    Private RebaseGeometry As Boolean
+    Private SimplifySplines As Boolean
+    Private DXFVersion As String
+    Private ExportLocationRadioBox As Integer
+    Private DXFTextLocation As String
+    Private DXFTextSizeIsFixed As Boolean
+    Private DXFTextSizeFixed As String
+    Private DXFTextSizeScaled As String
+    Private RowMerging As String
+    Private FilterOutReferenceComps As Boolean
+    Private FilterOutInvisibleComps As Boolean
+    Private IncludeThicknessUnits As Boolean
+    Private DecimalPlaces As Integer
+
     ''' <summary>
     ''' regarea is joined to "DXFFlatPattern" with no separator, so it must already end in one if a
     ''' subkey is meant: "Software\Tools\" gives "Software\Tools\DXFFlatPattern".
@@ -122,9 +162,9 @@ Public Class ExportSheetMetalDXFCommand
     Private Sub GetSettings()
         ExportLocation = RegistryUtils.ReadRegistry(regPath, "ExportLocation", "C:\")
         ExportLocationRadioBox = RegistryUtils.ReadRegistry(regPath, "ExportLocationRadioBox", 1)
-        ExportFileFormat = RegistryUtils.ReadRegistry(regPath, "ExportFileFormat", "[Part Number[-[QTY[-Quantity")
+        ExportFileFormat = RegistryUtils.ReadRegistry(regPath, "ExportFileFormat", "[Part NumberPROP[-[QTYPROP[-Quantity")
         ExportFileFormatReadable = RegistryUtils.ReadRegistry(regPath, "ExportFileFormatReadable", "")
-        ExportFormatDXFText = RegistryUtils.ReadRegistry(regPath, "ExportFormatDXFText", "[Part Number[-[QTY[-Quantity")
+        ExportFormatDXFText = RegistryUtils.ReadRegistry(regPath, "ExportFormatDXFText", "[Part NumberPROP[-[QTYPROP[-Quantity")
         ExportFormatReadableDXFText = RegistryUtils.ReadRegistry(regPath, "ExportFormatReadableDXFText", "")
         AddTextInsideDXF = RegistryUtils.ReadRegistry(regPath, "AddTextInsideDXF", False)
         SameTextAsFilename = RegistryUtils.ReadRegistry(regPath, "SameTextAsFilename", False)
@@ -152,7 +192,7 @@ Public Class ExportSheetMetalDXFCommand
         DXFVersion = RegistryUtils.ReadRegistry(regPath, "DXFVersion", "R12")
         DXFTextLocation = RegistryUtils.ReadRegistry(regPath, "DXFTextLocation", "")
         DXFTextSizeFixed = RegistryUtils.ReadRegistry(regPath, "DXFTextSizeFixed", "8")
-        DXFTextSizeScaled = RegistryUtils.ReadRegistry(regPath, "DXFTextSizeScaled", "")
+        DXFTextSizeIsFixed = RegistryUtils.ReadRegistry(regPath, "DXFTextSizeIsFixed", True)
         DXFTextSizeScaled = RegistryUtils.ReadRegistry(regPath, "DXFTextSizeScaled", "")
         RowMerging = RegistryUtils.ReadRegistry(regPath, "RowMerging", "")
         FilterOutReferenceComps = RegistryUtils.ReadRegistry(regPath, "FilterOutReferenceComps", True)

@@ -53,9 +53,21 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property Dashed() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Dashed", resourceCulture), System.Drawing.Bitmap)
+            End Get
+        End Property
+
         Friend ReadOnly Property LightbulbOff() As System.Drawing.Bitmap
             Get
                 Return CType(ResourceManager.GetObject("LightbulbOff", resourceCulture), System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property LightbulbOn() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("LightbulbOn", resourceCulture), System.Drawing.Bitmap)
             End Get
         End Property
 
@@ -74,6 +86,12 @@ Namespace My.Resources
         Friend ReadOnly Property Save2() As System.Drawing.Bitmap
             Get
                 Return CType(ResourceManager.GetObject("Save2", resourceCulture), System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Solid() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Solid", resourceCulture), System.Drawing.Bitmap)
             End Get
         End Property
 
