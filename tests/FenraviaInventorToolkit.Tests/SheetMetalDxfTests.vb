@@ -1,0 +1,89 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Inventor
+Imports Microsoft.Win32
+
+''' <summary>Sheet-metal DXF export (006): one DXF per row of the assembly's sheet-metal parts, with text.</summary>
+Public Class SheetMetalDxfTests
+
+    Private Const RegKey As String = "Software\Fenravia\InventorToolkit\DXFFlatPattern"
+
+    ''' <summary>A saved sheet-metal part of faces 10 x 5 cm each; unfolded when asked.</summary>
+    Private Shared Function SheetMetalPart(host As Host, name As String, faces As Integer, unfold As Boolean) As String
+        Dim part As PartDocument = host.App.Documents.Add(DocumentTypeEnum.kPartDocumentObject, "", False)
+        part.SubType = PartDocument.SheetMetalSubType
+        Dim smd As SheetMetalComponentDefinition = part.ComponentDefinition
+        For i = 1 To faces
+            smd.AddFace(10, 5)
+        Next
+        If unfold Then smd.Unfold()
+        part.PropertySets.Item("Design Tracking Properties").Item("Part Number").Value = "PN-" & name
+        Dim file = Path.Combine(host.Folder, name & ".ipt")
+        part.SaveAs(file, False)
+        Return file
+    End Function
+
+    ''' <summary>The control of that name, its tab brought to the front.</summary>
+    Private Shared Function Ctl(Of T As Control)(f As Form, name As String) As T
+        Dim c As T = Host.FindControls(Of T)(f).First(Function(x) x.Name = name)
+        Dim page = TryCast(c.Parent, TabPage)
+        If page IsNot Nothing Then CType(page.Parent, TabControl).SelectedTab = page
+        Return c
+    End Function
+
+    <Fact>
+    Public Sub ExportsOneDxfPerRowWithTextAndStoresTheSettings()
+        Registry.CurrentUser.DeleteSubKeyTree(RegKey, False)
+        Using host As New Host()
+            host.App.DesignProjectManager.ActiveDesignProject.WorkspacePath = host.Folder
+            Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+            Dim occs = asm.ComponentDefinition.Occurrences
+            Dim m = host.App.TransientGeometry.CreateMatrix()
+            Dim bracket = SheetMetalPart(host, "Bracket", 2, True)
+            occs.Add(bracket, m)
+            occs.Add(bracket, m)
+            occs.Add(SheetMetalPart(host, "Plate", 1, False), m)          ' unfolded by the export
+            occs.Add(SheetMetalPart(host, "Broken", 0, False), m)         ' can't be unfolded: fails
+            occs.Add(SheetMetalPart(host, "Ref", 1, True), m).BOMStructure = BOMStructureEnum.kReferenceBOMStructure
+            occs.Add(SheetMetalPart(host, "Hidden", 1, True), m).Visible = False
+            asm.SaveAs(Path.Combine(host.Folder, "Frame.iam"), False)
+
+            Dim rows As Integer = -1
+            host.Answer(Sub(f)
+                            rows = Ctl(Of DataGridView)(f, "DGV").Rows.Count
+                            Ctl(Of CheckBox)(f, "CheckBoxAddDXFText").Checked = True
+                            Ctl(Of Button)(f, "ButtonLayerSettings").PerformClick()
+                            Host.ClickButton(f, "Export")
+                            Host.ClickButton(f, "Cancel")
+                        End Sub)
+            host.Answer(Sub(f)   ' layer settings: "<" can't be in a layer name
+                            Dim outer = Ctl(Of TextBox)(f, "LabelOuterProfileName")
+                            outer.Focus()
+                            outer.Text = "CUT<"
+                            Ctl(Of TextBox)(f, "LabelInnerProfileName").Focus()
+                            Ctl(Of Button)(f, "ButtonSaveLayerSettings").PerformClick()
+                        End Sub)
+            host.Answer("OK")    ' the characters not permitted
+            host.Answer("No")    ' don't show the list of files
+            host.Answer("No")    ' don't open the export folder
+            host.Answer("No")    ' don't view the log
+            host.Click("ExportSheetMetalDXFCommand")
+
+            Assert.Equal(3, rows)
+            Assert.Contains(host.Messages, Function(t) t.StartsWith("The following characters are not permitted"))
+            Assert.Contains(host.Messages, Function(t) t.StartsWith("2 file(s) successfully exported") AndAlso t.Contains("1 file(s) failed"))
+            Dim bracketDxf = System.IO.File.ReadAllLines(Path.Combine(host.Folder, "PN-Bracket-2-Quantity.dxf"))
+            Dim plateDxf = System.IO.File.ReadAllLines(Path.Combine(host.Folder, "PN-Plate-1-Quantity.dxf"))
+            Assert.Equal(4, bracketDxf.Count(Function(l) l = "LINE"))
+            Assert.Equal({"CUT", "200.0"}, {bracketDxf(Array.IndexOf(bracketDxf, "LINE") + 4), bracketDxf(Array.IndexOf(bracketDxf, "$EXTMAX") + 2)})
+            Assert.Equal("PN-Plate-1-Quantity", plateDxf(Array.IndexOf(plateDxf, "TEXT") + 14))
+            Assert.Equal("EOF", plateDxf.Last(Function(l) l.Trim() <> ""))
+            Assert.Equal(2, Directory.GetFiles(host.Folder, "*.dxf").Length)
+            Using key = Registry.CurrentUser.OpenSubKey(RegKey)
+                Assert.Equal("CUT", key.GetValue("OuterProfileName"))
+                Assert.Equal("True", CStr(key.GetValue("AddTextInsideDXF")))
+            End Using
+        End Using
+    End Sub
+
+End Class
