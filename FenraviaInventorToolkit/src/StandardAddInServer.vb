@@ -5,6 +5,7 @@ Imports Fenravia.InventorToolkit.Core
 Imports Fenravia.InventorToolkit.Drawing
 Imports Fenravia.InventorToolkit.PackAndGo
 Imports Fenravia.InventorToolkit.Export
+Imports Fenravia.InventorToolkit.ExportSMDXF
 
 ''' <summary>
 ''' The toolkit's add-in: Inventor activates it, it creates every command of every part and keeps
@@ -46,7 +47,8 @@ Public Class StandardAddInServer
             New HideLayerSelectionCommand(cmdClientID, AppLevel, m_inventorApplication, m_changeDefinitions),
             New OpenFromBalloonSelectionCommand(cmdClientID, AppLevel, m_inventorApplication, m_changeDefinitions),
             New RenumberBalloonSelectionCommand(cmdClientID, AppLevel, m_inventorApplication, m_changeDefinitions),
-            New PackAndGoCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+            New PackAndGoCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix),
+            New ExportSheetMetalDXFCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
         }
         m_commands.AddRange({
             New WorkplaneVisibilityOnCommand(cmdClientID, AppLevel, m_inventorApplication),

@@ -82,6 +82,7 @@ namespace Inventor
     public partial class Parameter : InventorObject
     {
         private object value;
+        internal Parameter() { }
         public string Name { get; set; }
         public string Units { get; set; }
         public bool IsKey { get; set; }

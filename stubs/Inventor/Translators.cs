@@ -20,7 +20,6 @@ namespace Inventor
     {
         private ApplicationAddIns addIns;
         public ApplicationAddIns ApplicationAddIns => addIns ?? (addIns = new ApplicationAddIns());
-        public DesignProjectManager DesignProjectManager { get; } = new DesignProjectManager();
     }
 
     /// <summary>The add-ins Inventor has loaded: its translator add-ins, found by client id.</summary>
@@ -163,15 +162,8 @@ namespace Inventor
         public void Delete() => owner.Remove(this);
     }
 
-    /// <summary>The design projects; the active one gives the workspace the toolkit mirrors folders from.</summary>
-    public partial class DesignProjectManager : InventorObject
+    public partial class DesignProject
     {
-        public DesignProject ActiveDesignProject { get; set; } = new DesignProject();
-    }
-
-    public partial class DesignProject : InventorObject
-    {
-        public string WorkspacePath { get; set; } = "";
         public string ContentCenterPath { get; set; } = "";
     }
 
