@@ -8,6 +8,38 @@ Imports Fenravia.InventorToolkit.Base
 Public Class ExtentsCommand
     Inherits CustomCommand
 
+#Region "Settings"
+    ' The command's registry key and its settings (the defaults are in the constructor).
+    Private regpath As String
+    Private length1Name As String
+    Private Length2Name As String
+    Private Length3Name As String
+    Private SheetMetalLengthName As String
+    Private SheetMetalWidthName As String
+    Private SheetMetalThicknessName As String
+    Private RunOnSave As Boolean
+    Private WriteNormal As Boolean
+    Private WriteSheetMetalFolded As Boolean
+    Private WriteSheetMetalFlat As Boolean
+    Private ExtentsDecimalPlaces As Integer
+    Private GeneralPrecision As Double
+    Private iPropPrecision As String
+
+    Private Const length1NameRegKey As String = "Length1Name"
+    Private Const length2NameRegKey As String = "Length2Name"
+    Private Const length3NameRegKey As String = "Length3Name"
+    Private Const SheetMetalLengthNameRegKey As String = "SheetMetalLengthName"
+    Private Const SheetMetalWidthNameRegKey As String = "SheetMetalWidthName"
+    Private Const SheetMetalThicknessNameRegKey As String = "SheetMetalThicknessName"
+    Private Const RunOnSaveRegKey As String = "RunOnSave"
+    Private Const WriteNormalRegKey As String = "WriteNormal"
+    Private Const WriteSheetMetalFoldedRegKey As String = "WriteSheetMetalFolded"
+    Private Const WriteSheetMetalFlatRegKey As String = "WriteSheetMetalFlat"
+    Private Const ExtentsDecimalPlacesRegKey As String = "ExtentsDecimalPlaces"
+    Private Const GeneralPrecisionRegKey As String = "GeneralPrecision"
+    Private Const iPropPrecisionRegKey As String = "iPropPrecision"
+#End Region
+
 #Region "CommandDefinition"
     Public Sub New(cmdClientID As String, appLevel As Integer, inventorApp As Inventor.Application, ByVal registrypath As String)
         'Add to the list of custom icons for the project
@@ -448,7 +480,7 @@ Public Class ExtentsCommand
                 ' The value passes through TruncateDoubletoDecimals with 2 before use as a key, so
                 ' bodies that agree after that step fall into one list. A failure here drops the
                 ' part.
-                dActualFacetArea = Fenravia.Common.NetUtils.MathUtils.TruncateDoubletoDecimals(oTmpSB(GeneralPrecision), 2)
+                dActualFacetArea = Fenravia.Common.NetUtils.MathUtils.TruncateDoubletoDecimals(oTmpSB.Volume(GeneralPrecision), 2)
             Catch
                 iProcessCount += 1
                 Continue For
@@ -526,7 +558,7 @@ Public Class ExtentsCommand
                 Dim intActualTolsReturned As Integer
                 'Facet index array only provided for completeness of syntax for for getting index array for mesh triangles
                 'second argument specified the defined chord precision for the triangulation of the facets in model space
-                .CalculateFacetsWithOptions(0.01, oNameValueMap, FacetCount, FacetPointCount, FacetPointArray, NormalArray, FacetIndexArray)
+                .CalculateFacetsWithOptions(0.01, oNameValueMap, FacetPointCount, FacetCount, FacetPointArray, NormalArray, FacetIndexArray)
             End With
         End If
         'Use the array to find extents by interrogation of all 'verticies'

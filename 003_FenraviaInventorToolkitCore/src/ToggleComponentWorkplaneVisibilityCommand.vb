@@ -299,7 +299,7 @@ Public Class ToggleComponentWorkplaneVisibilityCommand
                     End If
                 Next
                 For Each Waxis In WAxisEnum
-                    NxtAxisName = Wplane.Name
+                    NxtAxisName = Waxis.Name
 
                     locComp.CreateGeometryProxy(Waxis, geoProxy)
                     Dim waProxy As WorkAxisProxy = TryCast(geoProxy, WorkAxisProxy)

@@ -11,6 +11,10 @@ Imports Fenravia.Common.NetUtils
 Public Class ToggleSuppressionCommand
     Inherits CustomCommand
 
+    ' The name the command's change definition is registered under.
+    Private Const chgreqName As String = "FenraviaToggleSuppression"
+    Private m_SelectedOccurrence As ComponentOccurrence
+
     Sub New(cmdClientID As String,
             appLevel As Integer,
             inventorApp As Inventor.Application,

@@ -39,8 +39,16 @@ Public Class StandardAddInServer
             New SketchVisibilityOffCommand(cmdClientID, AppLevel, m_inventorApplication)
         }
 
+        Dim randomColour As New RandomColourPaintCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+        Dim extents As New ExtentsCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+        m_commands.AddRange(New CustomCommand() {randomColour, extents,
+                             New ToggleSuppressionCommand(cmdClientID, AppLevel, m_inventorApplication, m_changeDefinitions),
+                             New ToggleComponentWorkplaneVisibilityCommand(cmdClientID, AppLevel, m_inventorApplication)})
+
         ' The settings dialog hosts the option panels of the parts (settings.AddPanel(title, Function() New XxxOptions(...))).
         Dim settings As New SettingsCommand(cmdClientID, AppLevel, m_inventorApplication)
+        settings.AddPanel("Assembly", Function() New AssemblyOptions(randomColour))
+        settings.AddPanel("Extents", Function() New ExtentsOptions(extents))
         m_commands.Add(settings)
     End Sub
 

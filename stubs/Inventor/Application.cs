@@ -15,7 +15,7 @@ namespace Inventor
             Documents = new Documents(this);
             TransactionManager = new TransactionManager(this);
             CommandManager = new CommandManager(this);
-            UserInterfaceManager = new UserInterfaceManager();
+            UserInterfaceManager = new UserInterfaceManager { app = this };
             ApplicationEvents = new ApplicationEvents();
             FileUIEvents = new FileUIEvents();
             ChangeManager = new ChangeManager();

@@ -9,7 +9,7 @@ namespace Inventor
     public partial class CommandManager : InventorObject
     {
         private readonly Application app;
-        internal CommandManager(Application app) { this.app = app; ControlDefinitions = new ControlDefinitions(); }
+        internal CommandManager(Application app) { this.app = app; ControlDefinitions = new ControlDefinitions { app = app }; }
 
         public ControlDefinitions ControlDefinitions { get; }
 
