@@ -79,9 +79,17 @@ Public Class StandardAddInServer
         m_commands.AddRange({auto3DPDF, autoDWF, autoDWG, autoDXF, autoModelDWG, autoPDF, autoSat, autoStep,
                              New SaveAsImageCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)})
 
+        Dim randomColour As New RandomColourPaintCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+        Dim extents As New ExtentsCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+        m_commands.AddRange(New CustomCommand() {randomColour, extents,
+                             New ToggleSuppressionCommand(cmdClientID, AppLevel, m_inventorApplication, m_changeDefinitions),
+                             New ToggleComponentWorkplaneVisibilityCommand(cmdClientID, AppLevel, m_inventorApplication)})
+
         ' The settings dialog hosts the option panels of the parts (settings.AddPanel(title, Function() New XxxOptions(...))).
         Dim settings As New SettingsCommand(cmdClientID, AppLevel, m_inventorApplication)
         settings.AddPanel("Export", Function() New ExportOptionsSub(m_inventorApplication, auto3DPDF, autoDWF, autoDWG, autoDXF, autoModelDWG, autoPDF, autoSat, autoStep))
+        settings.AddPanel("Assembly", Function() New AssemblyOptions(randomColour))
+        settings.AddPanel("Extents", Function() New ExtentsOptions(extents))
         m_commands.Add(settings)
     End Sub
 

@@ -82,6 +82,8 @@ namespace Inventor
     public partial class Parameter : InventorObject
     {
         private object value;
+        internal Parameter() { }
+        internal Parameter(string name, object value) { Name = name; this.value = value; }
         public string Name { get; set; }
         public string Units { get; set; }
         public bool IsKey { get; set; }
@@ -92,6 +94,7 @@ namespace Inventor
             set { object old = this.value; this.value = value; Undo.Record(() => this.value = old); }
         }
 
+        public double ModelValue => Convert.ToDouble(value);
         public double _Value { get => Convert.ToDouble(value); set => Value = value; }
         public string Expression { get => Convert.ToString(value, System.Globalization.CultureInfo.InvariantCulture); set => Value = value; }
     }

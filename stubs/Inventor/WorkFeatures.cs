@@ -16,6 +16,22 @@ namespace Inventor
         public Plane(Point rootPoint, UnitVector normal) { RootPoint = rootPoint; Normal = normal; }
         public Point RootPoint { get; set; }
         public UnitVector Normal { get; set; }
+        internal double DistanceTo(Point p) => RootPoint.VectorTo(p).DotProduct(Normal);
+
+        internal Plane TransformedBy(Matrix m)
+        {
+            Point r = RootPoint.Copy(); r.TransformBy(m);
+            Vector n = Normal.Copy(); n.TransformBy(m);
+            return new Plane(r, n.AsUnitVector());
+        }
+
+        /// <summary>The plane of a planar Face or a WorkPlane (proxies in their occurrence's context).</summary>
+        internal static Plane Of(object entity)
+        {
+            if (entity is Face f) return f.Geometry;
+            if (entity is WorkPlane w) return w.Plane;
+            throw new ArgumentException("Not a planar entity");
+        }
     }
 
     public partial class Line : InventorObject
@@ -60,6 +76,18 @@ namespace Inventor
         {
             get => visible;
             set => Undo.Set(ref visible, value, v => visible = v);
+        }
+
+        // A proxy's visibility is its own in the assembly (the native's until set), except while its
+        // occurrence is edited in place, where it is the native's.
+        private bool? shownInAssembly;
+        internal bool ProxyVisible(WorkFeature native, ComponentOccurrence occ)
+            => occ.Parent.ActiveOccurrence == occ || shownInAssembly == null ? native.Visible : shownInAssembly.Value;
+
+        internal void SetProxyVisible(WorkFeature native, ComponentOccurrence occ, bool value)
+        {
+            if (occ.Parent.ActiveOccurrence == occ) native.Visible = value;
+            else Undo.Set(ref shownInAssembly, value, v => shownInAssembly = v);
         }
     }
 
@@ -111,8 +139,9 @@ namespace Inventor
         public ComponentOccurrence ContainingOccurrence { get; }
         public override object Parent => ContainingOccurrence.Parent;
         public override string Name { get => NativeObject.Name; set => NativeObject.Name = value; }
-        public override bool Visible { get => NativeObject.Visible; set => NativeObject.Visible = value; }
+        public override bool Visible { get => ProxyVisible(NativeObject, ContainingOccurrence); set => SetProxyVisible(NativeObject, ContainingOccurrence, value); }
         public override bool IsCoordinateSystemElement => NativeObject.IsCoordinateSystemElement;
+        public override Plane Plane => NativeObject.Plane.TransformedBy(ContainingOccurrence.Transformation);
     }
 
     public partial class WorkAxes : WorkFeatures<WorkAxis>
@@ -146,7 +175,7 @@ namespace Inventor
         public ComponentOccurrence ContainingOccurrence { get; }
         public override object Parent => ContainingOccurrence.Parent;
         public override string Name { get => NativeObject.Name; set => NativeObject.Name = value; }
-        public override bool Visible { get => NativeObject.Visible; set => NativeObject.Visible = value; }
+        public override bool Visible { get => ProxyVisible(NativeObject, ContainingOccurrence); set => SetProxyVisible(NativeObject, ContainingOccurrence, value); }
         public override bool IsCoordinateSystemElement => NativeObject.IsCoordinateSystemElement;
     }
 
@@ -190,7 +219,7 @@ namespace Inventor
         public ComponentOccurrence ContainingOccurrence { get; }
         public override object Parent => ContainingOccurrence.Parent;
         public override string Name { get => NativeObject.Name; set => NativeObject.Name = value; }
-        public override bool Visible { get => NativeObject.Visible; set => NativeObject.Visible = value; }
+        public override bool Visible { get => ProxyVisible(NativeObject, ContainingOccurrence); set => SetProxyVisible(NativeObject, ContainingOccurrence, value); }
         public override bool IsCoordinateSystemElement => NativeObject.IsCoordinateSystemElement;
         public override Point Point => NativeObject.Point;
     }
