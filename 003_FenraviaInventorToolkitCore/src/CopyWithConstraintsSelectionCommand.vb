@@ -17,6 +17,12 @@ Public Class CopyWithConstraintsSelectionCommand
         CreateButton(1, appLevel, inventorApp, cmdDisplayName, cmdInternalName,
                      CommandTypesEnum.kShapeEditCmdType, cmdClientID, cmdDescription, cmdTooltip,
                      cmdStdIcon, cmdLargeIcon, ButtonDisplayEnum.kAlwaysDisplayText, False)
+        ' The context-menu buttons of a running pick: Skip leaves out the current constraint,
+        ' Cancel ends the command.
+        m_SkipCmd = inventorApp.CommandManager.ControlDefinitions.AddButtonDefinition("Skip", cmdInternalName & ".Skip", CommandTypesEnum.kQueryOnlyCmdType, cmdClientID)
+        m_CancelCmd = inventorApp.CommandManager.ControlDefinitions.AddButtonDefinition("Cancel", cmdInternalName & ".Cancel", CommandTypesEnum.kQueryOnlyCmdType, cmdClientID)
+        AddHandler m_SkipCmd.OnExecute, AddressOf OnSkipSelection
+        AddHandler m_CancelCmd.OnExecute, AddressOf OnCancelSelection
     End Sub
 
     ' define the behavior of the custom command when clicked
@@ -38,7 +44,7 @@ Public Class CopyWithConstraintsSelectionCommand
             oSubAssyOcc = Nothing
             selectSkip = False
             selectCancel = False
-            If (m_application.ActiveDocument Is Nothing Or m_application.ActiveDocument.DocumentType <> DocumentTypeEnum.kAssemblyDocumentObject) Then
+            If (m_application.ActiveDocument Is Nothing OrElse m_application.ActiveDocument.DocumentType <> DocumentTypeEnum.kAssemblyDocumentObject) Then
                 MessageBox.Show("You need to be editing an assembly to use this tool.")
                 Return
             End If
@@ -535,5 +541,37 @@ Public Class CopyWithConstraintsSelectionCommand
         End Try
         Return oTmpOcc
     End Function
+
+    ' The current pick, the chosen occurrence when it is a proxy, and the state of the running pick.
+    Private clientID As String
+    Private selectionCatcher As Object
+    Private oSubAssyOcc As ComponentOccurrenceProxy
+    Private selectSkip As Boolean
+    Private selectCancel As Boolean
+    Private oTransaction As Transaction
+
+    ''' <summary>Asks the user for the occurrence to copy; the pick lands in selectionCatcher.</summary>
+    Private Sub SelectComponentOccurrence()
+        SubscribeToEvent(Base.Interaction.InteractionTypeEnum.Selection)
+        AddHandler m_application.CommandManager.UserInputEvents.OnContextMenu, AddressOf OnContextMenu
+        selectionCatcher = ComponentSelection.SelectComponentOccurrence(m_interactionEvents)
+        RemoveHandler m_application.CommandManager.UserInputEvents.OnContextMenu, AddressOf OnContextMenu
+    End Sub
+
+    ''' <summary>
+    ''' Asks the user for the partner geometry of the highlighted constraint; the pick lands in
+    ''' selectionCatcher, and Skip on the context menu sets selectSkip instead.
+    ''' </summary>
+    Private Sub SelectConstraintGeometry(ByVal prompt As String)
+        SubscribeToEvent(Base.Interaction.InteractionTypeEnum.Selection)
+        AddHandler m_application.CommandManager.UserInputEvents.OnContextMenu, AddressOf OnContextMenuWithSkip
+        selectionCatcher = ComponentSelection.WaitForSelection(m_interactionEvents, SelectionFilterEnum.kAllEntitiesFilter, prompt)
+        RemoveHandler m_application.CommandManager.UserInputEvents.OnContextMenu, AddressOf OnContextMenuWithSkip
+    End Sub
+
+    Private Sub OnSkipSelection(ByVal Context As NameValueMap)
+        selectSkip = True
+        If m_interactionEvents IsNot Nothing Then m_interactionEvents.Stop()
+    End Sub
 
 End Class

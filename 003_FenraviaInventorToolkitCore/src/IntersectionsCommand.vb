@@ -135,7 +135,7 @@ Public Class IntersectionsCommand
 					X = TruncateDoubletoDecimals(oWPt1.Point.X, 1)
 					Y = TruncateDoubletoDecimals(oWPt1.Point.Y, 1)
 					Z = TruncateDoubletoDecimals(oWPt1.Point.Z, 1)
-					WPTname = X.ToString + Y.ToString + Z.ToString
+					WPTname = X.ToString + ";" + Y.ToString + ";" + Z.ToString
 					If DictWPt.ContainsKey(WPTname) = False Then
 						DictWPt.Add(WPTname, oWPt1)
 					Else
@@ -278,7 +278,7 @@ Public Class IntersectionsCommand
 											X = TruncateDoubletoDecimals(oWPt1.Point.X, 1)
 											Y = TruncateDoubletoDecimals(oWPt1.Point.Y, 1)
 											Z = TruncateDoubletoDecimals(oWPt1.Point.Z, 1)
-											WPTname = X.ToString + Y.ToString + Z.ToString
+											WPTname = X.ToString + ";" + Y.ToString + ";" + Z.ToString
 											' A point already exists at this rounded position,
 											' so the new one is deleted and the existing one is
 											' kept in its place.

@@ -61,13 +61,13 @@ Public Class IntersectionsForm
         ' Center the form on the current Inventor window.
         Dim oView As Inventor.View = m_application.ActiveView
 
-        Dim liTop As Long, liLeft As Long, liBottom As Long, liRight As Long
-        oView.GetWindowExtents(liTop, liLeft, liBottom, liRight)
+        Dim liTop As Long, liLeft As Long, liHeight As Long, liWidth As Long
+        oView.GetWindowExtents(liTop, liLeft, liHeight, liWidth)
 
-        ' Centres on the view extents. For example, left 100, right 1100 and form width 400 give
+        ' Centres on the view extents. For example, left 100, width 1000 and form width 400 give
         ' Left = 600 - 200 = 400.
-        Me.Left = CInt(((liLeft + liRight) / 2) - (Me.Width / 2))
-        Me.Top = CInt(((liTop + liBottom) / 2) - (Me.Height / 2))
+        Me.Left = CInt((liLeft + liWidth / 2) - (Me.Width / 2))
+        Me.Top = CInt((liTop + liHeight / 2) - (Me.Height / 2))
 
         ' Set the state of the form based on last used values.
         Me.CheckBoxCreateLines.Checked = createLines

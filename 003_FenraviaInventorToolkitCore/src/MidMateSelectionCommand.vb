@@ -89,6 +89,7 @@ Public Class MidMateSelectionCommand
                 oHighlightSet.Clear()
                 oHighlightSet.Delete()
                 m_application.ActiveDocument.Update()
+                oTransaction.Abort()
                 Exit Sub
             End If
 
@@ -169,6 +170,7 @@ Public Class MidMateSelectionCommand
                         Else
                             oFlushConstr.Delete()
                             oTransaction.Abort()
+                            Exit Sub
                         End If
                     End If
                     oTransaction.End()
@@ -212,6 +214,7 @@ Public Class MidMateSelectionCommand
             End Try
         Else
             MessageBox.Show("Invalid selection, please try command again.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            oTransaction.Abort()
         End If
     End Sub
 
@@ -291,6 +294,33 @@ Public Class MidMateSelectionCommand
 
         Return Nothing
     End Function
+
+    ''' <summary>
+    ''' A work plane in the component's own part, midway between the two parallel faces, so it
+    ''' moves with the part.
+    ''' </summary>
+    Private Function CreateMidPlaneInComp(ByVal oCompOcc As ComponentOccurrence, ByVal oFace1 As FaceProxy, ByVal oFace2 As FaceProxy) As WorkPlane
+        Dim oCompDef As PartComponentDefinition = oCompOcc.Definition
+        Return oCompDef.WorkPlanes.AddByTwoPlanes(oFace1.NativeObject, oFace2.NativeObject)
+    End Function
+
+    ''' <summary>
+    ''' A fixed work plane in the assembly (the only kind an assembly takes), parallel to the first
+    ''' face and midway to the second.
+    ''' </summary>
+    Private Function CreateMidPlaneInAssy(ByVal oCompDef As AssemblyComponentDefinition, ByVal oFace1 As FaceProxy, ByVal oFace2 As FaceProxy) As WorkPlane
+        Dim oPlane1 As Plane = oFace1.Geometry
+        Dim oNormal As Vector = oPlane1.Normal.AsVector()
+        Dim oShift As Vector = oNormal.Copy()
+        oShift.ScaleBy(oPlane1.RootPoint.VectorTo(oFace2.Geometry.RootPoint).DotProduct(oNormal) / 2)
+        Dim oOrigin As Point = oPlane1.RootPoint.Copy()
+        oOrigin.TranslateBy(oShift)
+        Dim oXAxis As Vector = oNormal.CrossProduct(m_application.TransientGeometry.CreateVector(1, 0, 0))
+        If oXAxis.Length < 0.000001 Then oXAxis = oNormal.CrossProduct(m_application.TransientGeometry.CreateVector(0, 1, 0))
+        Return oCompDef.WorkPlanes.AddFixed(oOrigin, oXAxis.AsUnitVector(), oNormal.CrossProduct(oXAxis).AsUnitVector())
+    End Function
+
+    Private oTransaction As Transaction
 
     #End Region
 

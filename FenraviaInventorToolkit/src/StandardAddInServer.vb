@@ -36,7 +36,10 @@ Public Class StandardAddInServer
 
         m_commands = New List(Of CustomCommand) From {
             New SketchVisibilityOnCommand(cmdClientID, AppLevel, m_inventorApplication),
-            New SketchVisibilityOffCommand(cmdClientID, AppLevel, m_inventorApplication)
+            New SketchVisibilityOffCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New CopyWithConstraintsSelectionCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New MidMateSelectionCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New IntersectionsCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
         }
 
         ' The settings dialog hosts the option panels of the parts (settings.AddPanel(title, Function() New XxxOptions(...))).

@@ -5,7 +5,10 @@ using System.Collections.Generic;
 
 namespace Inventor
 {
-    public partial class PlanarSketches : InvCollection<PlanarSketch>
+    /// <summary>Inventor's base of PlanarSketches.</summary>
+    public partial class Sketches : InvCollection<PlanarSketch> { }
+
+    public partial class PlanarSketches : Sketches
     {
         private readonly PartComponentDefinition parent;
         internal PlanarSketches(PartComponentDefinition parent) { this.parent = parent; }
