@@ -46,7 +46,10 @@ Public Class StandardAddInServer
             New HideLayerSelectionCommand(cmdClientID, AppLevel, m_inventorApplication, m_changeDefinitions),
             New OpenFromBalloonSelectionCommand(cmdClientID, AppLevel, m_inventorApplication, m_changeDefinitions),
             New RenumberBalloonSelectionCommand(cmdClientID, AppLevel, m_inventorApplication, m_changeDefinitions),
-            New PackAndGoCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+            New PackAndGoCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix),
+            New CopyWithConstraintsSelectionCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New MidMateSelectionCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New IntersectionsCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
         }
         m_commands.AddRange({
             New WorkplaneVisibilityOnCommand(cmdClientID, AppLevel, m_inventorApplication),

@@ -103,6 +103,7 @@ namespace Inventor
         {
             Running = true;
             manager.ActiveInteractionEvents = this;
+            DeliverWhileWaited();
         }
 
         public void Stop()

@@ -78,6 +78,15 @@ namespace Inventor
             set => Undo.Set(ref visible, value, v => visible = v);
         }
 
+        public virtual void Delete(bool retainDependents = false)
+        {
+            if (IsCoordinateSystemElement) throw new InvalidOperationException("An origin work feature can't be deleted");
+            var def = (ComponentDefinition)Parent;
+            if (this is WorkPlane p) def.WorkPlanes.Remove(p);
+            else if (this is WorkAxis a) def.WorkAxes.Remove(a);
+            else def.WorkPoints.Remove((WorkPoint)this);
+        }
+
         // A proxy's visibility is its own in the assembly (the native's until set), except while its
         // occurrence is edited in place, where it is the native's.
         private bool? shownInAssembly;
@@ -105,6 +114,8 @@ namespace Inventor
             Undo.Record(() => items.Remove(it));
             return AddItem(it);
         }
+
+        internal void Remove(T it) { int i = items.IndexOf(it); items.RemoveAt(i); Undo.Record(() => items.Insert(i, it)); }
     }
 
     public partial class WorkPlanes : WorkFeatures<WorkPlane>
@@ -119,6 +130,19 @@ namespace Inventor
 
         public WorkPlane AddFixed(Point originPoint, UnitVector xAxis, UnitVector yAxis, bool construction = false)
             => AddNew(n => new WorkPlane(parent, n, new Plane(originPoint.Copy(), xAxis.CrossProduct(yAxis).AsUnitVector()), false), "Work Plane");
+
+        /// <summary>The plane midway between two parallel planes (planar faces or work planes).</summary>
+        public WorkPlane AddByTwoPlanes(object plane1, object plane2, object quadrantPoint = null, bool construction = false)
+        {
+            if (parent is AssemblyComponentDefinition) throw new InvalidOperationException("Not supported in an assembly");
+            Plane a = Plane.Of(plane1), b = Plane.Of(plane2);
+            if (!a.Normal.IsParallelTo(b.Normal, 1e-9)) throw new ArgumentException("The planes are not parallel");
+            Vector half = a.Normal.AsVector();
+            half.ScaleBy(a.DistanceTo(b.RootPoint) / 2);
+            Point root = a.RootPoint.Copy();
+            root.TranslateBy(half);
+            return AddNew(n => new WorkPlane(parent, n, new Plane(root, a.Normal), false), "Work Plane");
+        }
     }
 
     public partial class WorkPlane : WorkFeature
@@ -127,8 +151,22 @@ namespace Inventor
         protected WorkPlane() { }
         internal WorkPlane(ComponentDefinition parent, string name, Plane plane, bool origin) : base(parent, name, origin) { this.plane = plane; }
         public override ObjectTypeEnum Type => ObjectTypeEnum.kWorkPlaneObject;
+        public virtual bool AutoResize { get; set; }
         public virtual Plane Plane => new Plane(plane.RootPoint.Copy(), plane.Normal.AsUnitVector());
         internal override object CreateProxy(ComponentOccurrence occurrence) => new WorkPlaneProxy(this, occurrence);
+    }
+
+    public partial class PartComponentDefinition
+    {
+        /// <summary>Deletes each work feature of the collection.</summary>
+        public void DeleteObjects(ObjectCollection objects, bool retainDependents = false, bool retainDepObjsAndSketches = false, bool retainDepWorkFeatures = false)
+        {
+            foreach (object o in objects)
+            {
+                if (o is WorkFeature f) f.Delete(retainDependents);
+                else throw new ArgumentException("Can't delete " + o.GetType().Name);
+            }
+        }
     }
 
     public partial class WorkPlaneProxy : WorkPlane
@@ -141,6 +179,7 @@ namespace Inventor
         public override string Name { get => NativeObject.Name; set => NativeObject.Name = value; }
         public override bool Visible { get => ProxyVisible(NativeObject, ContainingOccurrence); set => SetProxyVisible(NativeObject, ContainingOccurrence, value); }
         public override bool IsCoordinateSystemElement => NativeObject.IsCoordinateSystemElement;
+        public override void Delete(bool retainDependents = false) => NativeObject.Delete(retainDependents);
         public override Plane Plane => NativeObject.Plane.TransformedBy(ContainingOccurrence.Transformation);
     }
 
@@ -177,6 +216,7 @@ namespace Inventor
         public override string Name { get => NativeObject.Name; set => NativeObject.Name = value; }
         public override bool Visible { get => ProxyVisible(NativeObject, ContainingOccurrence); set => SetProxyVisible(NativeObject, ContainingOccurrence, value); }
         public override bool IsCoordinateSystemElement => NativeObject.IsCoordinateSystemElement;
+        public override void Delete(bool retainDependents = false) => NativeObject.Delete(retainDependents);
     }
 
     public partial class WorkPoints : WorkFeatures<WorkPoint>
@@ -189,6 +229,20 @@ namespace Inventor
         /// <summary>A work point fixed in space: its definition is a FixedWorkPointDef in a part, an AssemblyWorkPointDef in an assembly.</summary>
         public WorkPoint AddFixed(Point point, bool construction = false)
             => AddNew(n => new WorkPoint(parent, n, point.Copy(), false), "Work Point");
+
+        /// <summary>The point where a 3D sketch line crosses a plane (a work plane or planar face); throws when it doesn't.</summary>
+        public WorkPoint AddByCurveAndEntity(object curve, object entity, bool construction = false)
+        {
+            if (!(curve is SketchLine3D line)) throw new ArgumentException("Not a supported curve");
+            Plane plane = Plane.Of(entity);
+            double d0 = plane.DistanceTo(line.start), d1 = plane.DistanceTo(line.end);
+            if (Math.Abs(d0 - d1) < 1e-12 || d0 * d1 > 0) throw new ArgumentException("The curve doesn't cross the entity");
+            Vector v = line.start.VectorTo(line.end);
+            v.ScaleBy(d0 / (d0 - d1));
+            Point p = line.start.Copy();
+            p.TranslateBy(v);
+            return AddNew(n => new WorkPoint(parent, n, p, false), "Work Point");
+        }
     }
 
     public partial class WorkPoint : WorkFeature
@@ -221,6 +275,7 @@ namespace Inventor
         public override string Name { get => NativeObject.Name; set => NativeObject.Name = value; }
         public override bool Visible { get => ProxyVisible(NativeObject, ContainingOccurrence); set => SetProxyVisible(NativeObject, ContainingOccurrence, value); }
         public override bool IsCoordinateSystemElement => NativeObject.IsCoordinateSystemElement;
+        public override void Delete(bool retainDependents = false) => NativeObject.Delete(retainDependents);
         public override Point Point => NativeObject.Point;
     }
 
