@@ -6,5 +6,6 @@ dotnet build Fenravia.sln -v q -nologo
 export MONO_IOMAP=all
 export PATH="$PWD/stubs/bin:$PATH"
 RUNNER="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
-DLLS=$(ls tests/*/bin/Debug/*.Tests.dll)
-xvfb-run -a mono "$RUNNER" $DLLS -noshadow
+# Each test project's own assembly (a test project referencing another also holds a copy of its dll).
+DLLS=$(for p in tests/*/*.??proj; do echo "$(dirname "$p")/bin/Debug/$(sed -n 's:.*<AssemblyName>\(.*\)</AssemblyName>.*:\1:p' "$p").dll"; done)
+timeout 1800 xvfb-run -a mono "$RUNNER" $DLLS -noshadow

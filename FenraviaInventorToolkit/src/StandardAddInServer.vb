@@ -48,7 +48,10 @@ Public Class StandardAddInServer
             New OpenFromBalloonSelectionCommand(cmdClientID, AppLevel, m_inventorApplication, m_changeDefinitions),
             New RenumberBalloonSelectionCommand(cmdClientID, AppLevel, m_inventorApplication, m_changeDefinitions),
             New PackAndGoCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix),
-            New ExportSheetMetalDXFCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+            New ExportSheetMetalDXFCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix),
+            New CopyWithConstraintsSelectionCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New MidMateSelectionCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New IntersectionsCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
         }
         m_commands.AddRange({
             New WorkplaneVisibilityOnCommand(cmdClientID, AppLevel, m_inventorApplication),
@@ -81,9 +84,17 @@ Public Class StandardAddInServer
         m_commands.AddRange({auto3DPDF, autoDWF, autoDWG, autoDXF, autoModelDWG, autoPDF, autoSat, autoStep,
                              New SaveAsImageCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)})
 
+        Dim randomColour As New RandomColourPaintCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+        Dim extents As New ExtentsCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+        m_commands.AddRange(New CustomCommand() {randomColour, extents,
+                             New ToggleSuppressionCommand(cmdClientID, AppLevel, m_inventorApplication, m_changeDefinitions),
+                             New ToggleComponentWorkplaneVisibilityCommand(cmdClientID, AppLevel, m_inventorApplication)})
+
         ' The settings dialog hosts the option panels of the parts (settings.AddPanel(title, Function() New XxxOptions(...))).
         Dim settings As New SettingsCommand(cmdClientID, AppLevel, m_inventorApplication)
         settings.AddPanel("Export", Function() New ExportOptionsSub(m_inventorApplication, auto3DPDF, autoDWF, autoDWG, autoDXF, autoModelDWG, autoPDF, autoSat, autoStep))
+        settings.AddPanel("Assembly", Function() New AssemblyOptions(randomColour))
+        settings.AddPanel("Extents", Function() New ExtentsOptions(extents))
         m_commands.Add(settings)
     End Sub
 

@@ -1,6 +1,5 @@
-// Stand-in for Inventor's API: sheet-metal parts (thickness, the sheet's faces, Unfold and the flat
-// pattern), document units, occurrences' BOM structure, AllReferencedOccurrences and a document's
-// ReferencedDocumentDescriptors. The flat pattern is computed plainly from the faces the host gives.
+// Stand-in for Inventor's API: the sheet-metal sub type (BoxBodies.cs computes thickness and flat
+// pattern from the body), occurrences' BOM structure and a document's ReferencedDocumentDescriptors.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -22,68 +21,6 @@ namespace Inventor
         }
     }
 
-    public partial class SheetMetalComponentDefinition
-    {
-        private readonly List<double> faceLengths = new List<double>();
-        private readonly List<double> faceWidths = new List<double>();
-        private FlatPattern flatPattern;
-
-        /// <summary>The sheet's thickness (cm).</summary>
-        public Parameter Thickness { get; } = new Parameter("Thickness", 0.1, "mm");
-
-        /// <summary>The flat pattern, Nothing until the part is unfolded.</summary>
-        public FlatPattern FlatPattern => flatPattern;
-        public bool HasFlatPattern => flatPattern != null;
-
-        /// <summary>The host's way to build the sheet: a flat face (cm), joined to the previous one by a bend.</summary>
-        public void AddFace(double length, double width)
-        {
-            faceLengths.Add(length);
-            faceWidths.Add(width);
-            flatPattern = null;
-        }
-
-        /// <summary>Lays the faces out flat one after another; a part without faces can't be unfolded.</summary>
-        public void Unfold()
-        {
-            if (faceLengths.Count == 0) throw new COMException("The flat pattern could not be created: the part has no sheet-metal faces");
-            double length = 0, width = 0;
-            for (int i = 0; i < faceLengths.Count; i++) { length += faceLengths[i]; width = Math.Max(width, faceWidths[i]); }
-            FlatPattern old = flatPattern;
-            flatPattern = new FlatPattern(this, length, width);
-            Undo.Record(() => flatPattern = old);
-        }
-    }
-
-    /// <summary>The unfolded sheet: its length and width (cm).</summary>
-    public partial class FlatPattern : InventorObject
-    {
-        internal FlatPattern(SheetMetalComponentDefinition parent, double length, double width)
-        {
-            Parent = parent; Length = length; Width = width;
-        }
-        public SheetMetalComponentDefinition Parent { get; }
-        public double Length { get; }
-        public double Width { get; }
-    }
-
-    /// <summary>A model parameter: Value and ModelValue in database units (cm), Units the unit it shows.</summary>
-    public partial class Parameter
-    {
-        public Parameter(string name, double value, string units) { Name = name; Value = value; Units = units; }
-        public double ModelValue => Convert.ToDouble(Value);
-    }
-
-    public abstract partial class _Document
-    {
-        public UnitsOfMeasure UnitsOfMeasure { get; } = new UnitsOfMeasure();
-    }
-
-    public partial class UnitsOfMeasure : InventorObject
-    {
-        public UnitsTypeEnum LengthUnits { get; set; } = UnitsTypeEnum.kMillimeterLengthUnits;
-    }
-
     public partial class ComponentOccurrence
     {
         private BOMStructureEnum? bomStructure;
@@ -95,29 +32,6 @@ namespace Inventor
             set => bomStructure = value;
         }
     }
-
-    public partial class ComponentOccurrences
-    {
-        /// <summary>Every occurrence, at any depth, of the document of a component definition (or of a document).</summary>
-        public ComponentOccurrencesEnumerator AllReferencedOccurrences(object definitionOrDocument)
-        {
-            Document target = definitionOrDocument is ComponentDefinition cd ? cd.Doc : (Document)definitionOrDocument;
-            var result = new ComponentOccurrencesEnumerator();
-            Collect(target.FullFileName, result);
-            return result;
-        }
-
-        private void Collect(string fullFileName, ComponentOccurrencesEnumerator result)
-        {
-            foreach (ComponentOccurrence o in items)
-            {
-                if (string.Equals(o.ReferencedFileName, fullFileName, StringComparison.OrdinalIgnoreCase)) result.AddItem(o);
-                else if (o.Definition is AssemblyComponentDefinition sub) sub.Occurrences.Collect(fullFileName, result);
-            }
-        }
-    }
-
-    public partial class ComponentOccurrencesEnumerator : InvCollection<ComponentOccurrence> { }
 
     public abstract partial class Document
     {

@@ -92,6 +92,7 @@ Public Class Host
                 SyncLock m_answers
                     If m_answers.Count > 0 Then action = m_answers.Dequeue()
                 End SyncLock
+                Console.WriteLine("DIALOG: " & f.Text & " | " & MessageText(f) & " | answered=" & (action IsNot Nothing))
                 If action Is Nothing Then Exit For
                 handled.Add(f)
                 f.BeginInvoke(Sub()

@@ -8,14 +8,16 @@ Public Class SheetMetalDxfTests
 
     Private Const RegKey As String = "Software\Fenravia\InventorToolkit\DXFFlatPattern"
 
-    ''' <summary>A saved sheet-metal part of faces 10 x 5 cm each; unfolded when asked.</summary>
+    ''' <summary>A saved sheet-metal part: a sheet 1 mm thick, 5 cm wide and 10 cm long for each face; unfolded when asked.</summary>
     Private Shared Function SheetMetalPart(host As Host, name As String, faces As Integer, unfold As Boolean) As String
         Dim part As PartDocument = host.App.Documents.Add(DocumentTypeEnum.kPartDocumentObject, "", False)
         part.SubType = PartDocument.SheetMetalSubType
         Dim smd As SheetMetalComponentDefinition = part.ComponentDefinition
-        For i = 1 To faces
-            smd.AddFace(10, 5)
-        Next
+        If faces > 0 Then
+            Dim sheet = host.App.TransientGeometry.CreateBox()
+            sheet.MaxPoint = host.App.TransientGeometry.CreatePoint(10 * faces, 5, 0.1)
+            smd.SurfaceBodies.AddBlock(sheet)
+        End If
         If unfold Then smd.Unfold()
         part.PropertySets.Item("Design Tracking Properties").Item("Part Number").Value = "PN-" & name
         Dim file = Path.Combine(host.Folder, name & ".ipt")
