@@ -8,7 +8,17 @@ Imports Fenravia.Common.InventorUtils.MCFileFunctions
 ''' replaces the occurrence with the copy.
 ''' </summary>
 Public Class CopyAndReplaceComponentCommand
-    Inherits CustomCommand
+    Inherits ComponentSelectionCommand
+
+    Public Sub New(ByVal cmdClientID As String,
+                   ByVal appLevel As Integer,
+                   ByVal inventorApp As Inventor.Application)
+
+        Me.cmdStdIcon = My.Resources.copyandreplacesmall
+        Me.cmdLargeIcon = My.Resources.copyandreplacelarge
+        CreateButton(1, appLevel, inventorApp, cmdDisplayName, cmdInternalName, CommandTypesEnum.kFileOperationsCmdType, cmdClientID, cmdDescription, cmdTooltip, cmdStdIcon, cmdLargeIcon, ButtonDisplayEnum.kAlwaysDisplayText, False)
+
+    End Sub
 
     ' This method is used to define the behaviour the command button will exhibit when invoked.
     Protected Overrides Sub ButtonDefinition_OnExecute(Context As NameValueMap)
@@ -40,7 +50,8 @@ Public Class CopyAndReplaceComponentCommand
 
                 If oCompOcc Is Nothing Then
                     oCompOcc = SelectComponentOccurrence()
-                ElseIf Not oCompOcc Is Nothing Then
+                End If
+                If Not oCompOcc Is Nothing Then
                     ImplementCommand(oCompOcc)
                 End If
 
@@ -224,58 +235,6 @@ Public Class CopyAndReplaceComponentCommand
 
     End Sub
 
-    ''' <summary>
-    ''' Return Pre-Selected Occurrence if one exists
-    ''' </summary>
-    ''' <returns>Returns PreSelected occurrence if one exists, otherwise nothing</returns>
-    Protected Function GetPreSelectedComponentOccurrence() As ComponentOccurrence
-        Try
-            Dim oAsmDoc As AssemblyDocument = m_application.ActiveDocument
-
-            ' Only the first selected item is considered. Proxies count, so a component picked
-            ' inside a sub-assembly is accepted.
-            If oAsmDoc.SelectSet.Count > 0 AndAlso
-                (oAsmDoc.SelectSet.Item(1).Type = ObjectTypeEnum.kComponentOccurrenceObject _
-                 Or oAsmDoc.SelectSet.Item(1).Type = ObjectTypeEnum.kComponentOccurrenceProxyObject) Then
-
-                Return oAsmDoc.SelectSet.Item(1)
-
-            Else : Return Nothing
-            End If
-
-        Catch ex As Exception
-            Return Nothing
-        End Try
-    End Function
-
-
-    Private Sub OnContextMenu(ByVal SelectionDevice As Inventor.SelectionDeviceEnum,
-            ByVal AdditionalInfo As Inventor.NameValueMap,
-            ByVal CmdBar As Inventor.CommandBar)
-
-        Try
-            CmdBar.Controls.AddButton(m_CancelCmd, 1)
-        Catch ex As Exception
-            'do nothing
-        End Try
-
-    End Sub
-
-    Private Sub OnCancelSelection(ByVal Context As Inventor.NameValueMap)
-        'exit selection cycle and restart activation of selectionmodifiers
-        Try
-            Dim oCmds As Inventor.CommandManager = m_application.CommandManager
-
-            ' Only the selection session named "InteractionEvents" is stopped. Any other active
-            ' command is left running.
-            If oCmds.ActiveCommand = "InteractionEvents" Then
-                oCmds.StopActiveCommand()
-            End If
-            oCmds = Nothing
-        Catch ex As Exception
-            'do nothing cancel/Escape clicked
-        End Try
-    End Sub
 #End Region
 
 #Region "Properties"

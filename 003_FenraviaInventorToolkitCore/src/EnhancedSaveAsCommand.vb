@@ -11,6 +11,10 @@ Imports Inventor
 ''' </summary>
 Public Class EnhancedSaveAsCommand
     Inherits CustomCommand
+
+    'FOR MS REGISTRY
+    Private regPrefix As String
+
 #Region " Sub New() "
     Public Sub New(ByVal cmdClientID As String,
                    ByVal appLevel As Integer,

@@ -39,6 +39,16 @@ Public Class StandardAddInServer
             New SketchVisibilityOffCommand(cmdClientID, AppLevel, m_inventorApplication)
         }
 
+        ' 003 Core: save as, reference replacing, copy and replace component, replay part.
+        m_commands.AddRange({
+            New EnhancedSaveAsCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix & "Core"),
+            New ReplaceDerivedReferenceCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New CopyReplaceDerivedReferenceCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New ReplaceReferenceCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New CopyReplaceReferenceCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New CopyAndReplaceComponentCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New ReplayPartCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix & "Core")})
+
         ' The settings dialog hosts the option panels of the parts (settings.AddPanel(title, Function() New XxxOptions(...))).
         Dim settings As New SettingsCommand(cmdClientID, AppLevel, m_inventorApplication)
         m_commands.Add(settings)
