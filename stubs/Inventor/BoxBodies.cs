@@ -56,16 +56,13 @@ namespace Inventor
 
     public partial class PartComponentDefinition
     {
-        private PartFeatures features;
-
-        public PartFeatures Features => features ?? (features = new PartFeatures(this));
         public bool HasMultipleSolidBodies => SurfaceBodies.Count > 1;
     }
 
-    public partial class PartFeatures : InventorObject
+    public partial class PartFeatures
     {
-        internal PartFeatures(PartComponentDefinition parent) { NonParametricBaseFeatures = new NonParametricBaseFeatures(parent); }
-        public NonParametricBaseFeatures NonParametricBaseFeatures { get; }
+        private NonParametricBaseFeatures baseFeatures;
+        public NonParametricBaseFeatures NonParametricBaseFeatures => baseFeatures ?? (baseFeatures = new NonParametricBaseFeatures(parent));
     }
 
     /// <summary>Base features made from transient bodies: each adds its body to the part.</summary>

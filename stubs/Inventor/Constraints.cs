@@ -200,14 +200,14 @@ namespace Inventor
     {
         [NonSerialized] private System.Windows.Forms.Timer delivery;
 
-        /// <summary>Code that waits for a pick in its own loop keeps Windows messages running: the first
-        /// message run after Start hands the queued picks over, as the host's SelectQueued does.</summary>
+        /// <summary>Code that waits for a pick in its own loop keeps Windows messages running: while the
+        /// interaction runs, each message run hands over the picks queued by then, as the host's SelectQueued does.</summary>
         private void DeliverWhileWaited()
         {
             if (delivery == null)
             {
-                delivery = new System.Windows.Forms.Timer { Interval = 1 };
-                delivery.Tick += (s, e) => { delivery.Stop(); SelectQueued(); };
+                delivery = new System.Windows.Forms.Timer { Interval = 10 };
+                delivery.Tick += (s, e) => { if (Running) SelectQueued(); else delivery.Stop(); };
             }
             delivery.Start();
         }
