@@ -46,6 +46,8 @@ Public Class ViewRepsManageForm
     Public Shared BOMAttrText As String = "Assembly BOM - Representation for Each Row"
     Public Shared CheckUncheckAll As Boolean = False
     ReadOnly regPath As String
+    ''' <summary>The command that opened the form; its help is shown from the form.</summary>
+    Dim sendercommand As CustomCommand
     Const regSection As String = "ManageViewReps"
 
     'Options from form - default values set here

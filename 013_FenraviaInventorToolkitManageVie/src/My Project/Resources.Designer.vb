@@ -53,5 +53,29 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property ButtonManageViewRepsLarge() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("ButtonManageViewRepsLarge", resourceCulture), System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ButtonManageViewRepsSmall() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("ButtonManageViewRepsSmall", resourceCulture), System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ButtonQuickUpdateLarge() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("ButtonQuickUpdateLarge", resourceCulture), System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ButtonQuickUpdateSmall() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("ButtonQuickUpdateSmall", resourceCulture), System.Drawing.Bitmap)
+            End Get
+        End Property
+
     End Module
 End Namespace
