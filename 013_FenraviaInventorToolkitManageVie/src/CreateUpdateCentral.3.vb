@@ -430,7 +430,7 @@ Partial Module CreateUpdateCentral
                                 VVisible = oFirstCompOcc.Visible
 
                                 ' Determine if the rule applies
-                                bPassesRule = StringDoesNotExist(oVirtOccPropsKVP.Value(oDict.Item("Prop1")), oDict.Item("Val1"))
+                                bPassesRule = StringDoesNotExist(oVirtOccPropsKVP.Value(oDict.Item("Prop1")), oDict.Item("Cont1"))
 
                                 If VVisible = False AndAlso bPassesRule = True Then
                                     oOccToVis.Add(oFirstCompOcc)

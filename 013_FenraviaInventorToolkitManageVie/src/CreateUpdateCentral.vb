@@ -34,10 +34,10 @@ Partial Module CreateUpdateCentral
         End Select
 
         ' With a grid present, new reps are created before existing ones are updated, and both run
-        ' only when ListVRUpdate has entries. Without a grid, only the update runs, and only when
+        ' only when ListVRALL has entries. Without a grid, only the update runs, and only when
         ' QuickUpdateCount is positive.
         If Not IsNothing(DataGridView1) Then
-            If ListVRUpdate.Count > 0 Then
+            If ListVRALL.Count > 0 Then
                 CreateNewViewRep(InvApp, ListofQueryDictCreate, oViewReps, oDef, DictDefProps, WIPViewRepName, AttributeSetName, DataGridView1, Lock, IgnoreCase, DictOccProps, IncludeVirtual, FitToScreenOnCreate)
                 UpdateExistingViewRep(InvApp, ListofQueryDictUpdate, oViewReps, oDef, DictDefProps, WIPViewRepName, AttributeSetName, DataGridView1, Lock, IgnoreCase, DictOccProps, IncludeVirtual, FitToScreenOnCreate)
             End If

@@ -322,7 +322,7 @@ Module MultipleViewRepCreation
                             For Each DefProps In DictDefProps
 
                                 'check match
-                                MatchStatus = Match(actual:=DefProps.Value.Item(PropUnique), Query:=CleanVal)
+                                MatchStatus = If(IgnoreCase, MatchIgnoreCase(DefProps.Value.Item(PropUnique), CleanVal), Match(DefProps.Value.Item(PropUnique), CleanVal))
                                 If MatchStatus = True Then
                                     AddAllOccs(E:=oOccs.AllReferencedOccurrences(DefProps.Key), C:=EachValueCollector.Item(Val), O:=oOccDict)
 
@@ -332,7 +332,7 @@ Module MultipleViewRepCreation
                             'Add Virt Occs
                             If IncludeVirt = True Then
                                 For Each VirtOcc As KeyValuePair(Of ComponentOccurrence, Dictionary(Of String, String)) In oDictVirtOccProps
-                                    MatchStatus = Match(actual:=VirtOcc.Value.Item(PropUnique), Query:=CleanVal)
+                                    MatchStatus = If(IgnoreCase, MatchIgnoreCase(VirtOcc.Value.Item(PropUnique), CleanVal), Match(VirtOcc.Value.Item(PropUnique), CleanVal))
                                     If MatchStatus = True Then
                                         EachValueCollector(Val).Add(VirtOcc.Key)
 

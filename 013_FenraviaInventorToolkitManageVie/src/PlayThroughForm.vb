@@ -17,7 +17,7 @@ Public Class PlayThroughForm
 
 
     Public Sub New(ByVal InvAppInput As Inventor.Application, ByRef oViewRepsInput As Inventor.DesignViewRepresentations, ByVal oListRepsInput As List(Of String), mainFormInput As Form, titleInput As String,
-                   fitToScreenInput As Boolean)
+                   fitToScreenInput As Boolean, zoomWithTransitionInput As Boolean)
         Me.InitializeComponent()
         InvApp = InvAppInput
         oViewReps = oViewRepsInput
@@ -25,6 +25,7 @@ Public Class PlayThroughForm
         oMainFormRef = mainFormInput
         title = titleInput
         fitToScreen = fitToScreenInput
+        zoomWithTransition = zoomWithTransitionInput
     End Sub
 
     Private Sub PlayThroughForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load

@@ -854,11 +854,13 @@ Public Class ViewRepsManageForm
             ' multiple-value rows (those containing "^Representation^") clash.
             If AddMultipleClashCheck(ComboProperty2.Text, True) Then
                 MsgBox("This entry is not allowed - view representations are already being " + Chr(10) + "managed for the '" + ComboProperty2.Text + "' property." + Chr(10) + "Please either: " + Chr(10) + Chr(10) + "a) Delete existing rows that reference this property and try again..." + Chr(10) + Chr(10) + "Or..." + Chr(10) + Chr(10) + "b) Choose another property to create view representations for...", , Title)
+                AttrStringBuilder.Clear()
                 Exit Sub
             End If
         Else
             If AddMultipleClashCheck(ComboProperty2.Text, False) Then
                 MsgBox("This entry is not allowed - view representations are already being " + Chr(10) + "managed for the '" + ComboProperty2.Text + "' property." + Chr(10) + "Please either: " + Chr(10) + Chr(10) + "a) Delete existing rows that reference the '" + ComboProperty2.Text + "' property and try again..." + Chr(10) + Chr(10) + "Or..." + Chr(10) + Chr(10) + "b) Choose another property to create view representations for...", , Title)
+                AttrStringBuilder.Clear()
                 Exit Sub
             End If
         End If
@@ -1422,7 +1424,7 @@ Public Class ViewRepsManageForm
             ' below that, the run goes ahead without asking.
             If MsgBox("You are creating/updating a total of " & TotalCount & " view representation(s)" + Chr(10) + Chr(10) + InitialQtyMsg + Chr(10) + "Proceed?" + Chr(10) + Chr(10) + Chr(10) + "(Note - this prompt can be switched off using 'More Options' button....)", MsgBoxStyle.YesNo + MsgBoxStyle.Question, Title) = MsgBoxResult.No Then
                 'Delete the temporary ViewRep if process aborted
-                oMgr.ActiveDesignViewRepresentation.Delete()
+                Try : oViewReps.Item(WIPViewRepName).Delete() : Catch : End Try
                 Exit Sub
             End If
         Else
@@ -1598,10 +1600,10 @@ Public Class ViewRepsManageForm
 
     End Sub
     ''' <summary>
-    ''' Multiple-value rows are recognised by the "^Value" ending of their fixed Cont1 marker.
+    ''' Multiple-value rows are recognised by the "^Value]" ending of their fixed Cont1 marker.
     ''' </summary>
     Shared Function IsItMultipleRow(AttrText As String) As Boolean
-        Return AttrText.Contains("^Value")
+        Return AttrText.EndsWith("^Value]")
     End Function
     ''' <summary>
     ''' BOM rows carry BOMAttr, which is "BOM^ITEM^".
@@ -1949,7 +1951,7 @@ Public Class ViewRepsManageForm
         End If
 
         Me.Visible = False
-        Dim oPreviewForm As New PlayThroughForm(invApp, oViewReps, ListOfViewReps, Me, Title, fitToScreen)
+        Dim oPreviewForm As New PlayThroughForm(invApp, oViewReps, ListOfViewReps, Me, Title, fitToScreen, zoomWithTransition)
         oPreviewForm.Show()
 
     End Sub
@@ -2041,17 +2043,17 @@ Public Class ViewRepsManageForm
     End Function
 
     Private Sub TextValueEntry1_Enter(sender As Object, e As EventArgs) Handles TextValueEntry1.Enter, TextValueEntry2.Enter
-        TextValueEntry1.SelectAll()
-        TextValueEntry1.HideSelection = False
+        sender.SelectAll()
+        sender.HideSelection = False
     End Sub
 
     Private Sub TextValueEntry1_Leave(sender As Object, e As EventArgs) Handles TextValueEntry1.Leave, TextValueEntry2.Leave
-        TextValueEntry1.HideSelection = True
+        sender.HideSelection = True
     End Sub
 
     Private Sub TextValueEntry1_Click(sender As Object, e As EventArgs) Handles TextValueEntry1.Click, TextValueEntry2.Click
-        If TextValueEntry1.SelectionLength > 0 Then
-            TextValueEntry1.SelectAll()
+        If sender.SelectionLength > 0 Then
+            sender.SelectAll()
         End If
     End Sub
 #End Region

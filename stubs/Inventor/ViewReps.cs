@@ -249,13 +249,6 @@ namespace Inventor
             }
         }
 
-        /// <summary>Whether the occurrence is visible in this rep (active or not).</summary>
-        public bool IsVisible(ComponentOccurrence occurrence)
-        {
-            Capture();
-            return !hidden.Contains(occurrence.Path);
-        }
-
         /// <summary>Deletes the rep; the active rep and Master can't be deleted.</summary>
         public void Delete()
         {
