@@ -6,6 +6,7 @@ Imports Fenravia.InventorToolkit.Drawing
 Imports Fenravia.InventorToolkit.PackAndGo
 Imports Fenravia.InventorToolkit.Export
 Imports Fenravia.InventorToolkit.ExportSMDXF
+Imports Fenravia.InventorToolkit.ManageViewReps
 
 ''' <summary>
 ''' The toolkit's add-in: Inventor activates it, it creates every command of every part and keeps
@@ -51,7 +52,9 @@ Public Class StandardAddInServer
             New ExportSheetMetalDXFCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix),
             New CopyWithConstraintsSelectionCommand(cmdClientID, AppLevel, m_inventorApplication),
             New MidMateSelectionCommand(cmdClientID, AppLevel, m_inventorApplication),
-            New IntersectionsCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+            New IntersectionsCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix),
+            New ManageViewRepsCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix),
+            New QuickUpdateCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
         }
         m_commands.AddRange({
             New WorkplaneVisibilityOnCommand(cmdClientID, AppLevel, m_inventorApplication),

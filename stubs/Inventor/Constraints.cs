@@ -144,8 +144,6 @@ namespace Inventor
             }
         }
 
-        /// <summary>A part's occurrence has none; nested assemblies are not modelled.</summary>
-        public ObjectsEnumerator SubOccurrences => new ObjectsEnumerator();
         public string _DisplayName => Name;
         public bool IsiPartMember => (Definition as PartComponentDefinition)?.IsiPartMember ?? false;
         public bool IsiAssemblyMember => (Definition as AssemblyComponentDefinition)?.IsiAssemblyMember ?? false;
