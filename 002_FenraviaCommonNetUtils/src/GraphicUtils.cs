@@ -30,8 +30,7 @@ namespace Fenravia.Common.NetUtils
         /// <returns></returns>
         public static int GetWindowsScaling()
         {
-            int dpiFactor = (int)(100 * Screen.PrimaryScreen.Bounds.Width / System.Windows.SystemParameters.PrimaryScreenWidth);
-            return dpiFactor;
+            using (Graphics g = Graphics.FromHwnd(IntPtr.Zero)) return (int)(100 * g.DpiX / 96);
         }
     }
 }

@@ -496,5 +496,8 @@ SkippedPartNumber:
         Design_Tracking_Properties = 2
         User_Defined_Properties = 3
         Inventor_Tools_Properties = 4
+        ''' <summary>The set the add-in keeps its own tracking properties in (the Inventor Tools set).</summary>
+        Custom = Inventor_Tools_Properties
+        UserDefined = User_Defined_Properties
     End Enum
 End Module

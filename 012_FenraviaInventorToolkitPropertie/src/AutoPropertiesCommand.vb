@@ -19,8 +19,6 @@ Public Class AutoPropertiesCommand
     Private units As Boolean
     Private regpath As String
 
-    Private cmdStdIcon As System.Drawing.Bitmap = Nothing
-    Private cmdLargeIcon As System.Drawing.Bitmap = Nothing
     ''' <summary>
     ''' Set by both the button and the save event before ExecuteCommand runs, so it always
     ''' refers to the document being processed.
@@ -31,6 +29,8 @@ Public Class AutoPropertiesCommand
                        ByVal inventorApp As Inventor.Application, ByVal registryPath As String)
 
         'custom initialization here
+        cmdStdIcon = My.Resources.Properties16x16
+        cmdLargeIcon = My.Resources.Properties32x32
         MyBase.CreateButton(1, appLevel, inventorApp,
                             cmdDisplayName, cmdInternalName, CommandTypesEnum.kFilePropertyEditCmdType,
                             cmdClientID, cmdDescription, cmdTooltip, cmdStdIcon, cmdLargeIcon,
@@ -75,9 +75,9 @@ Public Class AutoPropertiesCommand
     Public Overrides Sub AppEvent_OnSaveDocument_Handler(ByVal DocumentObject As _Document, ByVal BeforeOrAfter As Inventor.EventTimingEnum, ByVal Context As Inventor.NameValueMap, ByRef HandlingCode As Inventor.HandlingCodeEnum)
         Try
             Select Case True
-                ' Acts only before the save and only when the first context value is
+                ' Acts only before the save and only when the first context value is named
                 ' "SaveFileName". Exceptions are swallowed so nothing reaches the save event.
-                Case (Context(1) = "SaveFileName") AndAlso (BeforeOrAfter = EventTimingEnum.kBefore)
+                Case (Context.Name(1) = "SaveFileName") AndAlso (BeforeOrAfter = EventTimingEnum.kBefore)
                     currentSaveDoc = DocumentObject
                     ExecuteCommand()
             End Select

@@ -26,7 +26,7 @@ Public Class FrmMCEditPropertyDef
 
             ' If the file fails to load, the dataset stays empty and the form still opens.
             Try
-                Me.Xmldataset.ReadXml(oSetproperties.XmlFilePath)
+                Me.Xmldataset.Merge(oSetproperties.PropertySet)
             Catch ex As Exception
             End Try
 

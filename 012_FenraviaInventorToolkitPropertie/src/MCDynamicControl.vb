@@ -43,13 +43,6 @@ Public Class MCDynamicControl
         Sequence = 4
     End Enum
 
-    Public Enum Propsetenum
-        Summary_Information = 0
-        Document_Summary_Information = 1
-        Design_Tracking_Properties = 2
-        User_Defined_Properties = 3
-        Inventor_Tools_Properties = 4
-    End Enum
     Public Function Propsettostring(ByVal propset As Propsetenum) As String
         Select Case propset
             Case Propsetenum.Summary_Information

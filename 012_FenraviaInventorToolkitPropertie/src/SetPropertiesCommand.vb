@@ -17,7 +17,7 @@ Public Class SetPropertiesCommand
     Private autofilenameproperty As String
     Private autofoldername As Boolean
     Private autofoldernameproperty As String
-    Private formdata As PropertyDef
+    Friend formdata As PropertyDef
     Private appdir As String
     Private updateinternalsetpropertiesattribute As Boolean = False
     Private sxmlFilePath As String
@@ -186,8 +186,8 @@ Public Class SetPropertiesCommand
         'this one happens both before and after, with the newly determined properties getting saved
         'obviously no need to apply them if this is the after event
         Try
-            ' Nothing is done unless the first context entry is "SaveFileName".
-            If Context.Item(1) = "SaveFileName" Then
+            ' Nothing is done unless the first context entry is named "SaveFileName".
+            If Context.Name(1) = "SaveFileName" Then
 
                 If BeforeOrAfter = EventTimingEnum.kBefore Then
                     Try

@@ -4,6 +4,7 @@ Imports Fenravia.InventorToolkit.Base
 Imports Fenravia.InventorToolkit.Core
 Imports Fenravia.InventorToolkit.Drawing
 Imports Fenravia.InventorToolkit.PackAndGo
+Imports Fenravia.InventorToolkit.Properties
 
 ''' <summary>
 ''' The toolkit's add-in: Inventor activates it, it creates every command of every part and keeps
@@ -66,8 +67,14 @@ Public Class StandardAddInServer
             New OpenExplorerCommand(cmdClientID, AppLevel, m_inventorApplication)
         })
 
+        Dim autoProperties As New AutoPropertiesCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+        Dim setProperties As New SetPropertiesCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+        m_commands.AddRange({autoProperties, setProperties})
+
         ' The settings dialog hosts the option panels of the parts (settings.AddPanel(title, Function() New XxxOptions(...))).
         Dim settings As New SettingsCommand(cmdClientID, AppLevel, m_inventorApplication)
+        settings.AddPanel("Automatic Properties", Function() New AutoPropertiesOptions(autoProperties, m_inventorApplication))
+        settings.AddPanel("Set Properties", Function() New SetPropertiesOptions(setProperties, m_inventorApplication, RegPrefix))
         m_commands.Add(settings)
     End Sub
 

@@ -176,7 +176,10 @@ namespace Inventor
         protected override string Extension => ".ipt";
         public new PartComponentDefinition ComponentDefinition { get; internal set; }
         internal override ComponentDefinition Definition => ComponentDefinition;
-        public string SubType { get; set; } = "{4D29B490-49B2-11D0-93C3-7E0706000000}";
+        private string subType = "{4D29B490-49B2-11D0-93C3-7E0706000000}";
+        /// <summary>The part's kind; setting it converts the part (as Inventor does for sheet metal).</summary>
+        public string SubType { get => subType; set { subType = value; SubTypeChanged(); } }
+        partial void SubTypeChanged();
     }
 
     public partial class AssemblyDocument : Document

@@ -81,7 +81,7 @@ namespace Inventor
     public enum PropertiesForDocSummaryInformationEnum { kCategoryDocSummaryInformation = 2, kManagerDocSummaryInformation = 14, kCompanyDocSummaryInformation = 15 }
     public enum SurfaceTypeEnum { kUnknownSurface = 5889, kPlaneSurface, kCylinderSurface }
     public enum SystemOfMeasureEnum { kDefaultSystemOfMeasure = 15617, kEnglishSystemOfMeasure, kMetricSystemOfMeasure }
-    public enum UnitsTypeEnum { kDefaultDisplayLengthUnits = 11268, kCentimeterLengthUnits = 11269, kMillimeterLengthUnits = 11270, kMeterLengthUnits = 11271, kInchLengthUnits = 11272, kFootLengthUnits = 11273 }
+    public enum UnitsTypeEnum { kDefaultDisplayLengthUnits = 11268, kCentimeterLengthUnits = 11269, kMillimeterLengthUnits = 11270, kMeterLengthUnits = 11271, kInchLengthUnits = 11272, kFootLengthUnits = 11273, kKilogramMassUnits = 11283, kGramMassUnits = 11284 }
     public enum ValueTypeEnum { kStringType = 3, kDoubleType = 5 }
     public enum ViewOrientationTypeEnum { kDefaultViewOrientation = 10753, kFrontViewOrientation, kTopViewOrientation }
 }

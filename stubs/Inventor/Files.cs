@@ -136,6 +136,6 @@ namespace Inventor
     public partial class FileLocations : InventorObject
     {
         public string Workspace { get; set; } = "";
-        public string DesignDataPath { get; set; } = "";
+        public string DesignDataPath { get; set; } = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "Inventor", "Design Data") + System.IO.Path.DirectorySeparatorChar;
     }
 }

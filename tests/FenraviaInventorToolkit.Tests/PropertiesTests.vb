@@ -1,0 +1,124 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Inventor
+Imports Microsoft.Win32
+Imports Fenravia.InventorToolkit.Properties
+
+''' <summary>Properties (012): automatic properties, set properties with its dynamic form, the definition editor.</summary>
+Public Class PropertiesTests
+    Implements IDisposable
+
+    Public Sub New()
+        Dispose()
+    End Sub
+
+    ''' <summary>The commands keep their options in the registry: each test starts from none.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Registry.CurrentUser.DeleteSubKeyTree("Software\Fenravia\InventorToolkit\AutoProperties", False)
+        Registry.CurrentUser.DeleteSubKeyTree("Software\Fenravia\InventorToolkit\SetProperties", False)
+    End Sub
+
+    Private Shared Function UserProp(doc As Document, name As String) As Object
+        Return doc.PropertySets.Item("User Defined Properties").Item(name).Value
+    End Function
+
+    ''' <summary>The settings dialog's tab of that title.</summary>
+    Private Shared Function Page(f As Form, title As String) As TabPage
+        Return Host.FindControls(Of TabPage)(f).First(Function(p) p.Text = title)
+    End Function
+
+    <Fact>
+    Public Sub AutoPropertiesWritesPathUnitsMassFlatPatternOnSaveAndViewScaleSheetSizeOnClick()
+        Using host As New Host()
+            host.Answer(Sub(f)
+                            For Each box In Host.FindControls(Of CheckBox)(Page(f, "Automatic Properties"))
+                                box.Checked = True
+                            Next
+                            Host.ClickButton(f, "OK")
+                        End Sub)
+            host.Click("SettingsCommand")
+            host.App.FileLocations.Workspace = host.Folder
+            Dim part As PartDocument = host.App.Documents.Add(DocumentTypeEnum.kPartDocumentObject)
+            part.SubType = PartDocument.SheetMetalSubType
+            Dim sheetMetal = CType(part.ComponentDefinition, SheetMetalComponentDefinition)
+            sheetMetal.AddFace(10, 5)
+            sheetMetal.AddFace(4, 5)
+            sheetMetal.Unfold()
+            Dim box3 = host.App.TransientGeometry.CreateBox()
+            box3.MaxPoint = host.App.TransientGeometry.CreatePoint(2, 3, 4)
+            sheetMetal.SurfaceBodies.AddBlock(box3)
+            Directory.CreateDirectory(Path.Combine(host.Folder, "Brackets"))
+            part.SaveAs(Path.Combine(host.Folder, "Brackets", "B-7.ipt"), False)
+            part.Save()
+
+            Assert.Equal("B-7", UserProp(part, "FileName"))
+            Assert.Equal("Brackets\", UserProp(part, "FilePath"))
+            Assert.Equal("mm", UserProp(part, "Units"))
+            Dim params = sheetMetal.Parameters
+            Assert.Equal(24.0, CDbl(params.Item("Volume").Value), 6)
+            Assert.Equal(52.0, CDbl(params.Item("Area").Value), 6)
+            Assert.Equal(14.0, CDbl(params.Item("FLAT_PATTERN_EXTENTS_LENGTH").Value), 6)
+            Assert.True(params.Item("Mass").ExposedAsProperty)
+
+            Dim drawing As DrawingDocument = host.App.Documents.Add(DocumentTypeEnum.kDrawingDocumentObject)
+            drawing.AddReference(part.FullFileName)
+            drawing.ActiveSheet.DrawingViews.AddBaseView(part, host.App.TransientGeometry.CreatePoint2d(10, 10), 0.4,
+                ViewOrientationTypeEnum.kFrontViewOrientation, DrawingViewStyleEnum.kHiddenLineDrawingViewStyle)
+            host.Click("AutoPropertiesCommand")
+            Assert.Equal("2:5", UserProp(drawing, "Scale"))
+            Assert.Equal("A3", UserProp(drawing, "Sht Size"))
+        End Using
+    End Sub
+
+    ''' <summary>Sets up the definitions in the design data folder and opens the form on a part.</summary>
+    Private Shared Function NewPart(host As Host) As PartDocument
+        host.App.FileLocations.DesignDataPath = host.Folder & Path.DirectorySeparatorChar
+        Return host.App.Documents.Add(DocumentTypeEnum.kPartDocumentObject)
+    End Function
+
+    Private Shared Function Field(f As Form, name As String) As MCDynamicControl
+        Return Host.FindControls(Of MCDynamicControl)(f).First(Function(c) c.PropertyName = name)
+    End Function
+
+    <Fact>
+    Public Sub SetPropertiesWritesTheFormsFieldsAndAppendsATypedListEntry()
+        Using host As New Host()
+            Dim part = NewPart(host)
+            host.Answer(Sub(f)
+                            Field(f, "Part Number").TextValue = "BR-100"
+                            Field(f, "Description").TextValue = "bracket"
+                            ' The user types a finish the list lacks and leaves the field for OK.
+                            Dim finish = Host.FindControls(Of DevExpress.XtraEditors.LookUpEdit)(Field(f, "Finish")).Single()
+                            f.ActiveControl = finish
+                            finish.Text = "Zinc"
+                            f.ActiveControl = Host.FindControls(Of Button)(f).First(Function(b) b.Text = "OK")
+                            Host.ClickButton(f, "OK")
+                        End Sub)
+            host.Click("SetPropertiesCommand")
+
+            Assert.Equal("BR-100", part.PropertySets.Item("Design Tracking Properties").Item("Part Number").Value)
+            Assert.Equal("BRACKET", part.PropertySets.Item("Design Tracking Properties").Item("Description").Value)
+            Assert.Equal("Zinc", UserProp(part, "Finish"))
+            Assert.Contains("<ListEntry>Zinc</ListEntry>", System.IO.File.ReadAllText(Path.Combine(host.Folder, "PropertyDef.xml")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SetPropertiesKeepsTheFormOpenWhileAMandatoryFieldIsEmpty()
+        Using host As New Host()
+            Dim part = NewPart(host)
+            Dim stillOpen As Boolean
+            host.Answer(Sub(f)
+                            Host.ClickButton(f, "OK")
+                            stillOpen = f.Visible
+                            Field(f, "Part Number").TextValue = "BR-101"
+                            Host.ClickButton(f, "OK")
+                        End Sub)
+            host.Click("SetPropertiesCommand")
+
+            Assert.True(stillOpen)
+            Assert.Equal("BR-101", part.PropertySets.Item("Design Tracking Properties").Item("Part Number").Value)
+        End Using
+    End Sub
+
+End Class
