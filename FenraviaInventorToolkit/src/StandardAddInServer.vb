@@ -7,6 +7,7 @@ Imports Fenravia.InventorToolkit.PackAndGo
 Imports Fenravia.InventorToolkit.Export
 Imports Fenravia.InventorToolkit.ExportSMDXF
 Imports Fenravia.InventorToolkit.ManageViewReps
+Imports Fenravia.InventorToolkit.Properties
 
 ''' <summary>
 ''' The toolkit's add-in: Inventor activates it, it creates every command of every part and keeps
@@ -103,11 +104,18 @@ Public Class StandardAddInServer
             New CopyAndReplaceComponentCommand(cmdClientID, AppLevel, m_inventorApplication),
             New ReplayPartCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix & "Core")})
 
+        ' 012 Properties: automatic properties and set properties (their options in their own panels).
+        Dim autoProperties As New AutoPropertiesCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+        Dim setProperties As New SetPropertiesCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+        m_commands.AddRange({autoProperties, setProperties})
+
         ' The settings dialog hosts the option panels of the parts (settings.AddPanel(title, Function() New XxxOptions(...))).
         Dim settings As New SettingsCommand(cmdClientID, AppLevel, m_inventorApplication)
         settings.AddPanel("Export", Function() New ExportOptionsSub(m_inventorApplication, auto3DPDF, autoDWF, autoDWG, autoDXF, autoModelDWG, autoPDF, autoSat, autoStep))
         settings.AddPanel("Assembly", Function() New AssemblyOptions(randomColour))
         settings.AddPanel("Extents", Function() New ExtentsOptions(extents))
+        settings.AddPanel("Automatic Properties", Function() New AutoPropertiesOptions(autoProperties, m_inventorApplication))
+        settings.AddPanel("Set Properties", Function() New SetPropertiesOptions(setProperties, m_inventorApplication, RegPrefix))
         m_commands.Add(settings)
     End Sub
 

@@ -1,5 +1,5 @@
 // Stand-in for Inventor's API: what the sheet-metal DXF export reaches besides the part: the active
-// design project (its workspace folder), the drawing options, the template files and a drawing
+// design project (its workspace and design data folders), the drawing options, the template files and a drawing
 // sheet's base views (laid out from the flat pattern's size).
 using System;
 using System.IO;
@@ -8,19 +8,25 @@ namespace Inventor
 {
     public partial class Application
     {
-        public DesignProjectManager DesignProjectManager { get; } = new DesignProjectManager();
+        private DesignProjectManager designProjectManager;
+        public DesignProjectManager DesignProjectManager => designProjectManager ?? (designProjectManager = new DesignProjectManager(this));
         public DrawingOptions DrawingOptions { get; } = new DrawingOptions();
         public FileManager FileManager { get; } = new FileManager();
     }
 
     public partial class DesignProjectManager : InventorObject
     {
-        public DesignProject ActiveDesignProject { get; set; } = new DesignProject();
+        internal DesignProjectManager(Application app) { ActiveDesignProject = new DesignProject(app); }
+        public DesignProject ActiveDesignProject { get; }
     }
 
-    /// <summary>A design project: the host sets its workspace folder.</summary>
+    /// <summary>A design project: the host sets its workspace folder; its design data folder is the
+    /// application's FileLocations.DesignDataPath.</summary>
     public partial class DesignProject : InventorObject
     {
+        private readonly Application app;
+        internal DesignProject(Application app) { this.app = app; }
+        public string DesignDataPath => app.FileLocations.DesignDataPath;
         public string Name { get; set; } = "Default";
         public string WorkspacePath { get; set; } = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "Inventor");
     }
