@@ -474,6 +474,7 @@ Public Class ExcelLinkForm
                 Catch
                     sender.Enabled = True
                     MsgBox("One of the Excel columns for work point naming contains characters that are not permitted. Failed to name a workpoint: " & ExcelKey & " - Exiting - please resolve before trying again", MsgBoxStyle.OkOnly, Title)
+                    If TestMode = False Then Call PerformanceFinish(itransaction, False)
                     Finish(OurProcessID)
                     Exit Sub
                 End Try
@@ -539,8 +540,9 @@ Public Class ExcelLinkForm
     End Sub
 
     Public Shared Sub Finish(OurProcessID As String)
-        ' If OurProcessID is "None", the ID conversion or process lookup fails and the error is
-        ' swallowed, so calling this with no tracked process does nothing.
+        ' Gives back the user input disabled while the sheet is read. If OurProcessID is "None",
+        ' the ID conversion or process lookup fails and the error is swallowed.
+        ThisApplication.UserInterfaceManager.UserInteractionDisabled = False
         Try
             Dim ProcessBeingKilled As Process = Process.GetProcessById(OurProcessID)
             ProcessBeingKilled.Kill()

@@ -2,6 +2,7 @@ Imports System.Runtime.InteropServices
 Imports Inventor
 Imports Fenravia.InventorToolkit.Base
 Imports Fenravia.InventorToolkit.Core
+Imports Fenravia.InventorToolkit.iCopy
 
 ''' <summary>
 ''' The toolkit's add-in: Inventor activates it, it creates every command of every part and keeps
@@ -36,7 +37,8 @@ Public Class StandardAddInServer
 
         m_commands = New List(Of CustomCommand) From {
             New SketchVisibilityOnCommand(cmdClientID, AppLevel, m_inventorApplication),
-            New SketchVisibilityOffCommand(cmdClientID, AppLevel, m_inventorApplication)
+            New SketchVisibilityOffCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New ExcelLinkCommand(cmdClientID, AppLevel, m_inventorApplication)
         }
 
         ' The settings dialog hosts the option panels of the parts (settings.AddPanel(title, Function() New XxxOptions(...))).
