@@ -19,6 +19,7 @@ Public Class FormFileNaming
     Public Shared oSourceAsmDoc As Inventor.AssemblyDocument
     Public Shared oTopLevelGA As Inventor.AssemblyDocument
     Public Shared Initialized As Boolean
+    Private sendercommand As CustomCommand
 
     ''' <summary>
     ''' The ByRef arguments are only read here. The caller gets the edited values back through the

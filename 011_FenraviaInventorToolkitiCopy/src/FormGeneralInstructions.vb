@@ -6,6 +6,7 @@ Public Class FormGeneralInstructions
     Public MSG As String
 
     Private title As String
+    Private senderCommand As Fenravia.InventorToolkit.Base.CustomCommand
 
     Private Sub FormGeneralInstructions_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Offset 5 pixels from the given point: (100, 200) gives (105, 205).

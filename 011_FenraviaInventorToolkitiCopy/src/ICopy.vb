@@ -16,6 +16,7 @@ Partial Public Class ICopy
     Dim placementViewRep As String
     ReadOnly multiple As Boolean
     ReadOnly regArea As Object
+    ReadOnly sendercommand As Fenravia.InventorToolkit.Base.CustomCommand
 
     ''' <summary>
     ''' regpath must end with a key separator, because "iCopy" is appended to it directly.
@@ -191,7 +192,7 @@ Restart:
         '*******************SHOW FORM ENABLING USER TO MODIFY OUTPUT FILE NAMING/FOLDER SETTINGS*******************************
         Dim iCopyFilenameSetup As New FormFileNaming(iCopyFormLeft, iCopyFormTop, Title, folderBaseName, projectNo, _
                                                        fileSuffix, targetFolder, sourceAsmName, iCopyTemplate, _
-                                                       True, skipRebuildUntilFinished, AppName, placementLOD, placementViewRep, iCopyAsmTopLevel, activeAsm, sendercommand)
+                                                       adaptivityInitiallyOff, skipRebuildUntilFinished, AppName, placementLOD, placementViewRep, iCopyAsmTopLevel, activeAsm, sendercommand)
         ' Settings are written back only when the naming form is confirmed.
         If iCopyFilenameSetup.ShowDialog() = Windows.Forms.DialogResult.OK Then
             With iCopyFilenameSetup
@@ -549,7 +550,7 @@ End1st:
             RepeatableOperations(GA, ScreenLeft, ScreenTop, SourceWPS, sourceWPSNames, oTG, SourceAsmDoc, oTrans, TargetFolder, FolderBaseName, FileSuffix, _
                                      TargetDirectory, OperationCounter, FilenameCounter, ProjectNo, DictCopiedFilenames, OrigLayoutPartFile, _
                                      CopiedLayoutDocumentDescriptor, DictCopyReuse, SourceAsmName, TargetAsmFilename, SourceAsmFileName, _
-                                     AdaptivityInitiallyOff, multiple, BadSelection, WP, oTB, SkipRebuildUntilFinished, TargetWPs, GridRefPartDoc, GADef, _
+                                     AdaptivityInitiallyOff, If(multiple, "Multiple", "Single"), BadSelection, WP, oTB, SkipRebuildUntilFinished, TargetWPs, GridRefPartDoc, GADef, _
                                  targetWPsNames, TargetiCopyAsmDoc, GAOccs, GridOcc, GridWorkPoints, PlacementLOD, PlacementViewRep)
 
             GA.Rebuild2(True)

@@ -19,6 +19,7 @@ Public Class ReuseReplaceForm
     Public Shared ScreenTop As Integer
     Public Shared DictTreenodesByFilename As New Dictionary(Of String, List(Of TreeNode))
     Dim title As String
+    Private sendercommand As Base.CustomCommand
 
     Public Sub New(ByVal App As Inventor.Application, ByRef DictCopyReuseInput As Dictionary(Of String, String),
                    ByVal SourceAsmFileNameInput As String, ByVal GAInput As Inventor.AssemblyDocument,

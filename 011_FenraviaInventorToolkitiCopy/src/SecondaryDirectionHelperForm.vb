@@ -4,6 +4,7 @@ Public Class SecondaryDirectionHelperForm
     Public ScreenLeft As Integer
     Public ScreenTop As Integer
     Dim title As String
+    Private sendercommand As CustomCommand
 
     Public Sub New(ScreenLeftInput As Integer, ScreenTopInput As Integer, icopycommand As CustomCommand, ByVal titleInput As String)
         ScreenLeft = ScreenLeftInput

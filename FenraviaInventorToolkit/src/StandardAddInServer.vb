@@ -38,7 +38,9 @@ Public Class StandardAddInServer
         m_commands = New List(Of CustomCommand) From {
             New SketchVisibilityOnCommand(cmdClientID, AppLevel, m_inventorApplication),
             New SketchVisibilityOffCommand(cmdClientID, AppLevel, m_inventorApplication),
-            New ExcelLinkCommand(cmdClientID, AppLevel, m_inventorApplication)
+            New ExcelLinkCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New iCopySingleCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix),
+            New iCopyMultipleCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
         }
 
         ' The settings dialog hosts the option panels of the parts (settings.AddPanel(title, Function() New XxxOptions(...))).

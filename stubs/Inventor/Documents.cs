@@ -56,6 +56,7 @@ namespace Inventor
 
         public void Close(bool skipSave = false)
         {
+            if (this is Document d && d.ReferencedByOpenDocument()) { Visible = false; app.Closed(d); return; }
             app.ApplicationEvents.RaiseClose(this, fullFileName, EventTimingEnum.kBefore, new NameValueMap());
             app.Documents.Remove((Document)this);
             app.Closed((Document)this);

@@ -9,11 +9,11 @@ namespace Inventor
 {
     public partial class File
     {
-        public FileDescriptors ReferencedFileDescriptors
+        public FileDescriptorsEnumerator ReferencedFileDescriptors
         {
             get
             {
-                var list = new FileDescriptors();
+                var list = new FileDescriptorsEnumerator();
                 foreach (string name in doc.ReferencedFileNames()) list.AddItem(new FileDescriptor(doc, name));
                 return list;
             }

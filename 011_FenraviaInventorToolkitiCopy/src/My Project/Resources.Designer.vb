@@ -77,9 +77,9 @@ Namespace My.Resources
             End Get
         End Property
 
-        Friend ReadOnly Property CopyIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property CopyIcon() As System.Drawing.Icon
             Get
-                Return CType(ResourceManager.GetObject("CopyIcon", resourceCulture), System.Drawing.Bitmap)
+                Return CType(ResourceManager.GetObject("CopyIcon", resourceCulture), System.Drawing.Icon)
             End Get
         End Property
 
@@ -89,15 +89,21 @@ Namespace My.Resources
             End Get
         End Property
 
-        Friend ReadOnly Property PartIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property PartIcon() As System.Drawing.Icon
             Get
-                Return CType(ResourceManager.GetObject("PartIcon", resourceCulture), System.Drawing.Bitmap)
+                Return CType(ResourceManager.GetObject("PartIcon", resourceCulture), System.Drawing.Icon)
             End Get
         End Property
 
-        Friend ReadOnly Property ReuseIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property ReuseIcon() As System.Drawing.Icon
             Get
-                Return CType(ResourceManager.GetObject("ReuseIcon", resourceCulture), System.Drawing.Bitmap)
+                Return CType(ResourceManager.GetObject("ReuseIcon", resourceCulture), System.Drawing.Icon)
+            End Get
+        End Property
+
+        Friend ReadOnly Property RowPointSelectionPic() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("RowPointSelectionPic", resourceCulture), System.Drawing.Bitmap)
             End Get
         End Property
 
