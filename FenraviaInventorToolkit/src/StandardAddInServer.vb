@@ -8,6 +8,7 @@ Imports Fenravia.InventorToolkit.Export
 Imports Fenravia.InventorToolkit.ExportSMDXF
 Imports Fenravia.InventorToolkit.ManageViewReps
 Imports Fenravia.InventorToolkit.Properties
+Imports Fenravia.InventorToolkit.iCopy
 
 ''' <summary>
 ''' The toolkit's add-in: Inventor activates it, it creates every command of every part and keeps
@@ -55,7 +56,10 @@ Public Class StandardAddInServer
             New MidMateSelectionCommand(cmdClientID, AppLevel, m_inventorApplication),
             New IntersectionsCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix),
             New ManageViewRepsCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix),
-            New QuickUpdateCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
+            New QuickUpdateCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix),
+            New ExcelLinkCommand(cmdClientID, AppLevel, m_inventorApplication),
+            New iCopySingleCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix),
+            New iCopyMultipleCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
         }
         m_commands.AddRange({
             New WorkplaneVisibilityOnCommand(cmdClientID, AppLevel, m_inventorApplication),
@@ -112,7 +116,7 @@ Public Class StandardAddInServer
         ' The settings dialog hosts the option panels of the parts (settings.AddPanel(title, Function() New XxxOptions(...))).
         Dim settings As New SettingsCommand(cmdClientID, AppLevel, m_inventorApplication)
         settings.AddPanel("Export", Function() New ExportOptionsSub(m_inventorApplication, auto3DPDF, autoDWF, autoDWG, autoDXF, autoModelDWG, autoPDF, autoSat, autoStep))
-        settings.AddPanel("Assembly", Function() New AssemblyOptions(randomColour))
+        settings.AddPanel("Assembly", Function() New Core.AssemblyOptions(randomColour))
         settings.AddPanel("Extents", Function() New ExtentsOptions(extents))
         settings.AddPanel("Automatic Properties", Function() New AutoPropertiesOptions(autoProperties, m_inventorApplication))
         settings.AddPanel("Set Properties", Function() New SetPropertiesOptions(setProperties, m_inventorApplication, RegPrefix))

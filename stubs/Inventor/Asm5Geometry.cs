@@ -15,11 +15,11 @@ namespace Inventor
 
     public partial class ComponentOccurrences
     {
-        /// <summary>Every occurrence, at any depth, of the document or definition; nested ones as proxies.</summary>
+        /// <summary>Every occurrence, at any depth, of the document (given as document, definition or descriptor); nested ones as proxies.</summary>
         public ComponentOccurrencesEnumerator AllReferencedOccurrences(object documentOrDefinition)
         {
             _Document doc = documentOrDefinition as _Document ?? (documentOrDefinition as ComponentDefinition)?.Doc;
-            string fileName = doc?.FullFileName ?? "";
+            string fileName = (documentOrDefinition as DocumentDescriptor)?.FullDocumentName ?? doc?.FullFileName ?? "";
             var result = new ComponentOccurrencesEnumerator();
             foreach (ComponentOccurrence o in parent.AllOccurrences())
                 if (ReferenceEquals(o.Definition, documentOrDefinition)
@@ -51,6 +51,8 @@ namespace Inventor
         public override string ReferencedFileName => NativeObject.ReferencedFileName;
         public override ComponentDefinition Definition => NativeObject.Definition;
         public override bool Suppressed => NativeObject.Suppressed;
+        public override bool Grounded { get => NativeObject.Grounded; set => NativeObject.Grounded = value; }
+        public override bool Adaptive { get => NativeObject.Adaptive; set => NativeObject.Adaptive = value; }
         internal override string OccurrencePath => container.OccurrencePath + "|" + NativeObject.Name;
         internal override AssemblyComponentDefinition TopDefinition => container.TopDefinition;
 

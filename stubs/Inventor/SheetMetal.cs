@@ -41,13 +41,10 @@ namespace Inventor
             get
             {
                 var e = new DocumentDescriptorsEnumerator();
-                foreach (string name in ReferencedFileNames()) e.AddItem(new DocumentDescriptor(app, name));
+                foreach (string name in ReferencedFileNames()) e.AddItem(new DocumentDescriptor(new FileDescriptor(this, name)));
                 return e;
             }
         }
-
-        /// <summary>Brings the document up to date: the stand-in holds nothing left to recompute.</summary>
-        public void Update() { }
     }
 
     public partial class DocumentDescriptorsEnumerator : InvCollection<DocumentDescriptor>
@@ -55,12 +52,14 @@ namespace Inventor
         protected override string NameOf(DocumentDescriptor item) => item.FullDocumentName;
     }
 
-    /// <summary>A file a document refers to; the document is opened (invisibly) when it exists.</summary>
+    /// <summary>A file a document refers to, through its file descriptor (so it follows a replaced
+    /// reference); the document is opened (invisibly) when it exists.</summary>
     public partial class DocumentDescriptor : InventorObject
     {
-        private readonly Application app;
-        internal DocumentDescriptor(Application app, string fullDocumentName) { this.app = app; FullDocumentName = fullDocumentName; }
-        public string FullDocumentName { get; }
+        internal DocumentDescriptor(FileDescriptor file) { ReferencedFileDescriptor = file; }
+        public FileDescriptor ReferencedFileDescriptor { get; }
+        public string FullDocumentName => ReferencedFileDescriptor.FullFileName;
+        private Application app => ReferencedFileDescriptor.Owner.app;
         public bool ReferenceMissing => !System.IO.File.Exists(FullDocumentName) && app.Documents.Find(FullDocumentName) == null;
         public bool ReferenceSuppressed => false;
         public Document ReferencedDocument => ReferenceMissing ? null : app.Documents.Resolve(FullDocumentName);

@@ -16,7 +16,8 @@ namespace Inventor
         public Plane(Point rootPoint, UnitVector normal) { RootPoint = rootPoint; Normal = normal; }
         public Point RootPoint { get; set; }
         public UnitVector Normal { get; set; }
-        internal double DistanceTo(Point p) => RootPoint.VectorTo(p).DotProduct(Normal);
+        /// <summary>The signed distance along the normal (negative behind the plane).</summary>
+        public double DistanceTo(Point p) => RootPoint.VectorTo(p).DotProduct(Normal);
 
         internal Plane TransformedBy(Matrix m)
         {
@@ -66,10 +67,24 @@ namespace Inventor
         public virtual bool IsCoordinateSystemElement { get; }
         public virtual bool Grounded { get; set; }
 
+        /// <summary>Names are unique among the definition's work features of a kind: a name already taken is refused.</summary>
         public virtual string Name
         {
             get => name;
-            set => Undo.Set(ref name, value, v => name = v);
+            set
+            {
+                foreach (WorkFeature f in Siblings())
+                    if (f != this && f.name == value) throw new ArgumentException("The name is already used: " + value);
+                Undo.Set(ref name, value, v => name = v);
+            }
+        }
+
+        private System.Collections.IEnumerable Siblings()
+        {
+            var def = (ComponentDefinition)Parent;
+            if (this is WorkPlane) return def.WorkPlanes;
+            if (this is WorkAxis) return def.WorkAxes;
+            return def.WorkPoints;
         }
 
         public virtual bool Visible
@@ -110,6 +125,7 @@ namespace Inventor
         {
             int n = 1;
             foreach (T f in items) if (!f.IsCoordinateSystemElement) n++;
+            while (items.Exists(f => f.Name == prefix + n)) n++;
             T it = make(prefix + n);
             Undo.Record(() => items.Remove(it));
             return AddItem(it);
@@ -253,6 +269,9 @@ namespace Inventor
         public override ObjectTypeEnum Type => ObjectTypeEnum.kWorkPointObject;
         public virtual Point Point => point.Copy();
 
+        /// <summary>Moves the fixed work point.</summary>
+        public virtual void SetFixed(Point p) => Undo.Set(ref point, p.Copy(), v => point = v);
+
         public virtual object Definition
         {
             get
@@ -276,7 +295,9 @@ namespace Inventor
         public override bool Visible { get => ProxyVisible(NativeObject, ContainingOccurrence); set => SetProxyVisible(NativeObject, ContainingOccurrence, value); }
         public override bool IsCoordinateSystemElement => NativeObject.IsCoordinateSystemElement;
         public override void Delete(bool retainDependents = false) => NativeObject.Delete(retainDependents);
-        public override Point Point => NativeObject.Point;
+        /// <summary>The position in the assembly: the native one placed by the occurrence.</summary>
+        public override Point Point { get { Point p = NativeObject.Point; p.TransformBy(ContainingOccurrence.Transformation); return p; } }
+        public override void SetFixed(Point p) => throw new InvalidOperationException("A proxy can't be moved");
     }
 
     /// <summary>The definition of a part's fixed work point: setting Point moves it.</summary>
