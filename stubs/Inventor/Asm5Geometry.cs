@@ -1,5 +1,5 @@
 // Stand-in for Inventor's API: enabled occurrences, sub-occurrence proxies, occurrence patterns,
-// browser panes and the built-in control that toggles the visibility of the selection.
+// and the built-in control that toggles the visibility of the selection.
 using System;
 using System.Collections.Generic;
 using System.Runtime.CompilerServices;
@@ -15,44 +15,65 @@ namespace Inventor
 
     public partial class ComponentOccurrences
     {
-        /// <summary>Every occurrence, at any depth, of the document; nested ones as proxies.</summary>
+        /// <summary>Every occurrence, at any depth, of the document (given as document, definition or descriptor); nested ones as proxies.</summary>
         public ComponentOccurrencesEnumerator AllReferencedOccurrences(object documentOrDefinition)
         {
-            Document doc = documentOrDefinition as Document ?? (documentOrDefinition as ComponentDefinition)?.Doc;
+            _Document doc = documentOrDefinition as _Document ?? (documentOrDefinition as ComponentDefinition)?.Doc;
+            string fileName = (documentOrDefinition as DocumentDescriptor)?.FullDocumentName ?? doc?.FullFileName ?? "";
             var result = new ComponentOccurrencesEnumerator();
-            Collect(this, null, doc.FullFileName, result);
+            foreach (ComponentOccurrence o in parent.AllOccurrences())
+                if (ReferenceEquals(o.Definition, documentOrDefinition)
+                    || fileName != "" && string.Equals(o.ReferencedFileName, fileName, StringComparison.OrdinalIgnoreCase)) result.AddItem(o);
             return result;
-        }
-
-        private static void Collect(ComponentOccurrences occs, ComponentOccurrence container, string fileName, ComponentOccurrencesEnumerator result)
-        {
-            foreach (ComponentOccurrence o in occs)
-            {
-                ComponentOccurrence inContext = container == null ? o : new ComponentOccurrenceProxy(o, container);
-                if (string.Equals(o.ReferencedFileName, fileName, StringComparison.OrdinalIgnoreCase)) result.AddItem(inContext);
-                if (o.Definition is AssemblyComponentDefinition sub) Collect(sub.Occurrences, inContext, fileName, result);
-            }
         }
     }
 
-    public partial class ComponentOccurrencesEnumerator : InvCollection<ComponentOccurrence> { }
+    /// <summary>Occurrences handed out as a list. A ComponentOccurrences too, as the code converts one to the other.</summary>
+    public partial class ComponentOccurrencesEnumerator : ComponentOccurrences
+    {
+        public ComponentOccurrencesEnumerator() : base(null) { }
+    }
 
-    /// <summary>An occurrence of a sub-assembly's component in the context of the occurrence holding it.</summary>
+    /// <summary>An occurrence of a sub-assembly's component in the context of the occurrence holding it
+    /// (made once per pair by ComponentOccurrence.CreateGeometryProxy).</summary>
     public partial class ComponentOccurrenceProxy : ComponentOccurrence
     {
+        private readonly ComponentOccurrence container;
         internal ComponentOccurrenceProxy(ComponentOccurrence native, ComponentOccurrence containing)
         {
-            NativeObject = native; ContainingOccurrence = containing;
+            NativeObject = native; container = containing;
         }
         public override ObjectTypeEnum Type => ObjectTypeEnum.kComponentOccurrenceProxyObject;
         public ComponentOccurrence NativeObject { get; }
-        public ComponentOccurrence ContainingOccurrence { get; }
-        public override ComponentOccurrence ParentOccurrence => ContainingOccurrence;
-        public override AssemblyComponentDefinition Parent => ContainingOccurrence.Parent;
+        public override ComponentOccurrence ParentOccurrence => container;
+        public override AssemblyComponentDefinition Parent => container.TopDefinition;
         public override string Name { get => NativeObject.Name; set => NativeObject.Name = value; }
         public override string ReferencedFileName => NativeObject.ReferencedFileName;
         public override ComponentDefinition Definition => NativeObject.Definition;
         public override bool Suppressed => NativeObject.Suppressed;
+        public override bool Grounded { get => NativeObject.Grounded; set => NativeObject.Grounded = value; }
+        public override bool Adaptive { get => NativeObject.Adaptive; set => NativeObject.Adaptive = value; }
+        internal override string OccurrencePath => container.OccurrencePath + "|" + NativeObject.Name;
+        internal override AssemblyComponentDefinition TopDefinition => container.TopDefinition;
+
+        /// <summary>The position in the top assembly: the container's placement applied after the native one.</summary>
+        public override Matrix Transformation
+        {
+            get { Matrix m = NativeObject.Transformation.Copy(); m.PreMultiplyBy(container.Transformation); return m; }
+            set
+            {
+                Matrix inverse = container.Transformation.Copy(); inverse.Invert();
+                Matrix m = value.Copy(); m.PreMultiplyBy(inverse);
+                NativeObject.Transformation = m;
+            }
+        }
+
+        /// <summary>Visible in the top assembly's active design view rep.</summary>
+        public override bool Visible
+        {
+            get => !TopDefinition.RepresentationsManager.ActiveDesignViewRepresentation.hidden.Contains(OccurrencePath);
+            set => TopDefinition.RepresentationsManager.ActiveDesignViewRepresentation.SetHidden(OccurrencePath, !value);
+        }
     }
 
     public partial class OccurrencePattern : InventorObject
@@ -68,23 +89,7 @@ namespace Inventor
         public ComponentOccurrencesEnumerator Occurrences { get; } = new ComponentOccurrencesEnumerator();
     }
 
-    // ---- browser panes and the built-in visibility control ----
-
-    public abstract partial class _Document
-    {
-        public BrowserPanes BrowserPanes
-        {
-            get { var p = new BrowserPanes(); p.AddItem(new BrowserPane { Name = "Model", InternalName = "AmBrowserArrangement" }); return p; }
-        }
-    }
-
-    public partial class BrowserPanes : InvCollection<BrowserPane> { }
-
-    public partial class BrowserPane : InventorObject
-    {
-        public string Name { get; set; }
-        public string InternalName { get; set; }
-    }
+    // ---- the built-in visibility control ----
 
     public partial class ControlDefinitions
     {

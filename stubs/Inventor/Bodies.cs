@@ -57,7 +57,7 @@ namespace Inventor
         internal Matrix transform = new Matrix();
         private Faces faces;
         private Edges edges;
-        protected SurfaceBody() { }
+        protected internal SurfaceBody() { }
 
         internal SurfaceBody(Point minPoint, Point maxPoint)
         {

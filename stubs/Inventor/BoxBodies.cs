@@ -1,6 +1,6 @@
 // Stand-in for Inventor's API: making solid bodies (TransientBRep blocks, added to a part as a base
 // feature; the bodies are in Bodies.cs), rotations of matrices, sheet metal (thickness, unfold, flat
-// pattern from the box), units of measure, document sub types, and closing a view.
+// pattern from the box), document sub types, and closing a view.
 using System;
 
 namespace Inventor
@@ -126,29 +126,21 @@ namespace Inventor
         public double Width => parent.SheetSizes()[1];
     }
 
-    public partial class UnitsOfMeasure : InventorObject
-    {
-        public UnitsTypeEnum LengthUnits { get; set; } = UnitsTypeEnum.kMillimeterLengthUnits;
-    }
-
-    public abstract partial class _Document
-    {
-        private UnitsOfMeasure unitsOfMeasure;
-        public UnitsOfMeasure UnitsOfMeasure => unitsOfMeasure ?? (unitsOfMeasure = new UnitsOfMeasure());
-    }
-
     public abstract partial class Document
     {
-        public DocumentSubType DocumentSubType
+        public DocumentSubType DocumentSubType => new DocumentSubType(SubType);
+
+        /// <summary>The document's kind: a part's own sub type (sheet metal or plain), else the type's.</summary>
+        public string SubType
         {
             get
             {
-                if (this is PartDocument p) return new DocumentSubType(p.SubType);
+                if (this is PartDocument p) return p.SubType;
                 switch (DocumentType)
                 {
-                    case DocumentTypeEnum.kAssemblyDocumentObject: return new DocumentSubType("{E60F81E1-49B3-11D0-93C3-7E0706000000}");
-                    case DocumentTypeEnum.kDrawingDocumentObject: return new DocumentSubType("{BBF9FDF1-52DC-11D0-8C04-0800090BE8EC}");
-                    default: return new DocumentSubType("{76283A80-50DD-11D3-A7E3-00C04F79D7BC}");
+                    case DocumentTypeEnum.kAssemblyDocumentObject: return "{E60F81E1-49B3-11D0-93C3-7E0706000000}";
+                    case DocumentTypeEnum.kDrawingDocumentObject: return "{BBF9FDF1-52DC-11D0-8C04-0800090BE8EC}";
+                    default: return "{76283A80-50DD-11D3-A7E3-00C04F79D7BC}";
                 }
             }
         }

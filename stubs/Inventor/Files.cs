@@ -9,11 +9,11 @@ namespace Inventor
 {
     public partial class File
     {
-        public FileDescriptors ReferencedFileDescriptors
+        public FileDescriptorsEnumerator ReferencedFileDescriptors
         {
             get
             {
-                var list = new FileDescriptors();
+                var list = new FileDescriptorsEnumerator();
                 foreach (string name in doc.ReferencedFileNames()) list.AddItem(new FileDescriptor(doc, name));
                 return list;
             }
@@ -136,6 +136,6 @@ namespace Inventor
     public partial class FileLocations : InventorObject
     {
         public string Workspace { get; set; } = "";
-        public string DesignDataPath { get; set; } = "";
+        public string DesignDataPath { get; set; } = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "Inventor", "Design Data") + System.IO.Path.DirectorySeparatorChar;
     }
 }

@@ -1,4 +1,4 @@
-// Stand-in for Inventor's API: an assembly's representations (design views, levels of detail),
+// Stand-in for Inventor's API: an assembly's representations manager (design views: ViewReps.cs), levels of detail,
 // occurrence suppression per level of detail, and the user interface's active environment.
 // A level of detail remembers which top-level occurrences it suppresses; activating it applies that.
 using System;
@@ -36,44 +36,6 @@ namespace Inventor
         public DesignViewRepresentation ActiveDesignViewRepresentation { get; internal set; }
         public LevelOfDetailRepresentations LevelOfDetailRepresentations { get; }
         public LevelOfDetailRepresentation ActiveLevelOfDetailRepresentation { get; internal set; }
-    }
-
-    public partial class DesignViewRepresentations : InvCollection<DesignViewRepresentation>
-    {
-        private readonly RepresentationsManager manager;
-        internal DesignViewRepresentations(RepresentationsManager manager) { this.manager = manager; }
-
-        public DesignViewRepresentation Add(string name = "", bool reserved = false)
-            => Add(name == "" ? "View" + (Count + 1) : name, reserved, DesignViewTypeEnum.kPublicDesignViewType);
-
-        internal DesignViewRepresentation Add(string name, bool reserved, DesignViewTypeEnum type)
-        {
-            foreach (DesignViewRepresentation d in items)
-                if (string.Equals(d.Name, name, StringComparison.OrdinalIgnoreCase)) throw new ArgumentException("A design view named " + name + " exists already");
-            var view = new DesignViewRepresentation(manager, name, type);
-            Undo.Record(() => RemoveItem(view));
-            return AddItem(view);
-        }
-    }
-
-    public partial class DesignViewRepresentation : InventorObject
-    {
-        private readonly RepresentationsManager manager;
-        internal DesignViewRepresentation(RepresentationsManager manager, string name, DesignViewTypeEnum type)
-        {
-            this.manager = manager; Name = name; DesignViewType = type;
-        }
-
-        public string Name { get; set; }
-        public DesignViewTypeEnum DesignViewType { get; }
-        public RepresentationsManager Parent => manager;
-
-        public void Activate()
-        {
-            DesignViewRepresentation old = manager.ActiveDesignViewRepresentation;
-            manager.ActiveDesignViewRepresentation = this;
-            Undo.Record(() => manager.ActiveDesignViewRepresentation = old);
-        }
     }
 
     public partial class LevelOfDetailRepresentations : InvCollection<LevelOfDetailRepresentation>
