@@ -55,6 +55,7 @@ Public Class ExportBOMOptions
     Dim RowShunt As Integer = 0
     Dim Initialized As Boolean = False
     Dim title As String
+    Public senderCommand As ExportBOMCommand
 
     Public Sub New(ByVal app As Inventor.Application, ByVal inputTitle As String, ByVal regArea As String,
                    ByVal bomexportcmd As ExportBOMCommand)
@@ -585,7 +586,7 @@ Public Class ExportBOMOptions
         'Declare Excel as the Application, Workbook and Worksheet Objects
 
         Dim preExcelList As New Generic.Dictionary(Of String, Byte)
-        ' The snapshot must be taken before CreateInstance, because the later comparison treats
+        ' The snapshot must be taken before Excel is created, because the later comparison treats
         ' every Excel ID missing from it as the instance started here.
         Try
             preExcelList = GetExcelProcesses()
@@ -601,11 +602,8 @@ Public Class ExportBOMOptions
         Dim objExcel As Microsoft.Office.Interop.Excel.Application
         Dim objBook As Microsoft.Office.Interop.Excel.Workbook = Nothing
         Try
-            Dim ExcelObjectType As Type = Type.GetTypeFromCLSID(
-                New Guid("00024500-0000-0000-C000-000000000046"))
             Try
-                objExcel = DirectCast(Activator.CreateInstance(ExcelObjectType),
-                                      Microsoft.Office.Interop.Excel.Application)
+                objExcel = New Microsoft.Office.Interop.Excel.Application
             Catch ex As Exception
                 MsgBox("Unable to successfully open Excel on this machine. This may be due to a recent install/uninstall of Excel. Please exit and contact developer." &
                        vbLf & vbLf & "Full error message below:" & vbLf & vbLf & ex.Message,
@@ -686,7 +684,7 @@ Public Class ExportBOMOptions
             End Try
 
             Try
-                ' newExcel only holds a process that appeared after CreateInstance and was missing
+                ' newExcel only holds a process that appeared after Excel was created and was missing
                 ' from the earlier snapshot, so Excel sessions the user already had are never
                 ' killed. When no such process was found, newExcel is empty, this call throws, and
                 ' the empty Catch absorbs it.
@@ -763,11 +761,8 @@ Public Class ExportBOMOptions
             Dim objExcel As Microsoft.Office.Interop.Excel.Application = Nothing
             Dim objSheet As Microsoft.Office.Interop.Excel.Worksheet = Nothing
             Try
-                Dim ExcelObjectType As Type = Type.GetTypeFromCLSID(
-                    New Guid("00024500-0000-0000-C000-000000000046"))
                 Try
-                    objExcel = DirectCast(Activator.CreateInstance(ExcelObjectType),
-                                          Microsoft.Office.Interop.Excel.Application)
+                    objExcel = New Microsoft.Office.Interop.Excel.Application
                 Catch ex As Exception
                     MsgBox("Unable to successfully open Excel on this machine. This may be due to a recent install/uninstall of Excel. Please exit and contact developer." &
                            vbLf & vbLf & "Full error message below:" & vbLf & vbLf & ex.Message,
@@ -800,11 +795,8 @@ Public Class ExportBOMOptions
             Dim objExcel As Microsoft.Office.Interop.Excel.Application = Nothing
             Dim objSheet As Microsoft.Office.Interop.Excel.Worksheet = Nothing
             Try
-                Dim ExcelObjectType As Type = Type.GetTypeFromCLSID(
-                    New Guid("00024500-0000-0000-C000-000000000046"))
                 Try
-                    objExcel = DirectCast(Activator.CreateInstance(ExcelObjectType),
-                                          Microsoft.Office.Interop.Excel.Application)
+                    objExcel = New Microsoft.Office.Interop.Excel.Application
                 Catch ex As Exception
                     MsgBox("Unable to successfully open Excel on this machine. This may be due to a recent install/uninstall of Excel. Please exit and contact developer." &
                            vbLf & vbLf & "Full error message below:" & vbLf & vbLf & ex.Message,

@@ -9,6 +9,7 @@ Imports Fenravia.InventorToolkit.ExportSMDXF
 Imports Fenravia.InventorToolkit.ManageViewReps
 Imports Fenravia.InventorToolkit.Properties
 Imports Fenravia.InventorToolkit.iCopy
+Imports Fenravia.InventorToolkit.ExportBOM
 
 ''' <summary>
 ''' The toolkit's add-in: Inventor activates it, it creates every command of every part and keeps
@@ -112,6 +113,10 @@ Public Class StandardAddInServer
         Dim autoProperties As New AutoPropertiesCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
         Dim setProperties As New SetPropertiesCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix)
         m_commands.AddRange({autoProperties, setProperties})
+
+        ' 005 Export BOM: its default BOM customization, bomexport.xml, ships in the add-in's folder.
+        m_commands.Add(New ExportBOMCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix) With {
+                           .AddinLocation = IO.Path.GetDirectoryName(GetType(StandardAddInServer).Assembly.Location)})
 
         ' The settings dialog hosts the option panels of the parts (settings.AddPanel(title, Function() New XxxOptions(...))).
         Dim settings As New SettingsCommand(cmdClientID, AppLevel, m_inventorApplication)

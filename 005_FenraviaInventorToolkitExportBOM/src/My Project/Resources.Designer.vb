@@ -35,5 +35,17 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property ButtonExportBOMLarge() As System.Drawing.Icon
+            Get
+                Return CType(ResourceManager.GetObject("ButtonExportBOMLarge", resourceCulture), System.Drawing.Icon)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ButtonExportBOMSmall() As System.Drawing.Icon
+            Get
+                Return CType(ResourceManager.GetObject("ButtonExportBOMSmall", resourceCulture), System.Drawing.Icon)
+            End Get
+        End Property
+
     End Module
 End Namespace
