@@ -35,7 +35,9 @@ Public MustInherit Class CustomCommand
     Public Sub New()
         Dim className As String = Me.GetType().Name
         cmdInternalName = "Fenravia." & Me.GetType().FullName
-        cmdDisplayName = Regex.Replace(Regex.Replace(className, "_?Command$", ""), "(?<=[a-z])(?=[A-Z])", " ").Replace("_", " ").Trim()
+        ' Words start at capitals; a word like "iLogic" or "iCopy" stays whole.
+        Dim words As String = Regex.Replace(Regex.Replace(className, "_?Command$", ""), "(?<=[a-z])(?=i[A-Z])", " ")
+        cmdDisplayName = Regex.Replace(words, "(?<=[a-z])(?<!\bi)(?=[A-Z])", " ").Replace("_", " ").Trim()
         cmdDescription = cmdDisplayName
         cmdTooltip = cmdDisplayName
     End Sub
