@@ -557,11 +557,13 @@ End1st:
             GA.Update()
 
             ' Ends whatever transaction is still open, aborting it if End throws.
-            Try
-                ThisApplication.TransactionManager.CurrentTransaction.End()
-            Catch
-                ThisApplication.TransactionManager.CurrentTransaction.Abort()
-            End Try
+            If ThisApplication.TransactionManager.CurrentTransaction IsNot Nothing Then
+                Try
+                    ThisApplication.TransactionManager.CurrentTransaction.End()
+                Catch
+                    ThisApplication.TransactionManager.CurrentTransaction.Abort()
+                End Try
+            End If
 
             ThisApplication.UserInterfaceManager.UserInteractionDisabled = False
 
@@ -1918,11 +1920,13 @@ End5th:
 
         ' Ends any open transaction, or aborts it if End throws, then clears the whole undo
         ' list, including steps made before the command.
-        Try
-            ThisApplication.TransactionManager.CurrentTransaction.End()
-        Catch
-            ThisApplication.TransactionManager.CurrentTransaction.Abort()
-        End Try
+        If ThisApplication.TransactionManager.CurrentTransaction IsNot Nothing Then
+            Try
+                ThisApplication.TransactionManager.CurrentTransaction.End()
+            Catch
+                ThisApplication.TransactionManager.CurrentTransaction.Abort()
+            End Try
+        End If
         Try
             ThisApplication.TransactionManager.ClearAllTransactions()
         Catch

@@ -205,15 +205,8 @@ namespace Inventor
 
         public Transaction StartGlobalTransaction(object document, string displayName) => StartTransaction(document, displayName);
 
-        /// <summary>The innermost open transaction; throws when none is open.</summary>
-        public Transaction CurrentTransaction
-        {
-            get
-            {
-                if (open.Count == 0) throw new InvalidOperationException("No transaction is open");
-                return open[open.Count - 1];
-            }
-        }
+        /// <summary>The innermost open transaction; Nothing when none is open, as in Inventor.</summary>
+        public Transaction CurrentTransaction => open.Count == 0 ? null : open[open.Count - 1];
 
         internal void Close(Transaction t) { open.Remove(t); Ended.Add(t); }
     }

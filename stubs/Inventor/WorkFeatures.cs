@@ -290,7 +290,8 @@ namespace Inventor
         public override ObjectTypeEnum Type => ObjectTypeEnum.kWorkPointProxyObject;
         public WorkPoint NativeObject { get; }
         public ComponentOccurrence ContainingOccurrence { get; }
-        public override object Parent => ContainingOccurrence.Parent;
+        /// <summary>As Inventor's: the definition holding the native point (the part's), not the assembly's.</summary>
+        public override object Parent => NativeObject.Parent;
         public override string Name { get => NativeObject.Name; set => NativeObject.Name = value; }
         public override bool Visible { get => ProxyVisible(NativeObject, ContainingOccurrence); set => SetProxyVisible(NativeObject, ContainingOccurrence, value); }
         public override bool IsCoordinateSystemElement => NativeObject.IsCoordinateSystemElement;

@@ -134,7 +134,7 @@ Public Class ConstraintToolsTests
             host.Click("MidMateSelectionCommand")
 
             Assert.Equal({"Invalid selection, please try command again."}, host.Messages)
-            Assert.Throws(Of InvalidOperationException)(Function() host.App.TransactionManager.CurrentTransaction)
+            Assert.Null(host.App.TransactionManager.CurrentTransaction)
             Assert.Equal(0, asm.ComponentDefinition.Constraints.Count)
         End Using
     End Sub

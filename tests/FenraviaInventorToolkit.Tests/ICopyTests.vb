@@ -6,6 +6,25 @@ Imports Excel = Microsoft.Office.Interop.Excel
 ''' <summary>iCopy (011): work points from Excel, and single and multiple copy-and-place of a template.</summary>
 Public Class ICopyTests
 
+    ''' <summary>
+    ''' Mono's grid image cells can't show an Icon value (.NET turns it into a bitmap; Mono throws while
+    ''' painting, which ends ReuseReplaceForm's dialog): this Icon converter does the turn.
+    ''' </summary>
+    Private Class IconToImageConverter
+        Inherits System.Drawing.IconConverter
+        Public Overrides Function CanConvertTo(context As System.ComponentModel.ITypeDescriptorContext, destinationType As Type) As Boolean
+            Return destinationType Is GetType(System.Drawing.Image) OrElse MyBase.CanConvertTo(context, destinationType)
+        End Function
+        Public Overrides Function ConvertTo(context As System.ComponentModel.ITypeDescriptorContext, culture As Globalization.CultureInfo, value As Object, destinationType As Type) As Object
+            If TypeOf value Is System.Drawing.Icon AndAlso destinationType Is GetType(System.Drawing.Image) Then Return CType(value, System.Drawing.Icon).ToBitmap()
+            Return MyBase.ConvertTo(context, culture, value, destinationType)
+        End Function
+    End Class
+
+    Shared Sub New()
+        System.ComponentModel.TypeDescriptor.AddAttributes(GetType(System.Drawing.Icon), New System.ComponentModel.TypeConverterAttribute(GetType(IconToImageConverter)))
+    End Sub
+
     ''' <summary>Answers a file dialog: types the path into the name box and clicks its button.</summary>
     Private Shared Sub ChooseFile(f As Form, fileName As String)
         Host.FindControls(Of ComboBox)(f).Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = fileName
@@ -82,6 +101,114 @@ Public Class ICopyTests
             host.Click("ExcelLinkCommand")
             Assert.Contains("Start cells that high are not permitted!", host.Messages)
             Assert.Equal("A", box.Text)
+        End Using
+    End Sub
+
+    ''' <summary>Saves a part holding named work points (cm).</summary>
+    Private Shared Function SavePart(host As Host, file As String, ParamArray points As Object()) As PartDocument
+        Dim part As PartDocument = host.App.Documents.Add(DocumentTypeEnum.kPartDocumentObject)
+        For i = 0 To points.Length - 1 Step 4
+            part.ComponentDefinition.WorkPoints.AddFixed(host.App.TransientGeometry.CreatePoint(points(i + 1), points(i + 2), points(i + 3))).Name = CStr(points(i))
+        Next
+        part.SaveAs(file, False)
+        Return part
+    End Function
+
+    ''' <summary>
+    ''' A workspace: template Bay.iam (a layout part with 3 points and two other parts, closed) and
+    ''' the layout GA.iam (active) holding a grounded grid part with a 2x3 grid of points 30 apart.
+    ''' Queues the answers to the template, Copy/Reuse, folder and naming dialogs.
+    ''' </summary>
+    Private Shared Function Workspace(host As Host, ByRef layout As PartDocument) As ComponentOccurrence
+        Dim tg = host.App.TransientGeometry
+        host.App.DesignProjectManager.ActiveDesignProject.WorkspacePath = host.Folder
+        Dim t = Path.Combine(host.Folder, "Templates")
+        layout = SavePart(host, Path.Combine(t, "Layout.ipt"), "T1", 0, 0, 0, "T2", 30, 0, 0, "T3", 0, 30, 0)
+        SavePart(host, Path.Combine(t, "Frame.ipt"))
+        SavePart(host, Path.Combine(t, "Panel.ipt"))
+        Dim bay As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+        For Each p In {"Layout.ipt", "Frame.ipt", "Panel.ipt"}
+            bay.ComponentDefinition.Occurrences.Add(Path.Combine(t, p), tg.CreateMatrix())
+        Next
+        bay.SaveAs(Path.Combine(t, "Bay.iam"), False)
+        bay.Close(True)
+        SavePart(host, Path.Combine(host.Folder, "Grid.ipt"), "G11", 0, 0, 0, "G12", 30, 0, 0, "G13", 60, 0, 0,
+                 "G21", 0, 30, 0, "G22", 30, 30, 0, "G23", 60, 30, 0)
+        Dim ga As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+        Dim grid = ga.ComponentDefinition.Occurrences.Add(Path.Combine(host.Folder, "Grid.ipt"), tg.CreateMatrix())
+        grid.Grounded = True
+        ga.SaveAs(Path.Combine(host.Folder, "GA.iam"), False)
+        ga.Activate()
+        host.Answer(Sub(f) ChooseFile(f, Path.Combine(t, "Bay.iam")))
+        host.Answer("OK")
+        host.Answer("OK")
+        host.Answer(Sub(f)
+                        Field(Of TextBox)(f, "TextBoxFolderBaseName").Text = "Bay"
+                        Field(Of TextBox)(f, "TextBoxProjectNo").Text = "007"
+                        Field(Of TextBox)(f, "TextBoxFileSuffix").Text = "A"
+                        Host.ClickButton(f, "OK")
+                    End Sub)
+        ' The template's three points are picked in its own layout part, then Esc.
+        For Each n In {"T1", "T2", "T3"}
+            host.App.CommandManager.Picks.Enqueue(layout.ComponentDefinition.WorkPoints(n))
+        Next
+        host.App.CommandManager.Picks.Enqueue(Nothing)
+        Return grid
+    End Function
+
+    ''' <summary>Queues picks of the grid's points through its occurrence; Nothing is Esc.</summary>
+    Private Shared Sub Pick(host As Host, grid As ComponentOccurrence, ParamArray names As String())
+        For Each n In names
+            Dim picked As Object = Nothing
+            If n IsNot Nothing Then grid.CreateGeometryProxy(grid.Definition.WorkPoints(n), picked)
+            host.App.CommandManager.Picks.Enqueue(picked)
+        Next
+    End Sub
+
+    Private Shared Function Mated(ga As AssemblyDocument) As String()
+        Return ga.ComponentDefinition.Constraints.Cast(Of MateConstraint)().Select(Function(c) CType(c.EntityOne, WorkPoint).Name & "=" & CType(c.EntityTwo, WorkPoint).Name).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub ICopySinglePlacesRenamedCopiesAtThePickedPoints()
+        Using host As New Host()
+            Dim layout As PartDocument = Nothing
+            Dim grid = Workspace(host, layout)
+            Dim ga = CType(host.App.ActiveDocument, AssemblyDocument)
+            Pick(host, grid, "G11", "G12", "G21", "G12", "G13", "G22", Nothing, Nothing)
+            host.Answer("Yes")   ' Finish placing components?
+            host.Click("iCopySingleCommand")
+
+            ' The folder dialog offers the template's folder (the template is the active document then).
+            Dim t = Path.Combine(host.Folder, "Templates")
+            Assert.True(IO.File.Exists(Path.Combine(t, "Bay-1", "Bay-A-007-1.iam")))
+            Assert.Equal({"Bay-A-007-2.iam", "FrameA007-2.ipt", "LayoutA007-2.ipt", "PanelA007-2.ipt"},
+                         Directory.GetFiles(Path.Combine(t, "Bay-2")).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
+            Dim placed = ga.ComponentDefinition.Occurrences.Cast(Of ComponentOccurrence)().Skip(1).ToArray()
+            Assert.Equal({"Bay-A-007-1.iam", "Bay-A-007-2.iam"}, placed.Select(Function(o) Path.GetFileName(o.ReferencedFileName)).ToArray())
+            Assert.All(placed(1).Definition.Occurrences.Cast(Of ComponentOccurrence)(), Sub(o) Assert.Contains("Bay-2", o.ReferencedFileName))
+            Assert.Equal({"T1=G11", "T2=G12", "T3=G21", "T1=G12", "T2=G13", "T3=G22"}, Mated(ga))
+            Assert.Equal("007", Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Fenravia\InventorToolkit\iCopy").GetValue("ProjectNo"))
+            Assert.Equal({"Please select iCopy Template...", "Copy / Reuse", "Browse For Folder", "Specify File Naming For Copied Parts", "Finish placing components?"}, host.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ICopyMultiplePlacesCopiesAlongTheGrid()
+        Using host As New Host()
+            Dim layout As PartDocument = Nothing
+            Dim grid = Workspace(host, layout)
+            Dim ga = CType(host.App.ActiveDocument, AssemblyDocument)
+            ' First copy, then the primary direction G11 to G12; Esc for no secondary direction.
+            Pick(host, grid, "G11", "G12", "G21", "G11", "G12", Nothing)
+            host.Answer("Yes")   ' 1 assemblies will be placed
+            host.Answer("No")    ' Continue placing?
+            host.Click("iCopyMultipleCommand")
+
+            Assert.Contains("1 assemblies will be placed (2 including the first assembly already placed)." & vbLf & vbLf & "Hit yes to continue, or no to redefine the columns / rows...", host.Messages)
+            Assert.Equal("Continue placing?", host.Messages.Last())
+            Assert.True(IO.File.Exists(Path.Combine(host.Folder, "Templates", "Bay-2", "LayoutA007-2.ipt")))
+            Assert.Equal({"T1=G11", "T2=G12", "T3=G21", "T1=G12", "T2=G13", "T3=G22"}, Mated(ga))
         End Using
     End Sub
 
