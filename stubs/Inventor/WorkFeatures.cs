@@ -247,7 +247,7 @@ namespace Inventor
             => AddNew(n => new WorkPoint(parent, n, point.Copy(), false), "Work Point");
 
         /// <summary>The point where a 3D sketch line crosses a plane (a work plane or planar face); throws when it doesn't.</summary>
-        public WorkPoint AddByCurveAndEntity(object curve, object entity, bool construction = false)
+        public WorkPoint AddByCurveAndEntity(object curve, object entity, object proximityPoint = null, bool construction = false)
         {
             if (!(curve is SketchLine3D line)) throw new ArgumentException("Not a supported curve");
             Plane plane = Plane.Of(entity);
