@@ -354,7 +354,6 @@ Partial Class FrmMCEditPropertyDef
         Me.PropertiesTabPage.AutoScroll = True
         Me.PropertiesTabPage.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.PropertiesTabPage.Controls.Add(Me.DataGridProperties)
-        Me.ErrorProvider1.SetIconAlignment(Me.PropertiesTabPage, System.Windows.Forms.ErrorIconAlignment.TopLeft)
         Me.PropertiesTabPage.ImageKey = "icoMCProperties.ico"
         Me.PropertiesTabPage.Location = New System.Drawing.Point(4, 40)
         Me.PropertiesTabPage.Margin = New System.Windows.Forms.Padding(2)
@@ -466,7 +465,6 @@ Partial Class FrmMCEditPropertyDef
         '
         Me.ChkAppendable.AutoSize = True
         Me.ChkAppendable.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.Xmldataset, "ListTables.Appendable", True))
-        Me.ChkAppendable.DataBindings.Add(New System.Windows.Forms.Binding("CheckState", Me.Xmldataset, "ListTables.Appendable", True))
         Me.ChkAppendable.Location = New System.Drawing.Point(739, 48)
         Me.ChkAppendable.Margin = New System.Windows.Forms.Padding(2)
         Me.ChkAppendable.Name = "ChkAppendable"
@@ -509,7 +507,6 @@ Partial Class FrmMCEditPropertyDef
         '
         Me.ChkFriendlyNameList.AutoSize = True
         Me.ChkFriendlyNameList.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.Xmldataset, "ListTables.FriendlyNameList", True))
-        Me.ChkFriendlyNameList.DataBindings.Add(New System.Windows.Forms.Binding("CheckState", Me.Xmldataset, "ListTables.FriendlyNameList", True))
         Me.ChkFriendlyNameList.Location = New System.Drawing.Point(845, 48)
         Me.ChkFriendlyNameList.Margin = New System.Windows.Forms.Padding(2)
         Me.ChkFriendlyNameList.Name = "ChkFriendlyNameList"

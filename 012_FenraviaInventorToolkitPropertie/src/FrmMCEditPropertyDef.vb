@@ -30,6 +30,9 @@ Public Class FrmMCEditPropertyDef
             Catch ex As Exception
             End Try
 
+            ' Mono binds the grids only when the form's BindingContext is first asked for, which inside
+            ' Sort changes the rows it is going through: give the form its context first.
+            Me.BindingContext = New BindingContext()
             Me.DataGridProperties.Sort(Me.DataGridProperties.Columns("proporder"), ListSortDirection.Ascending)
 
             Setupform()

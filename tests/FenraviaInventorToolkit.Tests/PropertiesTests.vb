@@ -22,9 +22,11 @@ Public Class PropertiesTests
         Return doc.PropertySets.Item("User Defined Properties").Item(name).Value
     End Function
 
-    ''' <summary>The settings dialog's tab of that title.</summary>
+    ''' <summary>The dialog's tab of that title, brought to the front as the user does.</summary>
     Private Shared Function Page(f As Form, title As String) As TabPage
-        Return Host.FindControls(Of TabPage)(f).First(Function(p) p.Text = title)
+        Dim tab = Host.FindControls(Of TabPage)(f).First(Function(p) p.Text = title)
+        CType(tab.Parent, TabControl).SelectedTab = tab
+        Return tab
     End Function
 
     <Fact>
@@ -116,6 +118,37 @@ Public Class PropertiesTests
 
             Assert.True(stillOpen)
             Assert.Equal("BR-101", part.PropertySets.Item("Design Tracking Properties").Item("Part Number").Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EditorAddsAListIgnoresAListNameTakenAndWritesTheFileItLoaded()
+        Using host As New Host()
+            NewPart(host)
+            host.Answer(Sub(f)
+                            Host.FindControls(Of Button)(Page(f, "Set Properties")).First(Function(b) b.Text = "Edit...").PerformClick()
+                            Host.ClickButton(f, "OK")
+                        End Sub)
+            host.Answer(Sub(editor)
+                            Page(editor, "Lists")
+                            Host.ClickButton(editor, "Add New List")
+                            Host.ClickButton(editor, "Add New List")
+                            Host.ClickButton(editor, "OK")
+                        End Sub)
+            For Each name In {"Colours", "Finishes"}
+                host.Answer(Sub(input)
+                                Host.FindControls(Of TextBox)(input).Single().Text = name
+                                Host.ClickButton(input, "OK")
+                            End Sub)
+            Next
+            host.Click("SettingsCommand")
+
+            Dim written As New PropertyDef()
+            written.ReadXml(Path.Combine(host.Folder, "PropertyDef.xml"))
+            Dim lists = written.Tables("ListTables").Rows
+            Assert.Equal(2, lists.Count)
+            Assert.Equal("Colours", lists(1)("ListName"))
+            Assert.Equal(4, written.Tables("Property").Rows.Count)
         End Using
     End Sub
 
