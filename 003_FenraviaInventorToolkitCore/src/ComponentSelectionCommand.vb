@@ -3,17 +3,15 @@ Imports Fenravia.InventorToolkit.Base
 Imports Fenravia.InventorToolkit.Base.Interaction
 
 ''' <summary>
-''' The one-component selection shared by the assembly commands that work on a single occurrence
-''' (CopyAndReplaceComponentCommand, CopyWithConstraintsSelectionCommand): the pre-selected
-''' occurrence, an interactive pick through the base's selection events, and the Cancel button
-''' (m_CancelCmd) that the pick's context menu offers.
+''' The one-component selection of CopyAndReplaceComponentCommand: the pre-selected occurrence, an
+''' interactive pick through the base's selection events (ComponentSelection, which
+''' CopyWithConstraintsSelectionCommand uses too), and the Cancel button (m_CancelCmd) that the
+''' pick's context menu offers.
 ''' </summary>
 Public MustInherit Class ComponentSelectionCommand
     Inherits CustomCommand
 
     Private Const CancelCmdName As String = "Fenravia.InventorToolkit.Core.CancelSelection"
-    Private m_pickedOccurrence As ComponentOccurrence
-    Private m_pickEnded As Boolean
 
     ''' <summary>
     ''' Lets the user pick one occurrence of the active assembly.
@@ -28,40 +26,19 @@ Public MustInherit Class ComponentSelectionCommand
                 m_CancelCmd = m_application.CommandManager.ControlDefinitions.AddButtonDefinition("Cancel", CancelCmdName, CommandTypesEnum.kQueryOnlyCmdType)
             End Try
         End If
-        m_pickedOccurrence = Nothing
-        m_pickEnded = False
         SubscribeToEvent(InteractionTypeEnum.Selection)
-        m_selectEvents.AddSelectionFilter(SelectionFilterEnum.kAssemblyOccurrenceFilter)
-        m_selectEvents.SingleSelectEnabled = True
-        m_interactionEvents.StatusBarText = "Select a component"
         AddHandler m_application.CommandManager.UserInputEvents.OnContextMenu, AddressOf OnContextMenu
-        AddHandler m_interactionEvents.OnTerminate, AddressOf OnPickEnded
         AddHandler m_CancelCmd.OnExecute, AddressOf OnCancelSelection
         Try
             StartCommand()
-            m_interactionEvents.Start()
-            ' The pick is modal for the command: wait until the user picks, presses Esc or cancels.
-            Do Until m_pickEnded
-                System.Windows.Forms.Application.DoEvents()
-                System.Threading.Thread.Sleep(10)
-            Loop
+            ' The pick is modal for the command: it waits until the user picks, presses Esc or cancels.
+            Return ComponentSelection.SelectComponentOccurrence(m_interactionEvents)
         Finally
             RemoveHandler m_CancelCmd.OnExecute, AddressOf OnCancelSelection
             RemoveHandler m_application.CommandManager.UserInputEvents.OnContextMenu, AddressOf OnContextMenu
             StopCommand()
         End Try
-        Return m_pickedOccurrence
     End Function
-
-    Public Overrides Sub OnSelect(ByVal justSelectedEntities As ObjectsEnumerator, ByVal selectionDevice As SelectionDeviceEnum,
-                                  ByVal modelPosition As Point, ByVal viewPosition As Point2d, ByVal view As View)
-        m_pickedOccurrence = TryCast(justSelectedEntities.Item(1), ComponentOccurrence)
-        m_interactionEvents.Stop()
-    End Sub
-
-    Private Sub OnPickEnded()
-        m_pickEnded = True
-    End Sub
 
     ''' <summary>
     ''' Return Pre-Selected Occurrence if one exists
