@@ -187,7 +187,6 @@ namespace Microsoft.Office.Interop.Excel
             }
         }
 
-        public object Value2 { get => Value; set => Value = value; }
         public string Text => sheet.Cell(row1, col1).GetFormattedString();
 
         /// <summary>Excel's value of a cell: Nothing when empty, Double for numbers, String for text.</summary>

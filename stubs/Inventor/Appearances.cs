@@ -66,7 +66,6 @@ namespace Inventor
         public string DisplayName { get; set; }
         public AssetTypeEnum AssetType { get; }
         public object Parent { get; }
-        public bool IsReadOnly => Parent is AssetLibrary;
 
         /// <summary>Copies the asset into the document's Assets and returns the copy.</summary>
         public Asset CopyTo(object document, bool replaceExisting = false)

@@ -50,7 +50,6 @@ namespace Inventor
 
         /// <summary>The document in the front window.</summary>
         public Document ActiveDocument => activeDocument;
-        public DocumentTypeEnum ActiveDocumentType => activeDocument == null ? DocumentTypeEnum.kNoDocument : activeDocument.DocumentType;
 
         /// <summary>The object being edited: the active document, or the part edited in place inside it.</summary>
         public object ActiveEditObject => activeEditObject ?? activeDocument;
@@ -140,16 +139,6 @@ namespace Inventor
 
         /// <summary>The open document of that name, opened invisibly from disk when needed.</summary>
         internal Document Resolve(string fullDocumentName) => Find(fullDocumentName) ?? Open(fullDocumentName, false);
-
-        public DocumentsEnumerator VisibleDocuments
-        {
-            get { var e = new DocumentsEnumerator(); foreach (Document d in items) if (d.Visible) e.AddItem(d); return e; }
-        }
-
-        public void CloseAll(bool unreferencedOnly = false)
-        {
-            foreach (Document d in items.ToArray()) d.Close(true);
-        }
 
         internal void Remove(Document d) => RemoveItem(d);
         protected override string NameOf(Document item) => item.FullFileName;

@@ -177,7 +177,6 @@ namespace Inventor
         }
 
         public int ItemQuantity => occurrences.Count;
-        public string TotalQuantity => occurrences.Count.ToString();
         public BOMStructureEnum BOMStructure => definition.BOMStructure;
         public bool Merged => false;
         public bool Promoted => occurrences.Exists(o => o is ComponentOccurrenceProxy) && !child;

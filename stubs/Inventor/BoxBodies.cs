@@ -92,7 +92,6 @@ namespace Inventor
 
         /// <summary>Nothing until the part is unfolded.</summary>
         public FlatPattern FlatPattern => flatPattern;
-        public bool HasFlatPattern => flatPattern != null;
 
         /// <summary>The sheet's thickness: the box body's smallest size (cm); the sheet-metal style's 1 mm before there is a body.</summary>
         public Parameter Thickness => new Parameter("Thickness", SurfaceBodies.Count == 0 ? 0.1 : SheetSizes()[2]);

@@ -92,7 +92,6 @@ namespace Inventor
 
         public SelectEvents SelectEvents { get; }
         public string StatusBarText { get; set; } = "";
-        public bool InteractionDisabled { get; set; }
         public bool Running { get; private set; }
         public CursorTypeEnum Cursor { get; private set; }
         public event InteractionEventsSink_OnTerminateEventHandler OnTerminate;
@@ -133,7 +132,6 @@ namespace Inventor
 
         public List<SelectionFilterEnum> Filters { get; } = new List<SelectionFilterEnum>();
         public bool SingleSelectEnabled { get; set; }
-        public bool WindowSelectEnabled { get; set; }
         public ObjectsEnumerator SelectedEntities { get; private set; } = new ObjectsEnumerator();
 
         public event SelectEventsSink_OnPreSelectEventHandler OnPreSelect;
@@ -180,30 +178,15 @@ namespace Inventor
         }
 
         internal void RaiseOpen(_Document doc, string name, EventTimingEnum timing, NameValueMap context)
-        {
-            if (OnOpenDocument == null) return;
-            foreach (ApplicationEventsSink_OnOpenDocumentEventHandler h in OnOpenDocument.GetInvocationList())
-                h(doc, name, timing, context, out HandlingCodeEnum _);
-        }
+            => OnOpenDocument?.Invoke(doc, name, timing, context, out HandlingCodeEnum _);
 
         internal void RaiseClose(_Document doc, string name, EventTimingEnum timing, NameValueMap context)
-        {
-            if (OnCloseDocument == null) return;
-            foreach (ApplicationEventsSink_OnCloseDocumentEventHandler h in OnCloseDocument.GetInvocationList())
-                h(doc, name, timing, context, out HandlingCodeEnum _);
-        }
+            => OnCloseDocument?.Invoke(doc, name, timing, context, out HandlingCodeEnum _);
     }
 
     public partial class FileUIEvents : InventorObject
     {
         public event FileUIEventsSink_OnPopulateFileMetadataEventHandler OnPopulateFileMetadata;
-
-        internal void RaisePopulateFileMetadata(ObjectsEnumerator objects, string formulae, NameValueMap context)
-        {
-            if (OnPopulateFileMetadata == null) return;
-            foreach (FileUIEventsSink_OnPopulateFileMetadataEventHandler h in OnPopulateFileMetadata.GetInvocationList())
-                h(objects, formulae, context, out HandlingCodeEnum _);
-        }
     }
 
     public partial class View : InventorObject

@@ -69,7 +69,6 @@ namespace Inventor
             }
         }
 
-        public object get_Item(object index) => this[index];
         public void Add(string name, object value) => pairs.Add(new KeyValuePair<string, object>(name, value));
         public string Name(int index) => pairs[index - 1].Key;
         public void Remove(object index) => pairs.RemoveAt(Find(index));
@@ -98,7 +97,6 @@ namespace Inventor
         public void Add(object item) => items.Add(item);
         public void Clear() => items.Clear();
         public void Remove(int index) => items.RemoveAt(index - 1);
-        public void RemoveByObject(object item) => items.Remove(item);
     }
 
     [Serializable]

@@ -26,7 +26,6 @@ namespace Inventor
         public int FileSaveCounter { get; internal set; }
         public bool Dirty { get; set; }
         public bool Visible { get; set; } = true;
-        public bool ReservedForWriteByMe => true;
         public bool IsModifiable => true;
         public PropertySets PropertySets { get; internal set; } = new PropertySets();
         public SelectSet SelectSet { get; } = new SelectSet();
@@ -46,8 +45,6 @@ namespace Inventor
                 displayName = value; displayNameOverridden = true;
             }
         }
-
-        public bool DisplayNameOverridden => displayNameOverridden;
 
         internal void Attach(Application application) { app = application; OnAttach(); }
         protected virtual void OnAttach() { }
@@ -228,9 +225,6 @@ namespace Inventor
         public bool UserWorkAxes { get; set; } = true;
         public bool OriginWorkPoints { get; set; } = true;
         public bool UserWorkPoints { get; set; } = true;
-        public bool ConstructionSurfaces { get; set; } = true;
-        public bool SketchDimensions { get; set; } = true;
-        public bool AllWorkFeatures { get; set; } = true;
     }
 
     public partial class SelectSet : InvCollection<object>

@@ -65,9 +65,7 @@ namespace Inventor
         public string InitialDirectory { get; set; } = "";
         public string FileName { get; set; } = "";
         public bool CancelError { get; set; }
-        public bool MultiSelectEnabled { get; set; }
         public bool OptionsEnabled { get; set; }
-        public bool InsertMode { get; set; }
         public bool SuppressResolutionWarnings { get; set; }
 
         public void ShowOpen() => Answer();

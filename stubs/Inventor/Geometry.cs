@@ -30,8 +30,6 @@ namespace Inventor
             X = x; Y = y; Z = z;
         }
         public bool IsEqualTo(Point p, double tolerance = 1e-8) => DistanceTo(p) <= tolerance;
-        public void PutPointData(ref double[] coords) { X = coords[0]; Y = coords[1]; Z = coords[2]; }
-        public void GetPointData(ref double[] coords) { coords = new[] { X, Y, Z }; }
     }
 
     public partial class Point2d : InventorObject
@@ -51,12 +49,9 @@ namespace Inventor
         public double DotProduct(Vector v) => X * v.X + Y * v.Y + Z * v.Z;
         public Vector CrossProduct(Vector v) => new Vector(Y * v.Z - Z * v.Y, Z * v.X - X * v.Z, X * v.Y - Y * v.X);
         public void ScaleBy(double f) { X *= f; Y *= f; Z *= f; }
-        public void AddVector(Vector v) { X += v.X; Y += v.Y; Z += v.Z; }
-        public void SubtractVector(Vector v) { X -= v.X; Y -= v.Y; Z -= v.Z; }
         public void Normalize() { double l = Length; if (l > 0) ScaleBy(1 / l); }
         public Vector Copy() => new Vector(X, Y, Z);
         public UnitVector AsUnitVector() => new UnitVector(X, Y, Z);
-        public double AngleTo(Vector v) => Math.Acos(Math.Max(-1, Math.Min(1, DotProduct(v) / (Length * v.Length))));
         public bool IsParallelTo(Vector v, double tolerance = 1e-8) => CrossProduct(v).Length <= tolerance * Length * v.Length;
         public bool IsPerpendicularTo(Vector v, double tolerance = 1e-8) => Math.Abs(DotProduct(v)) <= tolerance * Length * v.Length;
         public void TransformBy(Matrix m)
@@ -80,9 +75,6 @@ namespace Inventor
         private readonly double[,] c = new double[4, 4];
         public Matrix() { SetToIdentity(); }
         public double Cell(int row, int col) => c[row - 1, col - 1];
-        public double get_Cell(int row, int col) => c[row - 1, col - 1];
-        public void set_Cell(int row, int col, double value) => c[row - 1, col - 1] = value;
-        public void SetCell(int row, int col, double value) => c[row - 1, col - 1] = value;
         public void SetToIdentity() { for (int i = 0; i < 4; i++) for (int j = 0; j < 4; j++) c[i, j] = i == j ? 1 : 0; }
         public Vector Translation
         {
@@ -91,7 +83,6 @@ namespace Inventor
         }
         public void SetTranslation(Vector v, bool resetRotation = false) { if (resetRotation) SetToIdentity(); Translation = v; }
         public void PreMultiplyBy(Matrix m) => Assign(Multiply(m, this));
-        public void PostMultiplyBy(Matrix m) => Assign(Multiply(this, m));
         public Matrix Copy() { var m = new Matrix(); m.Assign(this); return m; }
         public void Invert()
         {

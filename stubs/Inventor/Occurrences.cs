@@ -34,13 +34,6 @@ namespace Inventor
             return AddItem(occ);
         }
 
-        public ComponentOccurrence AddByComponentDefinition(ComponentDefinition definition, Matrix position)
-        {
-            Document d = definition.Doc;
-            if (d.FullFileName == "") throw new InvalidOperationException("The component must be saved first");
-            return Add(d.FullFileName, position);
-        }
-
         internal void Remove(ComponentOccurrence occ) => RemoveItem(occ);
     }
 

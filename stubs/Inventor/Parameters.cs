@@ -70,13 +70,6 @@ namespace Inventor
             Undo.Record(() => items.Remove(p));
             return AddItem(p);
         }
-
-        public Parameter AddByExpression(string name, string expression, object unitsSpecifier)
-        {
-            double d;
-            object value = double.TryParse(expression, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, out d) ? (object)d : expression;
-            return AddByValue(name, value, unitsSpecifier);
-        }
     }
 
     public partial class Parameter : InventorObject
@@ -95,7 +88,6 @@ namespace Inventor
         }
 
         public double ModelValue => Convert.ToDouble(value);
-        public double _Value { get => Convert.ToDouble(value); set => Value = value; }
         public string Expression { get => Convert.ToString(value, System.Globalization.CultureInfo.InvariantCulture); set => Value = value; }
     }
 }

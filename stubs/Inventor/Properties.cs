@@ -78,8 +78,6 @@ namespace Inventor
             throw new ArgumentException("No property with id " + propId);
         }
 
-        public Property get_ItemByPropId(int propId) => ItemByPropId(propId);
-
         internal void Remove(Property p) => RemoveItem(p);
     }
 

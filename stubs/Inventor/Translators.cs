@@ -13,7 +13,6 @@ using System.Linq;
 namespace Inventor
 {
     public enum IOMechanismEnum { kFileBrowseIOMechanism = 13059, kDataDropIOMechanism = 13060, kUnspecifiedIOMechanism = 13061 }
-    public enum ApplicationAddInTypeEnum { kTranslationApplicationAddIn = 25089, kStandardApplicationAddIn = 25090 }
     public enum PrintRangeEnum { kPrintCurrentSheet = 14081, kPrintAllSheets = 14082, kPrintSheetRange = 14083 }
 
     public partial class Application
@@ -51,7 +50,6 @@ namespace Inventor
         public string ClientId { get; protected set; }
         public string DisplayName { get; protected set; }
         public bool Activated { get; private set; }
-        public virtual ApplicationAddInTypeEnum AddInType => ApplicationAddInTypeEnum.kStandardApplicationAddIn;
         public void Activate() => Activated = true;
         public void Deactivate() => Activated = false;
     }
@@ -64,7 +62,6 @@ namespace Inventor
             ClientId = clientId; DisplayName = displayName; this.format = format;
         }
 
-        public override ApplicationAddInTypeEnum AddInType => ApplicationAddInTypeEnum.kTranslationApplicationAddIn;
 
         /// <summary>Every translator here takes options for a document.</summary>
         public bool HasSaveCopyAsOptions(object SourceObject, TranslationContext Context, NameValueMap DefaultOptions) => SourceObject is Document;

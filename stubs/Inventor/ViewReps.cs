@@ -167,7 +167,6 @@ namespace Inventor
         }
 
         public void HideAll() => SetAll(false);
-        public void ShowAll() => SetAll(true);
 
         private void SetAll(bool visible)
         {

@@ -8,7 +8,6 @@ namespace Inventor
     public partial class TransientGeometry
     {
         public Plane CreatePlane(Point rootPoint, Vector normal) => new Plane(rootPoint.Copy(), new UnitVector(normal.X, normal.Y, normal.Z));
-        public Line CreateLine(Point rootPoint, Vector direction) => new Line(rootPoint.Copy(), direction.Copy());
     }
 
     public partial class Plane : InventorObject
