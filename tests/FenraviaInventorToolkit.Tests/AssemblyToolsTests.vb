@@ -177,9 +177,7 @@ Public Class AssemblyToolsTests
             Assert.True(asm.ObjectVisibility.OriginWorkPlanes)
             For Each occ In {occA, occB}
                 For Each feature As Object In occ.Definition.WorkPlanes.Cast(Of Object)().Concat(occ.Definition.WorkAxes.Cast(Of Object)())
-                    Dim proxy As Object = Nothing
-                    occ.CreateGeometryProxy(feature, proxy)
-                    Assert.Equal(occ Is occA, CBool(proxy.Visible))
+                    Assert.Equal(occ Is occA, CBool(Host.Proxy(occ, feature).Visible))
                     Assert.False(feature.Visible)
                 Next
             Next

@@ -12,12 +12,6 @@ Public Class ConstraintToolsTests
         Return part
     End Function
 
-    Private Shared Function Proxy(occ As ComponentOccurrence, native As Object) As Object
-        Dim result As Object = Nothing
-        occ.CreateGeometryProxy(native, result)
-        Return result
-    End Function
-
     Private Shared Function P(x As Double, y As Double, z As Double) As Point
         Return New Point(x, y, z)
     End Function
@@ -35,12 +29,12 @@ Public Class ConstraintToolsTests
             Dim defn = asm.ComponentDefinition
             Dim b = defn.Occurrences.Add(basePart.FullFileName, Nothing)
             Dim p1 = defn.Occurrences.Add(pin.FullFileName, Nothing)
-            defn.Constraints.AddMateConstraint(Proxy(b, bp(3)), Proxy(p1, pp(3)), 0.5)
-            defn.Constraints.AddFlushConstraint(Proxy(p1, pp(1)), Proxy(b, bp(1)), 1.0)
-            defn.Constraints.AddAngleConstraint(Proxy(b, bp(2)), Proxy(p1, pp(2)), 0.3, AngleConstraintSolutionTypeEnum.kUndirectedSolution)
+            defn.Constraints.AddMateConstraint(Host.Proxy(b, bp(3)), Host.Proxy(p1, pp(3)), 0.5)
+            defn.Constraints.AddFlushConstraint(Host.Proxy(p1, pp(1)), Host.Proxy(b, bp(1)), 1.0)
+            defn.Constraints.AddAngleConstraint(Host.Proxy(b, bp(2)), Host.Proxy(p1, pp(2)), 0.3, AngleConstraintSolutionTypeEnum.kUndirectedSolution)
             asm.SelectSet.Select(p1)
             For i = 1 To 3
-                host.App.CommandManager.Picks.Enqueue(Proxy(b, bp(i)))   ' the partner of each constraint
+                host.App.CommandManager.Picks.Enqueue(Host.Proxy(b, bp(i)))   ' the partner of each constraint
             Next
 
             host.Click("CopyWithConstraintsSelectionCommand")
@@ -49,14 +43,14 @@ Public Class ConstraintToolsTests
             Assert.Equal(pin.FullFileName, copy.ReferencedFileName)
             Assert.Equal(6, defn.Constraints.Count)
             Dim mate As MateConstraint = defn.Constraints(4)
-            Assert.Same(Proxy(b, bp(1)), mate.EntityOne)
-            Assert.Same(Proxy(copy, pp(3)), mate.EntityTwo)
+            Assert.Same(Host.Proxy(b, bp(1)), mate.EntityOne)
+            Assert.Same(Host.Proxy(copy, pp(3)), mate.EntityTwo)
             Assert.Equal(0.5, mate.Offset.Value)
             Dim flush As FlushConstraint = defn.Constraints(5)
-            Assert.Same(Proxy(copy, pp(1)), flush.EntityTwo)
+            Assert.Same(Host.Proxy(copy, pp(1)), flush.EntityTwo)
             Assert.Equal(1.0, flush.Offset.Value)
             Dim angle As AngleConstraint = defn.Constraints(6)
-            Assert.Same(Proxy(b, bp(3)), angle.EntityOne)
+            Assert.Same(Host.Proxy(b, bp(3)), angle.EntityOne)
             Assert.Equal(0.3, angle.Angle.Value)
             Assert.Equal(AngleConstraintSolutionTypeEnum.kDirectedSolution, angle.SolutionType)
             Dim t = host.App.TransactionManager.Ended.Last()
@@ -95,7 +89,7 @@ Public Class ConstraintToolsTests
     Private Shared Sub PickFaces(host As Host, asm As AssemblyDocument, block As PartDocument, ParamArray occAndFace As Integer())
         Dim faces = block.ComponentDefinition.WorkSurfaces(1).SurfaceBodies(1).Faces
         For i = 0 To occAndFace.Length - 1 Step 2
-            host.App.CommandManager.Picks.Enqueue(Proxy(asm.ComponentDefinition.Occurrences(occAndFace(i)), faces(occAndFace(i + 1))))
+            host.App.CommandManager.Picks.Enqueue(Host.Proxy(asm.ComponentDefinition.Occurrences(occAndFace(i)), faces(occAndFace(i + 1))))
         Next
     End Sub
 
@@ -114,8 +108,8 @@ Public Class ConstraintToolsTests
             Assert.Equal(1.0, planes(4).Plane.RootPoint.X, 9)
             Dim occs = asm.ComponentDefinition.Occurrences
             Dim mate As MateConstraint = asm.ComponentDefinition.Constraints(1)
-            Assert.Same(Proxy(occs(1), planes(4)), mate.EntityOne)
-            Assert.Same(Proxy(occs(2), planes(5)), mate.EntityTwo)
+            Assert.Same(Host.Proxy(occs(1), planes(4)), mate.EntityOne)
+            Assert.Same(Host.Proxy(occs(2), planes(5)), mate.EntityTwo)
             Assert.Equal(0.0, mate.Offset.Value)
             Assert.Equal({"Would you like to flip the constraint?"}, host.Messages)
             Dim t = host.App.TransactionManager.Ended.Last()

@@ -33,16 +33,12 @@ Public Class ExportTests
         Return doc
     End Function
 
-    Private Shared Function Find(Of T As Control)(parent As Control, name As String) As T
-        Return CType(parent.Controls.Find(name, True)(0), T)
-    End Function
-
     ''' <summary>The user opens the toolkit settings, clicks an export's Configure button on the Export panel, sets its options form and clicks OK on both.</summary>
     Private Shared Sub Configure(host As Host, button As String, fill As Action(Of Form))
         host.Answer(Sub(settings)
                         Dim panel = Host.FindControls(Of UserControl)(settings).First(Function(c) c.GetType().Name = "ExportOptionsSub")
                         Host.FindControls(Of TabControl)(settings)(0).SelectedTab = CType(panel.Parent, TabPage)
-                        Find(Of Button)(panel, button).PerformClick()
+                        Host.FindControl(Of Button)(panel, button).PerformClick()
                         Host.ClickButton(settings, "OK")
                     End Sub)
         host.Answer(Sub(f)
@@ -69,7 +65,7 @@ Public Class ExportTests
             Dim doc = NewDocument(host, kind, "Bracket")
             Configure(host, button, Sub(f)
                                         If control = "" Then Return
-                                        Dim c = Find(Of Control)(f, control)
+                                        Dim c = Host.FindControl(Of Control)(f, control)
                                         If TypeOf c Is CheckBox Then CType(c, CheckBox).Checked = True Else CType(c, ComboBox).SelectedItem = value
                                     End Sub)
             host.Click(command)
@@ -91,10 +87,10 @@ Public Class ExportTests
             NewDocument(host, "idw", "Bracket")
             Dim outFolder = Path.Combine(host.Folder, "out")
             Configure(host, "ButtonOptionsDWF", Sub(f)
-                                                    Find(Of RadioButton)(f, "RadioButtonFixedFolder").Checked = True
-                                                    Find(Of TextBox)(f, "txtFixedFolder").Text = outFolder
-                                                    Find(Of RadioButton)(f, "RadioButtonFileNameBuildFromiProperties").Checked = True
-                                                    Find(Of TextBox)(f, "TextBoxFileNameBuildFromProperties").Text = "<Part Number>_Rev<Revision Number>"
+                                                    Host.FindControl(Of RadioButton)(f, "RadioButtonFixedFolder").Checked = True
+                                                    Host.FindControl(Of TextBox)(f, "txtFixedFolder").Text = outFolder
+                                                    Host.FindControl(Of RadioButton)(f, "RadioButtonFileNameBuildFromiProperties").Checked = True
+                                                    Host.FindControl(Of TextBox)(f, "TextBoxFileNameBuildFromProperties").Text = "<Part Number>_Rev<Revision Number>"
                                                 End Sub)
             host.Click("AutoPDFCommand")
 
@@ -146,8 +142,8 @@ Public Class ExportTests
         Using host = NewHost()
             Configure(host, "ButtonOptionsSAT", Sub(f)
                                                     host.Answer("OK")
-                                                    Find(Of RadioButton)(f, "RadioButtonFileNameBuildFromiProperties").Checked = True
-                                                    Find(Of TextBox)(f, "TextBoxFileNameBuildFromProperties").Text = "<Part Number>?"
+                                                    Host.FindControl(Of RadioButton)(f, "RadioButtonFileNameBuildFromiProperties").Checked = True
+                                                    Host.FindControl(Of TextBox)(f, "TextBoxFileNameBuildFromProperties").Text = "<Part Number>?"
                                                 End Sub)
 
             Assert.Contains("Invalid character(s)......", host.Messages)
@@ -163,9 +159,9 @@ Public Class ExportTests
             host.Click("SaveAsImageCommand")
             Dim form = System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Single(Function(f) f.GetType().Name = "SaveAsImageForm")
             Dim image = Path.Combine(host.Folder, "view.png")
-            Find(Of TextBox)(form, "TextBoxFileName").Text = image
-            Find(Of NumericUpDown)(form, "NumericUpDownWidth").Value = 320
-            Find(Of NumericUpDown)(form, "NumericUpDownHeight").Value = 200
+            Host.FindControl(Of TextBox)(form, "TextBoxFileName").Text = image
+            Host.FindControl(Of NumericUpDown)(form, "NumericUpDownWidth").Value = 320
+            Host.FindControl(Of NumericUpDown)(form, "NumericUpDownHeight").Value = 200
             Host.ClickButton(form, "Save")
             form.Close()
 

@@ -66,6 +66,18 @@ Public Class Host
         b.PerformClick()
     End Sub
 
+    ''' <summary>The control of that name and type below parent.</summary>
+    Public Shared Function FindControl(Of T As Control)(parent As Control, name As String) As T
+        Return FindControls(Of T)(parent).First(Function(c) c.Name = name)
+    End Function
+
+    ''' <summary>The proxy of a native object in the occurrence's context (the one the user picks there).</summary>
+    Public Shared Function Proxy(occ As Inventor.ComponentOccurrence, native As Object) As Object
+        Dim result As Object = Nothing
+        occ.CreateGeometryProxy(native, result)
+        Return result
+    End Function
+
     Public Shared Function FindControls(Of T As Control)(parent As Control) As List(Of T)
         Dim found As New List(Of T)
         For Each c As Control In parent.Controls

@@ -31,10 +31,6 @@ Public Class ICopyTests
         Host.ClickButton(f, "Open")
     End Sub
 
-    Private Shared Function Field(Of T As Control)(f As Form, name As String) As T
-        Return Host.FindControls(Of T)(f).First(Function(c) c.Name = name)
-    End Function
-
     <Fact>
     Public Sub ExcelLinkAddsMovesAndThenMatchesTheSheet()
         Using host As New Host()
@@ -63,11 +59,11 @@ Public Class ICopyTests
 
             host.Answer(Sub(f)
                             Host.ClickButton(f, "Browse")
-                            Field(Of TextBox)(f, "TextBoxStartCellForXYZ").Text = "B2"
-                            Field(Of TextBox)(f, "TextBoxNameColumns").Text = "1"
-                            Field(Of RadioButton)(f, "RadioButtonAddFromExcel").Checked = True
+                            Host.FindControl(Of TextBox)(f, "TextBoxStartCellForXYZ").Text = "B2"
+                            Host.FindControl(Of TextBox)(f, "TextBoxNameColumns").Text = "1"
+                            Host.FindControl(Of RadioButton)(f, "RadioButtonAddFromExcel").Checked = True
                             Host.ClickButton(f, "Generate")
-                            Field(Of RadioButton)(f, "RadioButtonMatchExcel").Checked = True
+                            Host.FindControl(Of RadioButton)(f, "RadioButtonMatchExcel").Checked = True
                             Host.ClickButton(f, "Generate")
                             Host.ClickButton(f, "Cancel")
                         End Sub)
@@ -92,7 +88,7 @@ Public Class ICopyTests
             part.SaveAs(Path.Combine(host.Folder, "Plate.ipt"), False)
             Dim box As TextBox = Nothing
             host.Answer(Sub(f)
-                            box = Field(Of TextBox)(f, "TextBoxStartCellForXYZ")
+                            box = Host.FindControl(Of TextBox)(f, "TextBoxStartCellForXYZ")
                             box.Text = "A"
                             box.Text = "AA"
                             Host.ClickButton(f, "Cancel")
@@ -143,9 +139,9 @@ Public Class ICopyTests
         host.Answer("OK")
         host.Answer("OK")
         host.Answer(Sub(f)
-                        Field(Of TextBox)(f, "TextBoxFolderBaseName").Text = "Bay"
-                        Field(Of TextBox)(f, "TextBoxProjectNo").Text = "007"
-                        Field(Of TextBox)(f, "TextBoxFileSuffix").Text = "A"
+                        Host.FindControl(Of TextBox)(f, "TextBoxFolderBaseName").Text = "Bay"
+                        Host.FindControl(Of TextBox)(f, "TextBoxProjectNo").Text = "007"
+                        Host.FindControl(Of TextBox)(f, "TextBoxFileSuffix").Text = "A"
                         Host.ClickButton(f, "OK")
                     End Sub)
         ' The template's three points are picked in its own layout part, then Esc.
@@ -159,9 +155,7 @@ Public Class ICopyTests
     ''' <summary>Queues picks of the grid's points through its occurrence; Nothing is Esc.</summary>
     Private Shared Sub Pick(host As Host, grid As ComponentOccurrence, ParamArray names As String())
         For Each n In names
-            Dim picked As Object = Nothing
-            If n IsNot Nothing Then grid.CreateGeometryProxy(grid.Definition.WorkPoints(n), picked)
-            host.App.CommandManager.Picks.Enqueue(picked)
+            host.App.CommandManager.Picks.Enqueue(If(n Is Nothing, Nothing, Host.Proxy(grid, grid.Definition.WorkPoints(n))))
         Next
     End Sub
 

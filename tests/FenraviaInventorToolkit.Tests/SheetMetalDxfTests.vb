@@ -27,7 +27,7 @@ Public Class SheetMetalDxfTests
 
     ''' <summary>The control of that name, its tab brought to the front.</summary>
     Private Shared Function Ctl(Of T As Control)(f As Form, name As String) As T
-        Dim c As T = Host.FindControls(Of T)(f).First(Function(x) x.Name = name)
+        Dim c As T = Host.FindControl(Of T)(f, name)
         Dim page = TryCast(c.Parent, TabPage)
         If page IsNot Nothing Then CType(page.Parent, TabControl).SelectedTab = page
         Return c

@@ -52,9 +52,7 @@ Public Class SketchVisibilityTests
                 s.Visible = False
             Next
 
-            Dim proxy As Object = Nothing
-            occ.CreateGeometryProxy(defn.Sketches(1), proxy)
-            host.App.CommandManager.Picks.Enqueue(proxy)
+            host.App.CommandManager.Picks.Enqueue(Host.Proxy(occ, defn.Sketches(1)))
             host.App.CommandManager.Picks.Enqueue(New Object())   ' not a sketch: the user is told
             host.Answer("No")   ' keep the assembly's settings as they were
             host.Answer("OK")

@@ -37,12 +37,8 @@ Public Class ViewRepsTests
         Return asm
     End Function
 
-    Private Shared Function Ctl(Of T As Control)(f As Control, name As String) As T
-        Return Host.FindControls(Of T)(f).First(Function(c) c.Name = name)
-    End Function
-
     Private Shared Sub Click(f As Control, name As String)
-        Ctl(Of Button)(f, name).PerformClick()
+        Host.FindControl(Of Button)(f, name).PerformClick()
     End Sub
 
     ''' <summary>Lets the forms run until the update overlay has done its work and closed.</summary>
@@ -65,9 +61,9 @@ Public Class ViewRepsTests
     End Function
 
     Private Shared Sub AddSingleRule(f As Form, prop As String, test As String, value As String)
-        Ctl(Of ComboBox)(f, "ComboProperty1").SelectedItem = prop
-        Ctl(Of ComboBox)(f, "ComboContBegins1").SelectedItem = test
-        Ctl(Of TextBox)(f, "TextValueEntry1").Text = value
+        Host.FindControl(Of ComboBox)(f, "ComboProperty1").SelectedItem = prop
+        Host.FindControl(Of ComboBox)(f, "ComboContBegins1").SelectedItem = test
+        Host.FindControl(Of TextBox)(f, "TextValueEntry1").Text = value
         Click(f, "ButtonDoneLine1")
     End Sub
 
@@ -77,12 +73,12 @@ Public Class ViewRepsTests
             Dim asm = NewAssembly(host)
             Dim occs = asm.ComponentDefinition.Occurrences
             Dim f = OpenForm(host)
-            Dim grid = Ctl(Of DataGridView)(f, "DataGridView1")
+            Dim grid = Host.FindControl(Of DataGridView)(f, "DataGridView1")
 
             Click(f, "ButtonMainAddSingle")
             AddSingleRule(f, "Material", "Equals", "Steel")
             Click(f, "ButtonMainAddMultiple")
-            Ctl(Of ComboBox)(f, "ComboProperty1").SelectedItem = "Vendor"
+            Host.FindControl(Of ComboBox)(f, "ComboProperty1").SelectedItem = "Vendor"
             Click(f, "ButtonDoneLine1")
             Click(f, "ButtonMainAddBOM")
             Assert.Equal(3, grid.Rows.Count)
@@ -122,7 +118,7 @@ Public Class ViewRepsTests
 
             ' More Options stores the settings.
             host.Answer(Sub(o)
-                            Ctl(Of CheckBox)(o, "CheckBoxIncludeVirtual").Checked = True
+                            Host.FindControl(Of CheckBox)(o, "CheckBoxIncludeVirtual").Checked = True
                             Host.ClickButton(o, "OK")
                         End Sub)
             Click(f, "ButtonMoreOptions")
@@ -141,7 +137,7 @@ Public Class ViewRepsTests
             host.Answer("OK")
             AddSingleRule(f, "Material", "Equals", "Steel")
             Assert.Contains("This view rep already exists! - Please try again...", host.Messages)
-            Assert.Equal(1, Ctl(Of DataGridView)(f, "DataGridView1").Rows.Count)
+            Assert.Equal(1, Host.FindControl(Of DataGridView)(f, "DataGridView1").Rows.Count)
             host.Answer("Yes")   ' close, losing the ungenerated row
             Click(f, "ButtonCancel")
         End Using

@@ -37,11 +37,6 @@ Public Class VisibilityTests
         Return occ
     End Function
 
-    Private Shared Function Proxy(occ As ComponentOccurrence, native As Object) As Object
-        Dim p As Object = Nothing
-        occ.CreateGeometryProxy(native, p)
-        Return p
-    End Function
 
     <Fact>
     Public Sub WorkPlanesInPlaceKeepThePickedOneAndTellAWrongPick()
@@ -55,7 +50,7 @@ Public Class VisibilityTests
             Dim asm = CType(host.App.ActiveDocument, AssemblyDocument)
             asm.ObjectVisibility.UserWorkPlanes = False
             host.App.CommandManager.Picks.Enqueue(defn.Sketches(1))    ' not a plane
-            host.App.CommandManager.Picks.Enqueue(Proxy(occ, defn.WorkPlanes("Work Plane2")))
+            host.App.CommandManager.Picks.Enqueue(Host.Proxy(occ, defn.WorkPlanes("Work Plane2")))
             host.Answer("No")
             host.Answer("OK")
             host.Click("WorkplaneVisibilityOnCommand")
@@ -114,8 +109,8 @@ Public Class VisibilityTests
             Assert.False(defn.WorkSurfaces(1).Visible OrElse defn.WorkSurfaces(2).Visible)
 
             Dim occ = InPlace(host, part)
-            host.App.CommandManager.Picks.Enqueue(Proxy(occ, defn.SurfaceBodies(1).Faces(1)))   ' a solid's face
-            host.App.CommandManager.Picks.Enqueue(Proxy(occ, defn.WorkSurfaces(2).SurfaceBodies(1).Faces(3)))
+            host.App.CommandManager.Picks.Enqueue(Host.Proxy(occ, defn.SurfaceBodies(1).Faces(1)))   ' a solid's face
+            host.App.CommandManager.Picks.Enqueue(Host.Proxy(occ, defn.WorkSurfaces(2).SurfaceBodies(1).Faces(3)))
             host.Answer("OK")
             host.Click("SurfacesVisibilityOnCommand")
 
