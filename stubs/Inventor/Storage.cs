@@ -85,30 +85,35 @@ namespace Inventor
         {
             var names = new List<string>();
             var values = new List<object>();
-            foreach (FieldInfo f in Fields(o.GetType()))
+            foreach (KeyValuePair<string, FieldInfo> f in Fields(o.GetType()))
             {
-                names.Add(f.DeclaringType.FullName + "." + f.Name);
-                values.Add(encode(f.GetValue(o)));
+                names.Add(f.Key);
+                values.Add(encode(f.Value.GetValue(o)));
             }
             return new Rec { Type = o.GetType().AssemblyQualifiedName, Names = names.ToArray(), Values = values.ToArray() };
         }
 
         private static void Fill(object o, Rec rec, Func<object, object> decode)
         {
-            var byName = new Dictionary<string, FieldInfo>();
-            foreach (FieldInfo f in Fields(o.GetType())) byName[f.DeclaringType.FullName + "." + f.Name] = f;
+            Dictionary<string, FieldInfo> fields = Fields(o.GetType());
             for (int i = 0; i < rec.Names.Length; i++)
-                if (byName.TryGetValue(rec.Names[i], out FieldInfo f)) f.SetValue(o, decode(rec.Values[i]));
+                if (fields.TryGetValue(rec.Names[i], out FieldInfo f)) f.SetValue(o, decode(rec.Values[i]));
         }
 
-        private static IEnumerable<FieldInfo> Fields(Type t)
+        private static readonly Dictionary<Type, Dictionary<string, FieldInfo>> fieldsByType = new Dictionary<Type, Dictionary<string, FieldInfo>>();
+
+        /// <summary>The saved fields of a type by their declaring type's name and their own, worked out once per type.</summary>
+        private static Dictionary<string, FieldInfo> Fields(Type type)
         {
-            for (; t != null && t != typeof(object); t = t.BaseType)
+            if (fieldsByType.TryGetValue(type, out Dictionary<string, FieldInfo> fields)) return fields;
+            fields = new Dictionary<string, FieldInfo>();
+            for (Type t = type; t != null && t != typeof(object); t = t.BaseType)
                 foreach (FieldInfo f in t.GetFields(BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.DeclaredOnly))
                 {
                     if (f.IsNotSerialized || typeof(Delegate).IsAssignableFrom(f.FieldType) || f.FieldType == typeof(Application)) continue;
-                    yield return f;
+                    fields[t.FullName + "." + f.Name] = f;
                 }
+            return fieldsByType[type] = fields;
         }
 
         private sealed class IdentityComparer : IEqualityComparer<object>
