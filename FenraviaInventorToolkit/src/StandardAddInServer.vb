@@ -31,12 +31,6 @@ Public Class StandardAddInServer
     Private m_changeDefinitions As ChangeDefinitions
     Private m_commands As List(Of CustomCommand)
 
-    Public ReadOnly Property Commands As List(Of CustomCommand)
-        Get
-            Return m_commands
-        End Get
-    End Property
-
     Public Sub Activate(ByVal addInSiteObject As Inventor.ApplicationAddInSite, ByVal firstTime As Boolean) Implements Inventor.ApplicationAddInServer.Activate
         m_inventorApplication = addInSiteObject.Application
         m_changeDefinitions = m_inventorApplication.ChangeManager.Add(ClientId)

@@ -54,12 +54,6 @@ Public Class Host
         End If
     End Sub
 
-    Public Function PendingAnswers() As Integer
-        SyncLock m_answers
-            Return m_answers.Count
-        End SyncLock
-    End Function
-
     Public Shared Sub ClickButton(form As Form, text As String)
         Dim b As Button = FindControls(Of Button)(form).FirstOrDefault(Function(c) c.Text.Replace("&", "") = text)
         If b Is Nothing Then Throw New InvalidOperationException("No button " & text & " on " & form.Text)
