@@ -434,7 +434,7 @@ namespace Inventor
             double w = 0, x = 0, y = 0, z = 0;
             void Add(double v, Point c) { w += v; x += v * c.X; y += v * c.Y; z += v * c.Z; }
             if (definition is PartComponentDefinition part)
-                foreach (SurfaceBody b in part.SurfaceBodies) if (b.min != null) Add(b.Volume(0), b.Center);
+                foreach (SurfaceBody b in part.SurfaceBodies) { if (b.min != null) Add(b.Volume(0), b.Center); }
             else if (definition is AssemblyComponentDefinition asm)
                 foreach (ComponentOccurrence o in asm.Occurrences)
                 {

@@ -55,6 +55,23 @@ Public Class CoreViewTests
     End Sub
 
     <Fact>
+    Public Sub COGWorkpointOnAnAssemblyIsAtItsOccurrencesCentreOfMass()
+        Using host As New Host()
+            Dim part As PartDocument = host.App.Documents.Add(DocumentTypeEnum.kPartDocumentObject)
+            part.ComponentDefinition.SurfaceBodies.AddBlock(VisibilityTests.Block(host, 0, 1, 1))   ' volume 2, centre (1, 0.5, 0.5)
+            part.SaveAs(IO.Path.Combine(host.Folder, "Weight.ipt"), False)
+            Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+            Dim moved = host.App.TransientGeometry.CreateMatrix()
+            moved.SetTranslation(host.App.TransientGeometry.CreateVector(10, 0, 0))
+            asm.ComponentDefinition.Occurrences.Add(part.FullFileName, host.App.TransientGeometry.CreateMatrix())
+            asm.ComponentDefinition.Occurrences.Add(part.FullFileName, moved)
+            host.Click("COGWorkpointCommand")
+            Dim cog = asm.ComponentDefinition.WorkPoints("COG").Point
+            Assert.Equal({6.0, 0.5, 0.5}, {cog.X, cog.Y, cog.Z})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OpenExplorerShowsTheSelectedOccurrencesFile()
         Dim log = IO.Path.GetTempFileName()
         Environment.SetEnvironmentVariable("EXPLORER_LOG", log)
