@@ -21,7 +21,7 @@ namespace Inventor
             ChangeManager = new ChangeManager();
             TransientGeometry = new TransientGeometry();
             TransientObjects = new TransientObjects();
-            ActiveView = new View(this);
+            noDocumentView = new View(this);
         }
 
         public override ObjectTypeEnum Type => ObjectTypeEnum.kApplicationObject;
@@ -34,7 +34,7 @@ namespace Inventor
         public ChangeManager ChangeManager { get; }
         public TransientGeometry TransientGeometry { get; }
         public TransientObjects TransientObjects { get; }
-        public View ActiveView { get; internal set; }
+        public View ActiveView => activeDocument?.Window ?? noDocumentView;
         public bool SilentOperation { get; set; }
         public bool ScreenUpdating { get; set; } = true;
         public string StatusBarText { get; set; } = "";
@@ -47,6 +47,8 @@ namespace Inventor
 
         private Document activeDocument;
         private object activeEditObject;
+        private readonly View noDocumentView;
+        private readonly List<Document> activated = new List<Document>();
 
         /// <summary>The document in the front window.</summary>
         public Document ActiveDocument => activeDocument;
@@ -70,17 +72,19 @@ namespace Inventor
         {
             activeDocument = doc;
             activeEditObject = null;
+            activated.Remove(doc); activated.Add(doc);
         }
 
         internal void SetActiveEditObject(object o) => activeEditObject = o;
 
         internal void Closed(Document doc)
         {
+            activated.Remove(doc);
             if (activeDocument == doc)
             {
                 activeDocument = null;
                 activeEditObject = null;
-                foreach (Document d in Documents)
+                foreach (Document d in activated)
                     if (d.Visible) activeDocument = d;
             }
         }

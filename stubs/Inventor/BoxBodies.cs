@@ -156,7 +156,7 @@ namespace Inventor
         /// <summary>Closes the window: its document stays open, invisibly.</summary>
         public void Close()
         {
-            Document d = app.ActiveDocument;
+            Document d = document;
             if (d == null) return;
             d.Visible = false;
             app.Closed(d);

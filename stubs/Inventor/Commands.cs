@@ -192,12 +192,13 @@ namespace Inventor
     public partial class View : InventorObject
     {
         private readonly Application app;
-        internal View(Application app) { this.app = app; }
+        private readonly Document document;
+        internal View(Application app, Document document = null) { this.app = app; this.document = document; }
         public override ObjectTypeEnum Type => ObjectTypeEnum.kViewObject;
         public DisplayModeEnum DisplayMode { get; set; } = DisplayModeEnum.kShadedWithEdgesRendering;
         public int Updates { get; private set; }
         public void Update() => Updates++;
-        public Document Document => app.ActiveDocument;
+        public Document Document => document;
     }
 
     public partial class TransientObjects : InventorObject

@@ -88,11 +88,13 @@ namespace Inventor
     {
         public Materials Materials { get; } = new Materials();
 
-        /// <summary>The document's windows: one while it is visible.</summary>
+        /// <summary>The document's windows: its own one while it is visible.</summary>
         public Views Views
         {
-            get { var v = new Views(); if (Visible && app != null) v.AddItem(app.ActiveView); return v; }
+            get { var v = new Views(); if (Visible && app != null) v.AddItem(Window); return v; }
         }
+        [NonSerialized] private View window;
+        internal View Window => window ?? (window = new View(app, (Document)this));
     }
 
     public partial class Views : InvCollection<View> { }

@@ -122,6 +122,23 @@ Public Class AssemblyToolsTests
     End Sub
 
     <Fact>
+    Public Sub ExtentsOnASheetMetalPartOpenInItsOwnWindowLeavesTheAssemblyActive()
+        ClearSettings()
+        Using host As New Host()
+            Dim sheetFile = BoxPart(host, "Sheet", 20, 0.2, 10, sheetMetal:=True)
+            Dim asm = NewAssembly(host, sheetFile)
+            Dim sheet = host.App.Documents.Open(sheetFile)
+            asm.Activate()
+
+            host.Click("ExtentsCommand")
+
+            Assert.Equal(200.0, UserProp(sheet, "SheetLength"))
+            Assert.Same(asm, host.App.ActiveDocument)
+            Assert.True(asm.Visible)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ToggleSuppressionFlipsTheOccurrenceInEveryCustomLevelOfDetail()
         Using host As New Host()
             Dim partFile = BoxPart(host, "A", 1, 1, 1)

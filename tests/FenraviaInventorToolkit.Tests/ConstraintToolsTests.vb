@@ -148,10 +148,10 @@ Public Class ConstraintToolsTests
     <Fact>
     Public Sub IntersectionsDrawsALinePerPlaneAndKeepsEveryCrossingOnTheSurface()
         Using host As New Host()
+            Dim part As PartDocument = host.App.Documents.Add(DocumentTypeEnum.kPartDocumentObject)
             host.App.ActiveView.Left = 100
             host.App.ActiveView.Top = 50
             host.App.ActiveView.Width = 1280
-            Dim part As PartDocument = host.App.Documents.Add(DocumentTypeEnum.kPartDocumentObject)
             Dim defn = part.ComponentDefinition
             defn.WorkSurfaces.AddByFaces(New Face(P(0.5, 0.5, 5.04), New Vector(20, 0, 0), New Vector(0, 30, 0)))
             defn.WorkPlanes.AddFixed(P(1.04, 0, 0), V(0, 1, 0), V(0, 0, 1)).Name = "A"

@@ -122,4 +122,26 @@ Public Class SaveAsAndReferenceTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CopyAndReplaceComponentWithAPartWindowOpenReplacesTheOccurrence()
+        Using host As New Host()
+            Dim bolt = Saved(host, DocumentTypeEnum.kPartDocumentObject, "Bolt.ipt")
+            bolt.Close()
+            Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+            Dim occ = asm.ComponentDefinition.Occurrences.Add(bolt.FullFileName, Nothing)
+            asm.SaveAs(Path.Combine(host.Folder, "Frame.iam"), False)
+            Saved(host, DocumentTypeEnum.kPartDocumentObject, "Nut.ipt")   ' a part window opened after the assembly
+            asm.Activate()
+
+            asm.SelectSet.Select(occ)
+            host.App.FileDialogAnswers.Enqueue(Path.Combine(host.Folder, "Bolt - Copy"))
+            host.Answer("OK")   ' for an error message, should one show
+            host.Click("CopyAndReplaceComponentCommand")
+
+            Assert.Empty(host.Messages)
+            Assert.Equal(Path.Combine(host.Folder, "Bolt - Copy.ipt"), occ.ReferencedFileName)
+            Assert.Same(asm, host.App.ActiveDocument)
+        End Using
+    End Sub
+
 End Class
