@@ -49,7 +49,11 @@ namespace Inventor
         internal void Attach(Application application) { app = application; OnAttach(); }
         protected virtual void OnAttach() { }
 
-        public void Activate() { Visible = true; app.Activate((Document)this); }
+        public void Activate()
+        {
+            if (!app.Documents.items.Contains((Document)this)) throw new InvalidOperationException("A closed document can't be activated");
+            Visible = true; app.Activate((Document)this);
+        }
 
         public void Close(bool skipSave = false)
         {

@@ -45,6 +45,22 @@ Public Class SaveAsAndReferenceTests
     End Sub
 
     <Fact>
+    Public Sub EnhancedSaveAsOfADrawingAndItsModelLeavesTheReopenedDrawingActive()
+        Using host As New Host()
+            Dim part = Saved(host, DocumentTypeEnum.kPartDocumentObject, "Plate.ipt")
+            Saved(host, DocumentTypeEnum.kDrawingDocumentObject, "Plate.idw", part.FullFileName)
+            host.App.FileDialogAnswers.Enqueue(Path.Combine(host.Folder, "Bracket"))
+            host.Answer("Yes")   ' copy and replace the model too
+            host.Click("EnhancedSaveAsCommand")
+
+            Dim active = host.App.ActiveDocument
+            Assert.Equal(Path.Combine(host.Folder, "Bracket.idw"), active.FullFileName)
+            Assert.Contains(active, host.App.Documents.Cast(Of Document)())
+            Assert.Equal("Bracket.ipt", References(active.FullFileName, host))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CopyReplaceDerivedReferenceCopiesTheBaseAndRepointsThePart()
         Using host As New Host()
             Dim base = Saved(host, DocumentTypeEnum.kPartDocumentObject, "Base.ipt")
