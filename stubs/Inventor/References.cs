@@ -36,7 +36,9 @@ namespace Inventor
                     ComponentOccurrence occ = o;
                     string oldName = occ.Name;
                     occ.referencedFileName = full;
-                    occ.Name = Path.GetFileNameWithoutExtension(full) + ":" + Parent.Occurrences.Count;
+                    int n = 1;
+                    while (Parent.Occurrences.items.Exists(x => x != occ && x.Name == Path.GetFileNameWithoutExtension(full) + ":" + n)) n++;
+                    occ.Name = Path.GetFileNameWithoutExtension(full) + ":" + n;
                     Undo.Record(() => { occ.referencedFileName = old; occ.Name = oldName; });
                 }
             Parent.Doc.Dirty = true;

@@ -160,4 +160,25 @@ Public Class SaveAsAndReferenceTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CopyAndReplaceComponentOfEveryOccurrenceKeepsTheirNamesUnique()
+        Using host As New Host()
+            Dim rail = Saved(host, DocumentTypeEnum.kPartDocumentObject, "Rail.ipt")
+            rail.Close()
+            Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+            Dim occs = asm.ComponentDefinition.Occurrences
+            For i = 1 To 3
+                occs.Add(rail.FullFileName, Nothing)
+            Next
+            asm.SaveAs(Path.Combine(host.Folder, "Frame.iam"), False)
+
+            asm.SelectSet.Select(occs(2))
+            host.App.FileDialogAnswers.Enqueue(Path.Combine(host.Folder, "Rail-S"))
+            host.Answer("Yes")   ' replace all occurrences
+            host.Click("CopyAndReplaceComponentCommand")
+
+            Assert.Equal({"Rail-S:1", "Rail-S:2", "Rail-S:3"}, occs.Cast(Of ComponentOccurrence)().Select(Function(o) o.Name).ToArray())
+        End Using
+    End Sub
+
 End Class
