@@ -20,7 +20,9 @@ namespace Inventor
 
     public partial class FileManager : InventorObject
     {
-        public string GetLastActiveDesignViewRepresentation(string fullFileName) => "Master";
+        /// <summary>The design view that was active when the file was saved.</summary>
+        public string GetLastActiveDesignViewRepresentation(string fullFileName)
+            => Storage.Read(fullFileName).Definition.RepresentationsManager.ActiveDesignViewRepresentation.Name;
     }
 
     public partial class AssemblyOptions : InventorObject { public bool DeferUpdate { get; set; } }
@@ -28,11 +30,14 @@ namespace Inventor
 
     public partial class Documents
     {
-        /// <summary>Opens "name&lt;level of detail&gt;": the stand-in has one level of detail, the file itself.</summary>
+        /// <summary>Opens "name&lt;level of detail&gt;" (the stand-in has one level of detail, the file itself) with the design view named in the options active.</summary>
         public Document OpenWithOptions(string fullDocumentName, NameValueMap options, bool openVisible = true)
         {
             int lt = fullDocumentName.IndexOf('<');
-            return Open(lt >= 0 ? fullDocumentName.Substring(0, lt) : fullDocumentName, openVisible);
+            Document d = Open(lt >= 0 ? fullDocumentName.Substring(0, lt) : fullDocumentName, openVisible);
+            for (int n = 1; n <= options.Count; n++)
+                if (options.Name(n) == "DesignViewRepresentation") d.Definition.RepresentationsManager.DesignViewRepresentations[options[n]].Activate();
+            return d;
         }
     }
 

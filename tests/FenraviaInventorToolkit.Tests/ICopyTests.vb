@@ -188,6 +188,29 @@ Public Class ICopyTests
     End Sub
 
     <Fact>
+    Public Sub ICopyOpensTheTemplateInTheDesignViewItWasSavedIn()
+        Using host As New Host()
+            Dim t = Path.Combine(host.Folder, "Templates")
+            SavePart(host, Path.Combine(t, "Frame.ipt"))
+            Dim bay As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+            bay.ComponentDefinition.Occurrences.Add(Path.Combine(t, "Frame.ipt"), host.App.TransientGeometry.CreateMatrix())
+            bay.ComponentDefinition.RepresentationsManager.DesignViewRepresentations.Add("Points").Activate()
+            bay.SaveAs(Path.Combine(t, "Bay.iam"), False)
+            bay.Close(True)
+            Dim ga As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+            ga.SaveAs(Path.Combine(host.Folder, "GA.iam"), False)
+            Dim shown As String = Nothing
+            host.Answer(Sub(f) ChooseFile(f, Path.Combine(t, "Bay.iam")))
+            host.Answer(Sub(f)   ' Copy / Reuse, the template open behind it
+                            shown = CType(host.App.ActiveDocument, AssemblyDocument).ComponentDefinition.RepresentationsManager.ActiveDesignViewRepresentation.Name
+                            Host.ClickButton(f, "Cancel")
+                        End Sub)
+            host.Click("iCopySingleCommand")
+            Assert.Equal("Points", shown)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ICopyMultiplePlacesCopiesAlongTheGrid()
         Using host As New Host()
             Dim layout As PartDocument = Nothing
