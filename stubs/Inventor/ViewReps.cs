@@ -102,7 +102,7 @@ namespace Inventor
         private readonly RepresentationsManager manager;
         internal DesignViewRepresentations(RepresentationsManager manager) { this.manager = manager; }
 
-        /// <summary>A new rep that starts with the active rep's visibility; a name in use throws.</summary>
+        /// <summary>A new rep that starts with the active rep's visibility and becomes the active one; a name in use throws.</summary>
         public DesignViewRepresentation Add(string name = "", bool reserved = false)
             => Add(name == "" ? "View" + (Count + 1) : name, reserved, DesignViewTypeEnum.kPublicDesignViewType);
 
@@ -118,7 +118,9 @@ namespace Inventor
                 rep.hidden.AddRange(active.hidden);
             }
             Undo.Record(() => RemoveItem(rep));
-            return AddItem(rep);
+            AddItem(rep);
+            if (active != null) rep.Activate();
+            return rep;
         }
 
         internal void Remove(DesignViewRepresentation rep) => RemoveItem(rep);

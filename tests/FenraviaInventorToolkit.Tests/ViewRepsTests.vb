@@ -128,6 +128,26 @@ Public Class ViewRepsTests
     End Sub
 
     <Fact>
+    Public Sub EachValueViewOfASecondRowHoldsOnlyItsOwnOccurrences()
+        Using host As New Host()
+            Dim asm = NewAssembly(host)
+            Dim occs = asm.ComponentDefinition.Occurrences
+            Dim f = OpenForm(host)
+            For Each prop In {"Vendor", "Material"}
+                Click(f, "ButtonMainAddSingle")
+                Click(f, "ButtonMainAddMultiple")
+                Host.FindControl(Of ComboBox)(f, "ComboProperty1").SelectedItem = prop
+                Click(f, "ButtonDoneLine1")
+                Click(f, "ButtonGenAll")
+                WaitForUpdate()
+            Next
+            Assert.True(Visible(asm, "Material is Steel", occs(1)) AndAlso Visible(asm, "Material is Brass", occs(3)))
+            Assert.False(Visible(asm, "Material is Steel", occs(3)) OrElse Visible(asm, "Material is Brass", occs(1)))
+            Click(f, "ButtonCancel")
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ADuplicateRuleIsRefused()
         Using host As New Host()
             NewAssembly(host)
