@@ -93,8 +93,9 @@ namespace Inventor
         /// <summary>Nothing until the part is unfolded.</summary>
         public FlatPattern FlatPattern => flatPattern;
 
-        /// <summary>The sheet's thickness: the box body's smallest size (cm); the sheet-metal style's 1 mm before there is a body.</summary>
-        public Parameter Thickness => new Parameter("Thickness", SurfaceBodies.Count == 0 ? 0.1 : SheetSizes()[2]);
+        /// <summary>The sheet's thickness: the box body's smallest size (cm); the sheet-metal style's 1 mm before there is a body. Its units are the document's length units.</summary>
+        public Parameter Thickness => new Parameter("Thickness", SurfaceBodies.Count == 0 ? 0.1 : SheetSizes()[2])
+            { Units = Doc.UnitsOfMeasure.GetStringFromValue(0, Doc.UnitsOfMeasure.LengthUnits).Split(' ')[1] };
 
         public void Unfold()
         {

@@ -1,7 +1,9 @@
 // Stand-in for Inventor's API: DataIO of a part, writing the flat pattern of a sheet-metal part as a
 // real, minimal DXF ("FLAT PATTERN DXF?AcadVersion=...&OuterProfileLayer=..."): the flat pattern's
-// outline as four LINE entities on the outer-profile layer, in the document's length units, with the
-// layer names, colours and line types given and without the layers listed as invisible.
+// outline where the sheet lies (moved into the first quadrant with RebaseGeometry) as four LINE
+// entities, or one closed POLYLINE with MergeProfilesIntoPolyline, on the outer-profile layer, in the
+// document's length units, with the layer names, colours and line types given and without the layers
+// listed as invisible.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -49,6 +51,11 @@ namespace Inventor
 
             double scale = Scale(definition.Doc.UnitsOfMeasure.LengthUnits);
             double l = flat.Length * scale, w = flat.Width * scale;
+            SurfaceBody sheet = ((PartComponentDefinition)definition).SurfaceBodies[1];
+            int[] axes = { 0, 1, 2 };
+            Array.Sort(axes, (a, b) => sheet.Size(b).CompareTo(sheet.Size(a)));
+            bool rebase = bool.Parse(Option(options, "RebaseGeometry", "False")), merge = bool.Parse(Option(options, "MergeProfilesIntoPolyline", "False"));
+            double x = rebase ? 0 : sheet.min[axes[0]] * scale, y = rebase ? 0 : sheet.min[axes[1]] * scale;
             bool subclasses = version != "R12";
             var dxf = new List<string>();
             void G(int code, object value) { dxf.Add(code.ToString().PadLeft(3)); dxf.Add(Convert.ToString(value, CultureInfo.InvariantCulture)); }
@@ -56,13 +63,20 @@ namespace Inventor
 
             int handle = 0x20;
             var lines = new List<double[]>();
-            if (outerVisible) lines.AddRange(new[] { new[] { 0, 0, l, 0 }, new[] { l, 0, l, w }, new[] { l, w, 0, w }, new[] { 0, w, 0, 0 } });
+            if (outerVisible) lines.AddRange(new[] { new[] { x, y, x + l, y }, new[] { x + l, y, x + l, y + w }, new[] { x + l, y + w, x, y + w }, new[] { x, y + w, x, y } });
+            void Entity(string kind, params string[] subclassMarkers)
+            {
+                G(0, kind); G(5, (handle++).ToString("X"));
+                if (subclasses) G(100, "AcDbEntity");
+                G(8, layer);
+                if (subclasses) foreach (string m in subclassMarkers) G(100, m);
+            }
 
             G(0, "SECTION"); G(2, "HEADER");
             G(9, "$ACADVER"); G(1, acadVer);
-            G(9, "$HANDSEED"); G(5, (handle + lines.Count).ToString("X"));
-            G(9, "$EXTMIN"); G(10, N(0)); G(20, N(0)); G(30, N(0));
-            G(9, "$EXTMAX"); G(10, N(outerVisible ? l : 0)); G(20, N(outerVisible ? w : 0)); G(30, N(0));
+            G(9, "$HANDSEED"); G(5, (handle + (merge && outerVisible ? lines.Count + 2 : lines.Count)).ToString("X"));
+            G(9, "$EXTMIN"); G(10, N(outerVisible ? x : 0)); G(20, N(outerVisible ? y : 0)); G(30, N(0));
+            G(9, "$EXTMAX"); G(10, N(outerVisible ? x + l : 0)); G(20, N(outerVisible ? y + w : 0)); G(30, N(0));
             G(0, "ENDSEC");
             G(0, "SECTION"); G(2, "TABLES");
             G(0, "TABLE"); G(2, "LTYPE"); G(70, 2);
@@ -81,12 +95,18 @@ namespace Inventor
             G(0, "ENDTAB");
             G(0, "ENDSEC");
             G(0, "SECTION"); G(2, "ENTITIES");
-            foreach (double[] s in lines)
+            if (merge && outerVisible)
             {
-                G(0, "LINE"); G(5, (handle++).ToString("X"));
-                if (subclasses) G(100, "AcDbEntity");
-                G(8, layer);
-                if (subclasses) G(100, "AcDbLine");
+                Entity("POLYLINE", "AcDb2dPolyline"); G(66, 1); G(10, N(0)); G(20, N(0)); G(30, N(0)); G(70, 1);
+                foreach (double[] s in lines)
+                {
+                    Entity("VERTEX", "AcDbVertex", "AcDb2dVertex"); G(10, N(s[0])); G(20, N(s[1])); G(30, N(0));
+                }
+                Entity("SEQEND");
+            }
+            else foreach (double[] s in lines)
+            {
+                Entity("LINE", "AcDbLine");
                 G(10, N(s[0])); G(20, N(s[1])); G(30, N(0)); G(11, N(s[2])); G(21, N(s[3])); G(31, N(0));
             }
             G(0, "ENDSEC");

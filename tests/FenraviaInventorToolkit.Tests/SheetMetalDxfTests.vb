@@ -8,14 +8,14 @@ Public Class SheetMetalDxfTests
 
     Private Const RegKey As String = "Software\Fenravia\InventorToolkit\DXFFlatPattern"
 
-    ''' <summary>A saved sheet-metal part: a sheet 1 mm thick, 5 cm wide and 10 cm long for each face; unfolded when asked.</summary>
-    Private Shared Function SheetMetalPart(host As Host, name As String, faces As Integer, unfold As Boolean) As String
+    ''' <summary>A saved sheet-metal part: a sheet 1 mm thick (or as given, cm), 5 cm wide and 10 cm long for each face; unfolded when asked.</summary>
+    Private Shared Function SheetMetalPart(host As Host, name As String, faces As Integer, unfold As Boolean, Optional thickness As Double = 0.1) As String
         Dim part As PartDocument = host.App.Documents.Add(DocumentTypeEnum.kPartDocumentObject, "", False)
         part.SubType = PartDocument.SheetMetalSubType
         Dim smd As SheetMetalComponentDefinition = part.ComponentDefinition
         If faces > 0 Then
             Dim sheet = host.App.TransientGeometry.CreateBox()
-            sheet.MaxPoint = host.App.TransientGeometry.CreatePoint(10 * faces, 5, 0.1)
+            sheet.MaxPoint = host.App.TransientGeometry.CreatePoint(10 * faces, 5, thickness)
             smd.SurfaceBodies.AddBlock(sheet)
         End If
         If unfold Then smd.Unfold()
@@ -86,6 +86,44 @@ Public Class SheetMetalDxfTests
                 Assert.Equal("True", CStr(key.GetValue("AddTextInsideDXF")))
             End Using
         End Using
+    End Sub
+
+    ''' <summary>Exports the one part of an assembly with the settings stored as given; the lines of the file of that name.</summary>
+    Private Shared Function ExportOne(thickness As Double, fileName As String, ParamArray settings As String()) As String()
+        Registry.CurrentUser.DeleteSubKeyTree(RegKey, False)
+        Using key = Registry.CurrentUser.CreateSubKey(RegKey)
+            For i = 0 To settings.Length - 1 Step 2
+                key.SetValue(settings(i), settings(i + 1))
+            Next
+        End Using
+        Using host As New Host()
+            host.App.DesignProjectManager.ActiveDesignProject.WorkspacePath = host.Folder
+            Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+            asm.ComponentDefinition.Occurrences.Add(SheetMetalPart(host, "Base", 1, True, thickness), host.App.TransientGeometry.CreateMatrix())
+            asm.SaveAs(Path.Combine(host.Folder, "Frame.iam"), False)
+            host.Answer(Sub(f)
+                            Host.ClickButton(f, "Export")
+                            Host.ClickButton(f, "Cancel")
+                        End Sub)
+            host.Answer("No")    ' don't show the list of files
+            host.Answer("No")    ' don't open the export folder
+            host.Answer("No")    ' don't view the log
+            host.Click("ExportSheetMetalDXFCommand")
+            Return System.IO.File.ReadAllLines(Path.Combine(host.Folder, fileName))
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub TheThicknessInTheFileNameCarriesTheDocumentsLengthUnits()
+        Dim dxf = ExportOne(0.2, "PN-Base-2.0 mm.dxf", "ExportFileFormat", "[Part NumberPROP[-[ThicknessPROP", "IncludeThicknessUnits", "True", "DecimalPlaces", "1")
+        Assert.Equal("EOF", dxf.Last(Function(l) l.Trim() <> ""))
+    End Sub
+
+    <Fact>
+    Public Sub MergingProfilesWritesTheOutlineAsOneClosedPolyline()
+        Dim dxf = ExportOne(0.1, "PN-Base-1-Quantity.dxf", "MergePolylines", "True")
+        Assert.DoesNotContain("LINE", dxf)
+        Assert.Equal(4, dxf.Count(Function(l) l = "VERTEX"))
     End Sub
 
 End Class
