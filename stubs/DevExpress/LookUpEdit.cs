@@ -56,11 +56,20 @@ namespace DevExpress.XtraEditors
             set => Text = Convert.ToString(value);
         }
 
+        /// <summary>An entry set from code or chosen from the list shows unselected.</summary>
+        protected override void OnSelectedIndexChanged(EventArgs e)
+        {
+            base.OnSelectedIndexChanged(e);
+            Select(Text.Length, 0);
+        }
+
+        /// <summary>Binds the list; no entry is chosen until the user or the code chooses one.</summary>
         internal void Bind()
         {
             object source = Properties.DataSource is DataSet ? null : Properties.DataSource;
             if (!ReferenceEquals(DataSource, source)) DataSource = source;
             if (source != null && DisplayMember != Properties.DisplayMember) DisplayMember = Properties.DisplayMember ?? "";
+            SelectedIndex = -1;
         }
 
         /// <summary>Raises ProcessNewValue when the text typed is not one of the list's display values.</summary>

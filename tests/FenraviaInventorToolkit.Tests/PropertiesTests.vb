@@ -104,6 +104,25 @@ Public Class PropertiesTests
     End Sub
 
     <Fact>
+    Public Sub SetPropertiesTakesTheFirstListEntryAndKeepsItWhenReopened()
+        Using host As New Host()
+            Dim part = NewPart(host)
+            part.PropertySets.Item("Design Tracking Properties").Item("Part Number").Value = "BR-102"
+            Dim shipped = Path.Combine(Path.GetDirectoryName(GetType(MCDynamicControl).Assembly.Location), "PropertyDef.xml")
+            IO.File.WriteAllText(Path.Combine(host.Folder, "PropertyDef.xml"), IO.File.ReadAllText(shipped).Replace(">EDITLIST<", ">LIST<"))   ' Finish a pick-only list
+            host.Answer(Sub(f)
+                            Host.FindControls(Of DevExpress.XtraEditors.LookUpEdit)(Field(f, "Finish")).Single().SelectedIndex = 0
+                            Host.ClickButton(f, "OK")
+                        End Sub)
+            host.Click("SetPropertiesCommand")
+            Assert.Equal("Anodised", UserProp(part, "Finish"))
+            host.Answer("OK")    ' reopened, nothing changed
+            host.Click("SetPropertiesCommand")
+            Assert.Equal("Anodised", UserProp(part, "Finish"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SetPropertiesKeepsTheFormOpenWhileAMandatoryFieldIsEmpty()
         Using host As New Host()
             Dim part = NewPart(host)
