@@ -308,6 +308,7 @@ Public MustInherit Class AutoBase
             publishFolder = System.IO.Path.GetDirectoryName(sourceFileName)
         ElseIf FixedFolder <> "False" Then
             publishFolder = FixedFolder
+            System.IO.Directory.CreateDirectory(publishFolder)
         ElseIf MirrorFolder <> "False" Then
             ' The mirror folder is created when it does not exist yet.
             publishFolder = GetMirrorFolderLocation(MirrorFolder, System.IO.Path.GetDirectoryName(sourceFileName), "Fenravia Toolkit - Auto " + fileExportType.ToString + " Export")

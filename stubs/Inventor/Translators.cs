@@ -1,8 +1,9 @@
 // Stand-in for Inventor's API: the translator add-ins (PDF, DWF, DWG, DXF, STEP, SAT, 3D PDF) with
 // their translation context, options and data medium, linked/embedded files (OLE references), the
 // active design project, a drawing's sheets and the view's SaveAsBitmap. The translators are no real
-// PDF/DWG/STEP writers: they write, at the asked path, a text file holding what they were given
-// (the document's name, the sheets printed and the options), so what reached them can be read back.
+// PDF/DWG/STEP writers: they write, at the asked path (in a folder that exists), a text file holding
+// what they were given (the document's name, the sheets printed and the options), so what reached
+// them can be read back.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -66,7 +67,7 @@ namespace Inventor
         /// <summary>Every translator here takes options for a document.</summary>
         public bool HasSaveCopyAsOptions(object SourceObject, TranslationContext Context, NameValueMap DefaultOptions) => SourceObject is Document;
 
-        /// <summary>Writes the translation to the data medium's file: what it was given, one line each.</summary>
+        /// <summary>Writes the translation to the data medium's file: what it was given, one line each; a missing folder throws.</summary>
         public void SaveCopyAs(object SourceObject, TranslationContext Context, NameValueMap Options, DataMedium TargetData)
         {
             if (!Activated) throw new InvalidOperationException(DisplayName + " is not activated");
@@ -76,7 +77,6 @@ namespace Inventor
             if (doc is DrawingDocument dwg)
                 foreach (Sheet s in SheetsPrinted(dwg, Options)) lines.Add("Sheet: " + s.Name);
             for (int i = 1; i <= Options.Count; i++) lines.Add(Options.Name(i) + "=" + Options[i]);
-            Directory.CreateDirectory(Path.GetDirectoryName(Path.GetFullPath(TargetData.FileName)));
             System.IO.File.WriteAllLines(TargetData.FileName, lines);
         }
 

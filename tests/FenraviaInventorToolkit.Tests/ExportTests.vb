@@ -80,7 +80,7 @@ Public Class ExportTests
         End Using
     End Sub
 
-    ''' <summary>Fixed folder and a name built from iProperty tags, set in the form: kept in the registry and used.</summary>
+    ''' <summary>Fixed folder (not there yet: the export creates it) and a name built from iProperty tags, set in the form: kept in the registry and used.</summary>
     <Fact>
     Public Sub ExportsToTheFixedFolderUnderTheNameBuiltFromiProperties()
         Using host = NewHost()
