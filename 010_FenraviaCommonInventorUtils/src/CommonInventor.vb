@@ -21,17 +21,17 @@ Public Module CommonInventor
     End Function
 
     ''' <summary>
-    ''' Starts a transaction on doc and quiets Inventor while it runs: no user interaction, no
-    ''' screen updating when fastUpdating is set.
+    ''' Starts a transaction on doc and quiets Inventor while it runs: no user interaction, and
+    ''' silent operation (no dialogs) when fastUpdating is set.
     ''' </summary>
     Public Function PerformanceStart(ByVal doc As Document, ByVal app As Inventor.Application, ByVal name As String, Optional ByVal fastUpdating As Boolean = False) As Transaction
         app.UserInterfaceManager.UserInteractionDisabled = True
-        If fastUpdating Then app.ScreenUpdating = False
+        If fastUpdating Then app.SilentOperation = True
         Return app.TransactionManager.StartTransaction(doc, name)
     End Function
 
     ''' <summary>
-    ''' Ends the transaction and gives Inventor back its screen and its user input. A second call
+    ''' Ends the transaction and gives Inventor back its user input and its dialogs. A second call
     ''' for the same transaction does no harm.
     ''' </summary>
     Public Sub PerformanceFinish(ByVal trans As Transaction, ByVal app As Inventor.Application)
@@ -40,7 +40,7 @@ Public Module CommonInventor
         Catch
         End Try
         app.UserInterfaceManager.UserInteractionDisabled = False
-        app.ScreenUpdating = True
+        app.SilentOperation = False
     End Sub
 
     ''' <summary>True for a part placed from the Content Center.</summary>

@@ -38,6 +38,16 @@ Public Class SketchVisibilityTests
     End Sub
 
     <Fact>
+    Public Sub OnWithTheAssemblyItselfActiveFailsButLeavesTheScreenUpdating()
+        Using host As New Host()
+            host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+            host.Click("SketchVisibilityOnCommand")
+            Assert.True(host.App.ScreenUpdating)
+            Assert.False(host.App.SilentOperation)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub InPlaceWorksOnTheOccurrencesProxiesAndAsksAboutTheAssemblySettings()
         Using host As New Host()
             Dim part = NewPart(host)
