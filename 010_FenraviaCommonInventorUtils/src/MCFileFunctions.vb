@@ -149,12 +149,8 @@ Public Module MCFileFunctions
                 'Model type, primary document is a part or assembly.
                 'Do we want to open a drawing of the item?
                 'Drawing in hand, we are saving a model file, check for a matching dwg or idw file.
-                Dim sfileidw As String =
-                         System.IO.Path.GetDirectoryName(sfilename) & "\" & System.IO.Path.GetFileNameWithoutExtension(
-                             sfilename) & ".idw"
-                Dim sfiledwg As String =
-                         System.IO.Path.GetDirectoryName(sfilename) & "\" & System.IO.Path.GetFileNameWithoutExtension(
-                             sfilename) & ".dwg"
+                Dim sfileidw As String = System.IO.Path.ChangeExtension(sfilename, ".idw")
+                Dim sfiledwg As String = System.IO.Path.ChangeExtension(sfilename, ".dwg")
                 Dim bresp As Boolean = True
                 Dim bfoundfile As Boolean = False
                 Dim sdrawfile As String = ""
@@ -174,7 +170,7 @@ Public Module MCFileFunctions
                 ' mismatch.
                 Dim bopenalready As Boolean = False
                 For Each searchdoc As Document In oApp.Documents
-                    If searchdoc.FullFileName = sdrawfile Then
+                    If String.Equals(searchdoc.FullFileName, sdrawfile, StringComparison.OrdinalIgnoreCase) Then
                         bopenalready = True
                         Exit For
                     End If

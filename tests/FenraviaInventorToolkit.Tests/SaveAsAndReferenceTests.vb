@@ -45,6 +45,23 @@ Public Class SaveAsAndReferenceTests
     End Sub
 
     <Fact>
+    Public Sub EnhancedSaveAsKeepsTheDrawingTheUserHasOpenWithItsEdits()
+        Using host As New Host()
+            Dim part = Saved(host, DocumentTypeEnum.kPartDocumentObject, "Hub.ipt")
+            Dim drawing = Saved(host, DocumentTypeEnum.kDrawingDocumentObject, "Hub.idw", part.FullFileName)
+            drawing.PropertySets.Item("Summary Information").Item("Title").Value = "Unsaved title"
+            part.Activate()
+            host.App.FileDialogAnswers.Enqueue(Path.Combine(host.Folder, "Hub2"))
+            host.Answer("Yes")   ' copy the drawing too
+            host.Click("EnhancedSaveAsCommand")
+
+            Assert.Same(drawing, host.App.Documents.ItemByName(drawing.FullFileName))
+            Assert.Equal("Unsaved title", drawing.PropertySets.Item("Summary Information").Item("Title").Value)
+            Assert.Equal("Hub2.ipt", References(Path.Combine(host.Folder, "Hub2.idw"), host))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CopyReplaceDerivedReferenceCopiesTheBaseAndRepointsThePart()
         Using host As New Host()
             Dim base = Saved(host, DocumentTypeEnum.kPartDocumentObject, "Base.ipt")
