@@ -104,6 +104,7 @@ Public Class CopyWithConstraintsSelectionCommand
                             oConstraintsArrayList.Add(CopyInsertConstraint(oConstraint, oCompOcc))
                     End Select
                 Next
+                If selectCancel = True Then Exit Sub
             Else
                 CWCExit(True)
                 MessageBox.Show("No constraints were found associated with this part, unable to copy.")
@@ -135,15 +136,15 @@ Public Class CopyWithConstraintsSelectionCommand
                             Case ObjectTypeEnum.kFlushConstraintObject
                                 oAssyCompDef.Constraints.AddFlushConstraint(savedConstraint.Entity1, GetExistingGeomOnNewOcc(oCompOcc, oCopiedOcc, savedConstraint.Entity2), savedConstraint.Parameter.Value)
                             Case ObjectTypeEnum.kAngleConstraintObject
-                                ' Every case passes kDirectedSolution. Only the reference-vector
+                                ' Each case passes the saved solution type. Only the reference-vector
                                 ' case also passes the picked reference vector.
                                 Select Case savedConstraint.SolutionEnum
                                     Case AngleConstraintSolutionTypeEnum.kReferenceVectorSolution
-                                        oAssyCompDef.Constraints.AddAngleConstraint(savedConstraint.Entity1, GetExistingGeomOnNewOcc(oCompOcc, oCopiedOcc, savedConstraint.Entity2), savedConstraint.Parameter.Value, AngleConstraintSolutionTypeEnum.kDirectedSolution, savedConstraint.RefVector)
+                                        oAssyCompDef.Constraints.AddAngleConstraint(savedConstraint.Entity1, GetExistingGeomOnNewOcc(oCompOcc, oCopiedOcc, savedConstraint.Entity2), savedConstraint.Parameter.Value, AngleConstraintSolutionTypeEnum.kReferenceVectorSolution, savedConstraint.RefVector)
                                     Case AngleConstraintSolutionTypeEnum.kDirectedSolution
                                         oAssyCompDef.Constraints.AddAngleConstraint(savedConstraint.Entity1, GetExistingGeomOnNewOcc(oCompOcc, oCopiedOcc, savedConstraint.Entity2), savedConstraint.Parameter.Value, AngleConstraintSolutionTypeEnum.kDirectedSolution)
                                     Case AngleConstraintSolutionTypeEnum.kUndirectedSolution
-                                        oAssyCompDef.Constraints.AddAngleConstraint(savedConstraint.Entity1, GetExistingGeomOnNewOcc(oCompOcc, oCopiedOcc, savedConstraint.Entity2), savedConstraint.Parameter.Value, AngleConstraintSolutionTypeEnum.kDirectedSolution)
+                                        oAssyCompDef.Constraints.AddAngleConstraint(savedConstraint.Entity1, GetExistingGeomOnNewOcc(oCompOcc, oCopiedOcc, savedConstraint.Entity2), savedConstraint.Parameter.Value, AngleConstraintSolutionTypeEnum.kUndirectedSolution)
                                 End Select
                             Case ObjectTypeEnum.kTangentConstraintObject
                                 oAssyCompDef.Constraints.AddTangentConstraint(savedConstraint.Entity1, GetExistingGeomOnNewOcc(oCompOcc, oCopiedOcc, savedConstraint.Entity2), savedConstraint.InsideTan, savedConstraint.Parameter.Value)

@@ -52,9 +52,59 @@ Public Class ConstraintToolsTests
             Dim angle As AngleConstraint = defn.Constraints(6)
             Assert.Same(Host.Proxy(b, bp(3)), angle.EntityOne)
             Assert.Equal(0.3, angle.Angle.Value)
-            Assert.Equal(AngleConstraintSolutionTypeEnum.kDirectedSolution, angle.SolutionType)
+            Assert.Equal(AngleConstraintSolutionTypeEnum.kUndirectedSolution, angle.SolutionType)
             Dim t = host.App.TransactionManager.Ended.Last()
             Assert.True(t.DisplayName = "CopyWithConstraints" AndAlso Not t.Aborted)
+        End Using
+    End Sub
+
+    ''' <summary>An assembly of a base and a pin held by one angle constraint of that solution type; the pin is selected.</summary>
+    Private Shared Function AngledPin(host As Host, solution As AngleConstraintSolutionTypeEnum, ByRef b As ComponentOccurrence, ByRef bp As WorkPlanes) As AssemblyDocument
+        Dim basePart = SavePart(host, "Base.ipt"), pin = SavePart(host, "Pin.ipt")
+        bp = basePart.ComponentDefinition.WorkPlanes
+        Dim pp = pin.ComponentDefinition.WorkPlanes
+        Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+        b = asm.ComponentDefinition.Occurrences.Add(basePart.FullFileName, Nothing)
+        Dim p1 = asm.ComponentDefinition.Occurrences.Add(pin.FullFileName, Nothing)
+        asm.ComponentDefinition.Constraints.AddAngleConstraint(Host.Proxy(b, bp(2)), Host.Proxy(p1, pp(2)), 0.3, solution, Host.Proxy(b, bp(3)))
+        asm.SelectSet.Select(p1)
+        Return asm
+    End Function
+
+    <Fact>
+    Public Sub CopyWithConstraintsKeepsAReferenceVectorAngleAndItsPickedVector()
+        Using host As New Host()
+            Dim b As ComponentOccurrence = Nothing, bp As WorkPlanes = Nothing
+            Dim asm = AngledPin(host, AngleConstraintSolutionTypeEnum.kReferenceVectorSolution, b, bp)
+            host.App.CommandManager.Picks.Enqueue(Host.Proxy(b, bp(1)))   ' the partner
+            host.App.CommandManager.Picks.Enqueue(Host.Proxy(b, bp(2)))   ' the reference vector
+
+            host.Click("CopyWithConstraintsSelectionCommand")
+
+            Dim angle As AngleConstraint = asm.ComponentDefinition.Constraints(2)
+            Assert.Equal(AngleConstraintSolutionTypeEnum.kReferenceVectorSolution, angle.SolutionType)
+            Assert.Same(Host.Proxy(b, bp(2)), angle.ReferenceVectorEntity)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CopyWithConstraintsCancelledAtTheLastConstraintPlacesNoCopy()
+        Using host As New Host()
+            Dim asm = AngledPin(host, AngleConstraintSolutionTypeEnum.kDirectedSolution, Nothing, Nothing)
+            ' The user clicks Cancel on the context menu while the constraint's pick waits.
+            Dim cancel As New Windows.Forms.Timer With {.Interval = 10}
+            AddHandler cancel.Tick, Sub()
+                                        If host.App.CommandManager.ActiveInteractionEvents Is Nothing Then Return
+                                        cancel.Stop()
+                                        host.Click("CopyWithConstraintsSelectionCommand.Cancel")
+                                    End Sub
+            cancel.Start()
+            host.Click("CopyWithConstraintsSelectionCommand")
+            cancel.Dispose()
+
+            Assert.Equal(2, asm.ComponentDefinition.Occurrences.Count)
+            Assert.Equal(1, asm.ComponentDefinition.Constraints.Count)
+            Assert.True(host.App.TransactionManager.Ended.Last().Aborted)
         End Using
     End Sub
 
