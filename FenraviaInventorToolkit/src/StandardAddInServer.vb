@@ -30,12 +30,17 @@ Public Class StandardAddInServer
     Private m_inventorApplication As Inventor.Application
     Private m_changeDefinitions As ChangeDefinitions
     Private m_commands As List(Of CustomCommand)
+    Private m_contextCommands As Object()
 
     Public Sub Activate(ByVal addInSiteObject As Inventor.ApplicationAddInSite, ByVal firstTime As Boolean) Implements Inventor.ApplicationAddInServer.Activate
         m_inventorApplication = addInSiteObject.Application
         m_changeDefinitions = m_inventorApplication.ChangeManager.Add(ClientId)
         Dim cmdClientID As String = ClientId
 
+        Dim openFromBalloon As New OpenFromBalloonSelectionCommand(cmdClientID, AppLevel, m_inventorApplication, m_changeDefinitions)
+        Dim renumberBalloon As New RenumberBalloonSelectionCommand(cmdClientID, AppLevel, m_inventorApplication, m_changeDefinitions)
+        Dim openExplorer As New OpenExplorerCommand(cmdClientID, AppLevel, m_inventorApplication)
+        Dim copyAndReplace As New CopyAndReplaceComponentCommand(cmdClientID, AppLevel, m_inventorApplication)
         m_commands = New List(Of CustomCommand) From {
             New SketchVisibilityOnCommand(cmdClientID, AppLevel, m_inventorApplication),
             New SketchVisibilityOffCommand(cmdClientID, AppLevel, m_inventorApplication),
@@ -43,8 +48,8 @@ Public Class StandardAddInServer
             New GenerateiLogicPartsCommand(cmdClientID, AppLevel, m_inventorApplication),
             New DeleteOrphanedDimensionsCommand(cmdClientID, AppLevel, m_inventorApplication),
             New HideLayerSelectionCommand(cmdClientID, AppLevel, m_inventorApplication, m_changeDefinitions),
-            New OpenFromBalloonSelectionCommand(cmdClientID, AppLevel, m_inventorApplication, m_changeDefinitions),
-            New RenumberBalloonSelectionCommand(cmdClientID, AppLevel, m_inventorApplication, m_changeDefinitions),
+            openFromBalloon,
+            renumberBalloon,
             New PackAndGoCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix),
             New ExportSheetMetalDXFCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix),
             New CopyWithConstraintsSelectionCommand(cmdClientID, AppLevel, m_inventorApplication),
@@ -72,7 +77,7 @@ Public Class StandardAddInServer
             New ToggleEdgeDisplayCommand(cmdClientID, AppLevel, m_inventorApplication),
             New ResetDisplayNameCommand(cmdClientID, AppLevel, m_inventorApplication),
             New COGWorkpointCommand(cmdClientID, AppLevel, m_inventorApplication),
-            New OpenExplorerCommand(cmdClientID, AppLevel, m_inventorApplication)
+            openExplorer
         })
 
         ' 004 Export: the automatic exports (their options in the Export panel) and save as image.
@@ -100,7 +105,7 @@ Public Class StandardAddInServer
             New CopyReplaceDerivedReferenceCommand(cmdClientID, AppLevel, m_inventorApplication),
             New ReplaceReferenceCommand(cmdClientID, AppLevel, m_inventorApplication),
             New CopyReplaceReferenceCommand(cmdClientID, AppLevel, m_inventorApplication),
-            New CopyAndReplaceComponentCommand(cmdClientID, AppLevel, m_inventorApplication),
+            copyAndReplace,
             New ReplayPartCommand(cmdClientID, AppLevel, m_inventorApplication, RegPrefix & "Core")})
 
         ' 012 Properties: automatic properties and set properties (their options in their own panels).
@@ -120,9 +125,21 @@ Public Class StandardAddInServer
         settings.AddPanel("Automatic Properties", Function() New AutoPropertiesOptions(autoProperties, m_inventorApplication))
         settings.AddPanel("Set Properties", Function() New SetPropertiesOptions(setProperties, m_inventorApplication, RegPrefix))
         m_commands.Add(settings)
+
+        ' The commands that offer a context-menu entry: each adds its button when its CanAddtoContext is True.
+        m_contextCommands = {openExplorer, copyAndReplace, openFromBalloon, renumberBalloon}
+        AddHandler m_inventorApplication.CommandManager.UserInputEvents.OnContextMenu, AddressOf UserInputEvents_OnContextMenu
+    End Sub
+
+    Private Sub UserInputEvents_OnContextMenu(ByVal SelectionDevice As SelectionDeviceEnum, ByVal AdditionalInfo As NameValueMap, ByVal CommandBar As CommandBar)
+        For Each cmd As Object In m_contextCommands
+            If cmd.CanAddtoContext Then CommandBar.Controls.AddButton(cmd.ButtonDefinition)
+        Next
     End Sub
 
     Public Sub Deactivate() Implements Inventor.ApplicationAddInServer.Deactivate
+        RemoveHandler m_inventorApplication.CommandManager.UserInputEvents.OnContextMenu, AddressOf UserInputEvents_OnContextMenu
+        m_contextCommands = Nothing
         If m_commands IsNot Nothing Then
             For Each cmd As CustomCommand In m_commands
                 cmd.Dispose()

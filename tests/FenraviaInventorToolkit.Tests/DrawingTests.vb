@@ -105,4 +105,37 @@ Public Class DrawingTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ContextMenuOffersTheBalloonCommandsForExactlyOneSelectedBalloon()
+        Using host As New Host()
+            Dim part As PartDocument = host.App.Documents.Add(DocumentTypeEnum.kPartDocumentObject)
+            Dim partFile = Path.Combine(host.Folder, "Bracket.ipt")
+            part.SaveAs(partFile, False)
+            part.SelectSet.Select(part.ComponentDefinition.Sketches.Add(Nothing))
+            Assert.Equal(0, host.App.CommandManager.UserInputEvents.ShowContextMenu().Controls.Count)
+            part.Close()
+
+            Dim drawing = NewDrawing(host)
+            Dim tg = host.App.TransientGeometry
+            Dim first = drawing.ActiveSheet.Balloons.AddBalloon(tg.CreatePoint2d(40, 14.85), partFile, "7")
+            Dim second = drawing.ActiveSheet.Balloons.AddBalloon(tg.CreatePoint2d(21, 28), partFile, "8")
+            drawing.SelectSet.Select(first)
+            drawing.SelectSet.Select(second)
+            Assert.Equal(0, host.App.CommandManager.UserInputEvents.ShowContextMenu().Controls.Count)
+
+            drawing.SelectSet.Remove(second)
+            Dim menu = host.App.CommandManager.UserInputEvents.ShowContextMenu()
+            Assert.Equal({"Open From Balloon Selection", "Renumber Balloon Selection"}, menu.Controls.Cast(Of ControlDefinition)().Select(Function(c) c.DisplayName))
+
+            ' Renumbering starts from the balloon the user then picks.
+            menu.Controls("Renumber Balloon Selection").Execute()
+            host.App.CommandManager.Picks.Enqueue(first)
+            host.App.CommandManager.ActiveInteractionEvents.SelectQueued()
+            Assert.Equal({"1", "2"}, {first, second}.Select(Function(b) b.BalloonValueSets(1).Value))
+
+            menu.Controls("Open From Balloon Selection").Execute()
+            Assert.Equal(partFile, host.App.ActiveDocument.FullFileName)
+        End Using
+    End Sub
+
 End Class

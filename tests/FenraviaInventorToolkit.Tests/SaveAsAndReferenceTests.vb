@@ -122,4 +122,39 @@ Public Class SaveAsAndReferenceTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ContextMenuOfOneSelectedOccurrenceOpensItsLocationAndCopiesAndReplacesIt()
+        Dim log = Path.GetTempFileName()
+        Environment.SetEnvironmentVariable("EXPLORER_LOG", log)
+        Using host As New Host()
+            Dim bolt = Saved(host, DocumentTypeEnum.kPartDocumentObject, "Bolt.ipt")
+            bolt.Close()
+            Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+            Dim occs = asm.ComponentDefinition.Occurrences
+            occs.Add(bolt.FullFileName, Nothing)
+            occs.Add(bolt.FullFileName, Nothing)
+            asm.SaveAs(Path.Combine(host.Folder, "Frame.iam"), False)
+            asm.SelectSet.Select(occs(2))
+
+            Dim menu = host.App.CommandManager.UserInputEvents.ShowContextMenu()
+            Assert.Equal({"Open File Location", "Copy And Replace Component"}, menu.Controls.Cast(Of ControlDefinition)().Select(Function(c) c.DisplayName))
+
+            menu.Controls("Open File Location").Execute()
+            Dim waited = 0
+            While IO.File.ReadAllText(log) = "" AndAlso waited < 100
+                Threading.Thread.Sleep(50)
+                waited += 1
+            End While
+            Assert.Equal(bolt.FullFileName, IO.File.ReadAllText(log).Trim())
+
+            host.App.FileDialogAnswers.Enqueue(Path.Combine(host.Folder, "Bolt - Copy"))
+            host.Answer("No")
+            menu.Controls("Copy And Replace Component").Execute()
+            Assert.Equal(bolt.FullFileName, occs(1).ReferencedFileName)
+            Assert.Equal(Path.Combine(host.Folder, "Bolt - Copy.ipt"), occs(2).ReferencedFileName)
+        End Using
+        Environment.SetEnvironmentVariable("EXPLORER_LOG", Nothing)
+        IO.File.Delete(log)
+    End Sub
+
 End Class
