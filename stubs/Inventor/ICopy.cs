@@ -14,8 +14,8 @@ namespace Inventor
         public AssemblyOptions AssemblyOptions { get; } = new AssemblyOptions();
         public DisplayOptions DisplayOptions { get; } = new DisplayOptions();
 
-        /// <summary>The windows open: the active view, showing the active document.</summary>
-        public Views Views { get { var v = new Views(); v.AddItem(ActiveView); return v; } }
+        /// <summary>The windows open: one for each open, visible document.</summary>
+        public Views Views { get { var v = new Views(); foreach (Document d in Documents) if (d.Visible) v.AddItem(d.Window); return v; } }
     }
 
     public partial class FileManager : InventorObject
