@@ -42,7 +42,7 @@ public class ILogicFactory
 
     /// <summary>
     /// Saves the member the factory stands for now, in the factory's folder, and returns its full
-    /// name: the factory's own name when the member is the factory itself, null when it can't be named.
+    /// name: null when it can't be named or when the member would be the factory itself.
     /// For the top assembly the member is a new assembly holding the occurrences as they are now,
     /// named by its part number (an assembly has no key parameters of its own).
     /// </summary>
@@ -54,7 +54,7 @@ public class ILogicFactory
         string folder = Path.GetDirectoryName(m_document.FullFileName);
         string extension = Path.GetExtension(m_document.FullFileName);
         string fullName = Path.Combine(folder, name + extension);
-        if (string.Equals(fullName, m_document.FullFileName, StringComparison.OrdinalIgnoreCase)) return m_document.FullFileName;
+        if (string.Equals(fullName, m_document.FullFileName, StringComparison.OrdinalIgnoreCase)) return null;
 
         // The member is no factory itself: the mark is left out of the copy.
         InventorProperty.GetOrSetProp(m_document, PropertiesForDesignTrackingPropertiesEnum.kCategoriesDesignTrackingProperties, "", true);

@@ -60,6 +60,32 @@ public class ILogicFactoryTests
     }
 
     [Fact]
+    public void GenerateOnAFactoryWhosePartNumberIsItsFileNameKeepsItOpenWithItsOccurrencesReplaced()
+    {
+        using (var host = new Host())
+        {
+            string plate = SavedFactoryPart(host, "Plate", 40);
+            host.Click("FlagiLogicPartCommand");
+            host.App.Documents.ItemByName(plate).Save();
+
+            var top = (AssemblyDocument)host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject);
+            top.ComponentDefinition.Occurrences.Add(plate, null);
+            top.PropertySets["Design Tracking Properties"]["Part Number"].Value = "Frame";
+            top.SaveAs(Path.Combine(host.Folder, "Frame.iam"), false);
+            host.Click("FlagiLogicPartCommand");
+            top.Save();
+
+            host.Answer("OK");
+            host.Click("GenerateiLogicPartsCommand");
+
+            Assert.Contains("Generated iLogic Factory members", host.Messages);
+            Assert.Same(top, host.App.ActiveDocument);
+            Assert.Same(top, host.App.Documents.ItemByName(top.FullFileName));
+            Assert.Equal(Path.Combine(host.Folder, "Plate_40.ipt"), top.ComponentDefinition.Occurrences[1].ReferencedFileName);
+        }
+    }
+
+    [Fact]
     public void FlagRefusesAnUnsavedDocumentAndGenerateRefusesAPart()
     {
         using (var host = new Host())
