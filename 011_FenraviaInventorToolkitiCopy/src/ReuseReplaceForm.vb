@@ -78,7 +78,7 @@ Public Class ReuseReplaceForm
 
                 Dim filename As String = System.IO.Path.GetFileNameWithoutExtension(FullFileName)
 
-                DGV.Rows.Add(part, copy, filename, FullFileName)
+                DGV.Rows.Add(part.ToBitmap(), copy.ToBitmap(), filename, FullFileName)
 
                 ' True when this part itself references other files.
                 Dim derived As Boolean = CType(Doc.File.ReferencedFileDescriptors, Inventor.FileDescriptorsEnumerator).Count > 0
@@ -128,10 +128,10 @@ Public Class ReuseReplaceForm
         If cell.Style.BackColor = SystemColors.ControlLight Then Exit Sub
         ' Any value other than "Reuse" toggles to "Reuse".
         If DictCopyReuse(cellFileName) = "Reuse" Then
-            cell.Value = copy
+            cell.Value = copy.ToBitmap()
             DictCopyReuse(cellFileName) = "Copy"
         Else
-            cell.Value = reuse
+            cell.Value = reuse.ToBitmap()
             DictCopyReuse(cellFileName) = "Reuse"
         End If
 

@@ -6,25 +6,6 @@ Imports Excel = Microsoft.Office.Interop.Excel
 ''' <summary>iCopy (011): work points from Excel, and single and multiple copy-and-place of a template.</summary>
 Public Class ICopyTests
 
-    ''' <summary>
-    ''' Mono's grid image cells can't show an Icon value (.NET turns it into a bitmap; Mono throws while
-    ''' painting, which ends ReuseReplaceForm's dialog): this Icon converter does the turn.
-    ''' </summary>
-    Private Class IconToImageConverter
-        Inherits System.Drawing.IconConverter
-        Public Overrides Function CanConvertTo(context As System.ComponentModel.ITypeDescriptorContext, destinationType As Type) As Boolean
-            Return destinationType Is GetType(System.Drawing.Image) OrElse MyBase.CanConvertTo(context, destinationType)
-        End Function
-        Public Overrides Function ConvertTo(context As System.ComponentModel.ITypeDescriptorContext, culture As Globalization.CultureInfo, value As Object, destinationType As Type) As Object
-            If TypeOf value Is System.Drawing.Icon AndAlso destinationType Is GetType(System.Drawing.Image) Then Return CType(value, System.Drawing.Icon).ToBitmap()
-            Return MyBase.ConvertTo(context, culture, value, destinationType)
-        End Function
-    End Class
-
-    Shared Sub New()
-        System.ComponentModel.TypeDescriptor.AddAttributes(GetType(System.Drawing.Icon), New System.ComponentModel.TypeConverterAttribute(GetType(IconToImageConverter)))
-    End Sub
-
     ''' <summary>Answers a file dialog: types the path into the name box and clicks its button.</summary>
     Private Shared Sub ChooseFile(f As Form, fileName As String)
         Host.FindControls(Of ComboBox)(f).Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = fileName
