@@ -200,20 +200,19 @@ Public Class FrmMCEditPropertyDef
                 Dim datarow As DataGridViewRow = DataGridProperties.Rows(cellhittest.RowIndex)
                 ' Kept for the menu item handlers, which run after this event.
                 datatcontextrow = datarow
-                ' Move Up is hidden for the first row and the placeholder. The item key lookup
-                ' ignores case, so "moveup" finds MoveUp.
+                ' Move Up is hidden for the first row and the placeholder.
                 If datarow.Index = 0 Or datarow.Index = DataGridProperties.Rows.Count - 1 Then
-                    GridContextMenu.Items("moveup").Visible = False
+                    GridContextMenu.Items("MoveUp").Visible = False
                 Else
-                    GridContextMenu.Items("moveup").Visible = True
+                    GridContextMenu.Items("MoveUp").Visible = True
                 End If
 
                 ' Move Down is hidden for the last data row and the placeholder, so the Index + 1
                 ' in MoveDown_Click stays on a real row.
                 If datarow.Index >= DataGridProperties.Rows.Count - 2 Then
-                    GridContextMenu.Items("movedown").Visible = False
+                    GridContextMenu.Items("MoveDown").Visible = False
                 Else
-                    GridContextMenu.Items("movedown").Visible = True
+                    GridContextMenu.Items("MoveDown").Visible = True
                 End If
 
                 If datarow.Index = DataGridProperties.Rows.Count - 1 Then
@@ -300,6 +299,7 @@ Public Class FrmMCEditPropertyDef
         Try
             propvalue1 = CInt(datarow1.Cells("proporder").Value)
             propvalue2 = CInt(datarow2.Cells("proporder").Value)
+            Dim grid As DataGridView = datarow1.DataGridView
 
             ' Start at 9999 and step past either live value so the spare never matches a row being
             ' swapped.
@@ -309,14 +309,14 @@ Public Class FrmMCEditPropertyDef
             End While
 
             CType(datarow2.DataBoundItem.row, DataRow).Item("proporder") = proptemp
-            Finddatagridviewrowwithproporder(propvalue1, datarow1.DataGridView).DataBoundItem.row("proporder") = propvalue2
-            datarow1.DataGridView.Refresh()
-            Finddatagridviewrowwithproporder(proptemp, datarow1.DataGridView).DataBoundItem.row("proporder") = propvalue1
-            datarow1.DataGridView.Refresh()
+            Finddatagridviewrowwithproporder(propvalue1, grid).DataBoundItem.row("proporder") = propvalue2
+            grid.Refresh()
+            Finddatagridviewrowwithproporder(proptemp, grid).DataBoundItem.row("proporder") = propvalue1
+            grid.Refresh()
 
-            changerow = Finddatagridviewrowwithproporder(propvalue2, datarow1.DataGridView)
+            changerow = Finddatagridviewrowwithproporder(propvalue2, grid)
 
-            For Each rowswap As DataGridViewRow In CType(datarow1.DataGridView.Rows(), System.Collections.IEnumerable)
+            For Each rowswap As DataGridViewRow In CType(grid.Rows(), System.Collections.IEnumerable)
                 rowswap.Selected = False
             Next
 

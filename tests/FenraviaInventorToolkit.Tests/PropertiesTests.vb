@@ -152,4 +152,43 @@ Public Class PropertiesTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub EditorRowMenuMovesARowUpInTheGridAndTheFile()
+        Using host As New Host()
+            NewPart(host)
+            Dim menuOpen As Boolean
+            Dim shown As String() = Nothing
+            Dim fault As Exception = Nothing
+            host.Answer(Sub(f)
+                            Host.FindControls(Of Button)(Page(f, "Set Properties")).First(Function(b) b.Text = "Edit...").PerformClick()
+                            Host.ClickButton(f, "OK")
+                        End Sub)
+            host.Answer(Sub(editor)
+                            Try
+                                Page(editor, "Properties")
+                                Dim grid = Host.FindControl(Of DataGridView)(editor, "DataGridProperties")
+                                ' The user right-clicks the third row's header and picks Move Up.
+                                Dim header = grid.GetCellDisplayRectangle(-1, 2, False)
+                                GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(grid,
+                                    {New MouseEventArgs(MouseButtons.Right, 1, header.X + 2, header.Y + 2, 0)})
+                                menuOpen = grid.ContextMenuStrip.Visible
+                                grid.ContextMenuStrip.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "Move Up").PerformClick()
+                                shown = grid.Rows.Cast(Of DataGridViewRow)().Take(4).Select(Function(r) CStr(r.Cells(0).Value)).ToArray()
+                            Catch ex As Exception
+                                fault = ex
+                            End Try
+                            Host.ClickButton(editor, "OK")
+                        End Sub)
+            host.Click("SettingsCommand")
+
+            Assert.Null(fault)
+            Assert.True(menuOpen)
+            Assert.Equal({"Part Number", "Finish", "Description", "Drawing Number"}, shown)
+            Dim written As New PropertyDef()
+            written.ReadXml(Path.Combine(host.Folder, "PropertyDef.xml"))
+            Dim order = written.Tables("Property").Rows.Cast(Of DataRow)().OrderBy(Function(r) CInt(r("proporder"))).Select(Function(r) CStr(r("PropertyName")))
+            Assert.Equal(shown, order.ToArray())
+        End Using
+    End Sub
+
 End Class
