@@ -311,6 +311,7 @@ Public MustInherit Class AutoBase
         ElseIf MirrorFolder <> "False" Then
             ' The mirror folder is created when it does not exist yet.
             publishFolder = GetMirrorFolderLocation(MirrorFolder, System.IO.Path.GetDirectoryName(sourceFileName), "Fenravia Toolkit - Auto " + fileExportType.ToString + " Export")
+            If publishFolder = "" Then Return ""
             If System.IO.Directory.Exists(publishFolder) = False Then
                 System.IO.Directory.CreateDirectory(publishFolder)
             End If

@@ -117,6 +117,20 @@ Public Class ExportTests
         Directory.Delete(mirror, True)
     End Sub
 
+    ''' <summary>Mirror folder but no workspace in the project: the user is told, and the export ends there.</summary>
+    <Fact>
+    Public Sub AMirrorFolderWithoutAWorkspaceEndsAfterItsMessage()
+        Using host = NewHost("AUTOMODELDWG", "SameFolderAsFile", "False", "AUTOMODELDWG", "MirrorFolder", Path.Combine(Path.GetTempPath(), "fenravia-tests", "mirror-none"))
+            host.App.DesignProjectManager.ActiveDesignProject.WorkspacePath = ""
+            NewDocument(host, "iam", "Frame")
+            host.Answer("OK")
+            host.Click("AutoModelDWGCommand")
+
+            Assert.Equal({"There is currently no workspace location defined in the active Inventor project file. This must be corrected before proceeding - exiting now..."}, host.Messages)
+            Assert.Empty(Directory.GetFiles(host.Folder, "*.dwg"))
+        End Using
+    End Sub
+
     ''' <summary>Saving exports the saved document (not the active one), for DWG drawings by the DWG flag, before the save when attaching, replacing the earlier attachment.</summary>
     <Fact>
     Public Sub SavingADocumentOfAnIncludedTypeExportsAndAttachesIt()
