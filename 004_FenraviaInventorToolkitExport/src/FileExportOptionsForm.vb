@@ -681,14 +681,14 @@ Public Class FileExportOptionsForm
 
     ''' <summary>
     ''' Shows the stored name pattern when the build option is on, and a placeholder otherwise. An
-    ''' empty stored pattern shows a dark red prompt, which blocks OK until it is replaced.
+    ''' empty or unset ("False") stored pattern shows a dark red prompt that blocks OK until replaced.
     ''' </summary>
     Public Sub SetFileNameBuildTextBox(IsOn As Boolean)
         If IsOn Then
 
             Me.TextBoxFileNameBuildFromProperties.Enabled = True
 
-            If Me.FileNameBuildFromiPropertiesValue <> "" Then
+            If Me.FileNameBuildFromiPropertiesValue <> "" AndAlso Me.FileNameBuildFromiPropertiesValue <> "False" Then
                 Me.TextBoxFileNameBuildFromProperties.Text = Me.FileNameBuildFromiPropertiesValue
                 Me.TextBoxFileNameBuildFromProperties.ForeColor = Color.Black
             Else

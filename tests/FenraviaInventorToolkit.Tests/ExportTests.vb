@@ -165,6 +165,27 @@ Public Class ExportTests
         End Using
     End Sub
 
+    ''' <summary>No name pattern stored yet: choosing to build the name shows the red prompt, and OK is refused until it is replaced.</summary>
+    <Fact>
+    Public Sub AnEmptyNamePatternGivesTheRedPrompt()
+        Using host = NewHost()
+            Dim prompt As String = Nothing, colour As System.Drawing.Color
+            Configure(host, "ButtonOptionsSTEP", Sub(f)
+                                                     Host.FindControl(Of RadioButton)(f, "RadioButtonFileNameBuildFromiProperties").Checked = True
+                                                     Dim box = Host.FindControl(Of TextBox)(f, "TextBoxFileNameBuildFromProperties")
+                                                     prompt = box.Text : colour = box.ForeColor
+                                                     host.Answer(Sub(m)
+                                                                     Host.ClickButton(m, "OK")
+                                                                     f.BeginInvoke(Sub() Host.ClickButton(f, "Cancel"))
+                                                                 End Sub)
+                                                 End Sub)
+
+            Assert.Equal("Please enter text to build file name...", prompt)
+            Assert.Equal(System.Drawing.Color.DarkRed, colour)
+            Assert.Contains("Please correct the entries in red before continuing...", host.Messages)
+        End Using
+    End Sub
+
     ''' <summary>Save as image: the form saves the active view at the asked size and keeps the choices.</summary>
     <Fact>
     Public Sub SaveAsImageSavesTheViewToTheNamedFile()
