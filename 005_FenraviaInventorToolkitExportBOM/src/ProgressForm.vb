@@ -164,8 +164,11 @@ Public Class ProgressForm
                 Next
             End If
 
-            ' A template has its own headings; a blank workbook gets them at the start cell.
-            Dim headings As New List(Of String) From {"Item", "Qty", "Part Number", "Description"}
+            ' The columns the BOM customization lists, in its order (the shipped one's when it is
+            ' missing). A template has its own headings; a blank workbook gets them at the start cell.
+            Dim columns As New List(Of String) From {"Item", "QTY", "Part Number", "Description"}
+            If IO.File.Exists(bOMCustomizationFile) Then columns = Xml.Linq.XDocument.Load(bOMCustomizationFile).Descendants("Column").Select(Function(c) c.Attribute("Name").Value).ToList()
+            Dim headings As New List(Of String)(columns)
             If includeCostingLink Then headings.Add("Price")
             If Not exportToTemplate Then
                 For i As Integer = 0 To headings.Count - 1
@@ -178,12 +181,11 @@ Public Class ProgressForm
                 ShowProgress("Writing row " & (n + 1) & " of " & rows.Count & "...", n + 2)
                 Dim oRow As Inventor.BOMRow = rows(n)
                 Dim rowDoc As Object = oRow.ComponentDefinitions.Item(1).Document
-                objSheet.Cells(row, col) = oRow.ItemNumber
-                objSheet.Cells(row, col + 1) = oRow.ItemQuantity
-                objSheet.Cells(row, col + 2) = PropertyValue(rowDoc, "Part Number")
-                objSheet.Cells(row, col + 3) = PropertyValue(rowDoc, "Description")
+                For i As Integer = 0 To columns.Count - 1
+                    objSheet.Cells(row, col + i) = If(columns(i) = "Item", oRow.ItemNumber, If(columns(i) = "QTY", oRow.ItemQuantity, PropertyValue(rowDoc, columns(i))))
+                Next
                 If includeCostingLink Then
-                    objSheet.Cells(row, col + 4) = LookUpPrice(costing, PropertyValue(rowDoc, propertyForCosting))
+                    objSheet.Cells(row, col + columns.Count) = LookUpPrice(costing, PropertyValue(rowDoc, propertyForCosting))
                 End If
                 row += 1
             Next

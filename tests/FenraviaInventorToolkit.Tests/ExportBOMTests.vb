@@ -56,7 +56,7 @@ Public Class ExportBOMTests
             host.Click("ExportBOMCommand")
             Assert.Equal("BOM exported to " & output, host.Messages.Last())
             Assert.Equal({"Part Number", "TOP-9"}, Cells(output, "Sheet1", "A1:B1"))
-            Assert.Equal({"Item", "Qty", "Part Number", "Description",
+            Assert.Equal({"Item", "QTY", "Part Number", "Description",
                           "1", "2", "BR-1", "Bracket",
                           "2", "1", "SUB-3", "",
                           "2.1", "2", "PN-2", "Pin",
@@ -93,6 +93,34 @@ Public Class ExportBOMTests
                           "1", "2", "BR-1", "Bracket", "12.25",
                           "2", "3", "PN-2", "Pin", "0.5"}, Cells(output, "BOM", "B2:F4"))
             Assert.Equal("3", CStr(RegistryUtils.ReadRegistry(RegPath, "Selected BOM View", 0)))
+        End Using
+    End Sub
+
+    ''' <summary>The BOM customization chosen gives the workbook its columns, in its order: QTY the quantity, any other name that iProperty.</summary>
+    <Fact>
+    Public Sub WritesTheColumnsTheBOMCustomizationLists()
+        Using host As New Host()
+            Dim topFile = MakeAssembly(host)
+            CType(host.App.Documents.ItemByName(Path.Combine(host.Folder, "Bracket.ipt")), Document).PropertySets("Inventor User Defined Properties").Add("S235", "Grade")
+            Dim custom = Path.Combine(host.Folder, "Custom.xml")
+            System.IO.File.WriteAllText(custom, "<BOMCustomization><Columns><Column Name=""Part Number"" /><Column Name=""QTY"" />" &
+                                                "<Column Name=""Description"" /><Column Name=""Grade"" /></Columns></BOMCustomization>")
+            RegistryUtils.WriteRegistry(RegPath, "BOM Customization File", custom)
+            RegistryUtils.WriteRegistry(RegPath, "Export to Template", False)
+            RegistryUtils.WriteRegistry(RegPath, "Include Costing Link", False)
+            RegistryUtils.WriteRegistry(RegPath, "Include Title Info", False)
+            RegistryUtils.WriteRegistry(RegPath, "Structured", True)
+            RegistryUtils.WriteRegistry(RegPath, "Selected BOM View", 2)
+            Try
+                host.Answer("Export")
+                host.Answer("OK")
+                host.Click("ExportBOMCommand")
+            Finally
+                Microsoft.Win32.Registry.CurrentUser.OpenSubKey(RegPath, True).DeleteValue("BOM Customization File")
+            End Try
+            Assert.Equal({"Part Number", "QTY", "Description", "Grade", "",
+                          "BR-1", "2", "Bracket", "S235", "",
+                          "SUB-3", "1", "", "", ""}, Cells(Path.ChangeExtension(topFile, ".xlsx"), "Sheet1", "A1:E3"))
         End Using
     End Sub
 
