@@ -456,10 +456,14 @@ Public Class ExportBOMOptions
 
         For Each p As Process In processList
             ' ToUpper with Contains matches any process whose name includes EXCEL, in any case.
-            ' Keys are process IDs as strings.
-            If (p.ProcessName.ToUpper().Contains(processName)) Then
-                processIDs.Add(p.Id.ToString, 0)
-            End If
+            ' Keys are process IDs as strings. A process that has exited since the list was taken
+            ' has no name to read and is skipped.
+            Try
+                If (p.ProcessName.ToUpper().Contains(processName)) Then
+                    processIDs.Add(p.Id.ToString, 0)
+                End If
+            Catch ex As InvalidOperationException
+            End Try
         Next
 
         Return processIDs

@@ -604,10 +604,14 @@ Public Class ExcelLinkForm
         pList = Process.GetProcesses()
         For Each p As Process In pList
             ' Matches any process whose name contains "EXCEL", in any case. Keys are process IDs
-            ' as strings.
-            If p.ProcessName.ToUpper.Contains(ExcelApp) Then
-                ExcelProcessCollect.Add(p.Id.ToString, New Byte)
-            End If
+            ' as strings. A process that has exited since the list was taken has no name to read
+            ' and is skipped.
+            Try
+                If p.ProcessName.ToUpper.Contains(ExcelApp) Then
+                    ExcelProcessCollect.Add(p.Id.ToString, New Byte)
+                End If
+            Catch ex As InvalidOperationException
+            End Try
         Next
         Return ExcelProcessCollect
     End Function

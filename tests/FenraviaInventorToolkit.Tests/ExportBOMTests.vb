@@ -124,6 +124,21 @@ Public Class ExportBOMTests
         End Using
     End Sub
 
+    ''' <summary>Processes starting and ending beside the export don't upset its look for Excel processes.</summary>
+    <Fact>
+    Public Sub ExportsWhileShortProcessesStartAndEndBesideIt()
+        Using host As New Host()
+            Dim output = Path.ChangeExtension(MakeAssembly(host), ".xlsx")
+            RegistryUtils.WriteRegistry(RegPath, "Export to Template", False)
+            RegistryUtils.WriteRegistry(RegPath, "Include Costing Link", False)
+            host.StartShortProcesses()
+            host.Answer("Export")
+            host.Answer("OK")
+            host.Click("ExportBOMCommand")
+            Assert.Equal("BOM exported to " & output, host.Messages.Last())
+        End Using
+    End Sub
+
     <Fact>
     Public Sub RefusesToExportWhileTheCostingSpreadsheetIsMissing()
         Using host As New Host()

@@ -81,6 +81,24 @@ Public Class Host
         Return found
     End Function
 
+    ''' <summary>Starts short processes beside the job, eight at a time, one after another until the host is disposed (returning once each has ended one), so that some end while the job lists the running processes.</summary>
+    Public Sub StartShortProcesses()
+        Dim running As New CountdownEvent(8)
+        For i = 1 To 8
+            Dim t As New Thread(Sub()
+                                    Dim counted = False
+                                    While Not m_stop
+                                        Using p = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("sleep", "0.005") With {.UseShellExecute = False})
+                                            p.WaitForExit()
+                                        End Using
+                                        If Not counted Then running.Signal() : counted = True
+                                    End While
+                                End Sub) With {.IsBackground = True}
+            t.Start()
+        Next
+        running.Wait()
+    End Sub
+
     ''' <summary>Waits for each dialog to be shown, records a message box's text, and hands the dialog its answer.</summary>
     Private Sub Watch()
         Dim handled As New HashSet(Of Form)
