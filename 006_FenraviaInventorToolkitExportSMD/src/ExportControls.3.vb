@@ -75,7 +75,6 @@ Partial Public Class ExportControls
 			MsgBox("This file has not yet been saved and doesn't exist on disk! - please save it first", vbInformation, Title.Replace("_", " "))
 			m_application.UserInterfaceManager.UserInteractionDisabled = False
 			Me.Close()
-			Me.Dispose()
 			Exit Sub
 		End If
 
@@ -180,7 +179,7 @@ Partial Public Class ExportControls
 			MsgBox("No sheet metal parts found in the current assembly. Exiting...", MsgBoxStyle.Information, Title.Replace("_", " "))
 			DGV.Dispose()
 			Me.Close()
-			Me.Dispose()
+			Exit Sub
 		End If
 
 		TimerEnd = Now
@@ -335,7 +334,6 @@ Partial Public Class ExportControls
 			' A False result means collection failed. The form is closed and the scan stops.
 			If Not GetDocumentDescriptorInfo(oDD, oRefDoc, oOccs, PromptedForSaveReq, CT) Then
 				Me.Close()
-				Me.Dispose()
 				Exit Sub
 			End If
 
@@ -360,7 +358,6 @@ Partial Public Class ExportControls
 				Catch
 					MsgBox("Unable to retrieve the assembly occurrences for the following assembly - please contact developer..." & vbLf & vbLf & oRefAssyDoc.FullFileName, MsgBoxStyle.OkOnly, Title)
 					Me.Close()
-					Me.Dispose()
 					Exit Sub
 				End Try
 
@@ -368,7 +365,6 @@ Partial Public Class ExportControls
 					For Each oDD In oDDE
 						If Not GetDocumentDescriptorInfo(oDD, oRefDoc, oOccs, PromptedForSaveReq, CT) Then
 							Me.Close()
-							Me.Dispose()
 							Exit Sub
 						End If
 					Next

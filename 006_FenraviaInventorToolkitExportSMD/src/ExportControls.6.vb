@@ -145,7 +145,6 @@ Partial Public Class ExportControls
     ''' PerformanceStart.
     ''' </summary>
     Private Sub ShutDown()
-        Me.Dispose()
         ' Failures while clearing the dictionaries are ignored so the application flags below are
         ' always reset.
         Try

@@ -88,4 +88,38 @@ Public Class SheetMetalDxfTests
         End Using
     End Sub
 
+    ''' <summary>Refused on an unsaved assembly, then on one without sheet metal: the next click on a good assembly still exports.</summary>
+    <Fact>
+    Public Sub ExportsRightAfterBeingRefused()
+        Registry.CurrentUser.DeleteSubKeyTree(RegKey, False)
+        Using host As New Host()
+            host.App.DesignProjectManager.ActiveDesignProject.WorkspacePath = host.Folder
+            Dim refused = Sub()
+                              host.Answer(Sub(f)
+                                          End Sub)    ' the export form, refusing while it loads
+                              host.Answer("OK")
+                              host.Click("ExportSheetMetalDXFCommand")
+                          End Sub
+            host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+            refused()
+            host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject).SaveAs(Path.Combine(host.Folder, "Bare.iam"), False)
+            refused()
+            Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+            asm.ComponentDefinition.Occurrences.Add(SheetMetalPart(host, "Plate", 1, True), host.App.TransientGeometry.CreateMatrix())
+            asm.SaveAs(Path.Combine(host.Folder, "Frame.iam"), False)
+            host.Answer(Sub(f)
+                            Host.ClickButton(f, "Export")
+                            Host.ClickButton(f, "Cancel")
+                        End Sub)
+            host.Answer("No")    ' don't show the list of files
+            host.Answer("No")    ' don't open the export folder
+            host.Answer("No")    ' don't view the log
+            host.Click("ExportSheetMetalDXFCommand")
+
+            Assert.Contains(host.Messages, Function(t) t.StartsWith("This file has not yet been saved"))
+            Assert.Contains(host.Messages, Function(t) t.StartsWith("No sheet metal parts found"))
+            Assert.True(System.IO.File.Exists(Path.Combine(host.Folder, "PN-Plate-1-Quantity.dxf")))
+        End Using
+    End Sub
+
 End Class
