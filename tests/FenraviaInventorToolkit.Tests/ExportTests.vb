@@ -117,6 +117,20 @@ Public Class ExportTests
         Directory.Delete(mirror, True)
     End Sub
 
+    ''' <summary>Mirror folder but no workspace in the project: the user is told, and the export ends there.</summary>
+    <Fact>
+    Public Sub AMirrorFolderWithoutAWorkspaceEndsAfterItsMessage()
+        Using host = NewHost("AUTOMODELDWG", "SameFolderAsFile", "False", "AUTOMODELDWG", "MirrorFolder", Path.Combine(Path.GetTempPath(), "fenravia-tests", "mirror-none"))
+            host.App.DesignProjectManager.ActiveDesignProject.WorkspacePath = ""
+            NewDocument(host, "iam", "Frame")
+            host.Answer("OK")
+            host.Click("AutoModelDWGCommand")
+
+            Assert.Equal({"There is currently no workspace location defined in the active Inventor project file. This must be corrected before proceeding - exiting now..."}, host.Messages)
+            Assert.Empty(Directory.GetFiles(host.Folder, "*.dwg"))
+        End Using
+    End Sub
+
     ''' <summary>Saving exports the saved document (not the active one), for DWG drawings by the DWG flag, before the save when attaching, replacing the earlier attachment.</summary>
     <Fact>
     Public Sub SavingADocumentOfAnIncludedTypeExportsAndAttachesIt()
@@ -148,6 +162,27 @@ Public Class ExportTests
 
             Assert.Contains("Invalid character(s)......", host.Messages)
             Assert.Equal("<Part Number>", Registry.CurrentUser.OpenSubKey(RegRoot & "SAT_Translator").GetValue("FileNameBuildFromiPropertiesValue"))
+        End Using
+    End Sub
+
+    ''' <summary>No name pattern stored yet: choosing to build the name shows the red prompt, and OK is refused until it is replaced.</summary>
+    <Fact>
+    Public Sub AnEmptyNamePatternGivesTheRedPrompt()
+        Using host = NewHost()
+            Dim prompt As String = Nothing, colour As System.Drawing.Color
+            Configure(host, "ButtonOptionsSTEP", Sub(f)
+                                                     Host.FindControl(Of RadioButton)(f, "RadioButtonFileNameBuildFromiProperties").Checked = True
+                                                     Dim box = Host.FindControl(Of TextBox)(f, "TextBoxFileNameBuildFromProperties")
+                                                     prompt = box.Text : colour = box.ForeColor
+                                                     host.Answer(Sub(m)
+                                                                     Host.ClickButton(m, "OK")
+                                                                     f.BeginInvoke(Sub() Host.ClickButton(f, "Cancel"))
+                                                                 End Sub)
+                                                 End Sub)
+
+            Assert.Equal("Please enter text to build file name...", prompt)
+            Assert.Equal(System.Drawing.Color.DarkRed, colour)
+            Assert.Contains("Please correct the entries in red before continuing...", host.Messages)
         End Using
     End Sub
 
