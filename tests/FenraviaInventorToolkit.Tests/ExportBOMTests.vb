@@ -96,7 +96,8 @@ Public Class ExportBOMTests
         End Using
     End Sub
 
-    ''' <summary>The BOM customization chosen gives the workbook its columns, in its order: QTY the quantity, any other name that iProperty.</summary>
+    ''' <summary>The BOM customization chosen gives the workbook its columns, in its order: QTY the quantity, any other name that iProperty;
+    ''' processes starting and ending beside the export don't upset its look for Excel processes.</summary>
     <Fact>
     Public Sub WritesTheColumnsTheBOMCustomizationLists()
         Using host As New Host()
@@ -111,6 +112,7 @@ Public Class ExportBOMTests
             RegistryUtils.WriteRegistry(RegPath, "Include Title Info", False)
             RegistryUtils.WriteRegistry(RegPath, "Structured", True)
             RegistryUtils.WriteRegistry(RegPath, "Selected BOM View", 2)
+            host.StartShortProcesses()
             Try
                 host.Answer("Export")
                 host.Answer("OK")
@@ -121,21 +123,6 @@ Public Class ExportBOMTests
             Assert.Equal({"Part Number", "QTY", "Description", "Grade", "",
                           "BR-1", "2", "Bracket", "S235", "",
                           "SUB-3", "1", "", "", ""}, Cells(Path.ChangeExtension(topFile, ".xlsx"), "Sheet1", "A1:E3"))
-        End Using
-    End Sub
-
-    ''' <summary>Processes starting and ending beside the export don't upset its look for Excel processes.</summary>
-    <Fact>
-    Public Sub ExportsWhileShortProcessesStartAndEndBesideIt()
-        Using host As New Host()
-            Dim output = Path.ChangeExtension(MakeAssembly(host), ".xlsx")
-            RegistryUtils.WriteRegistry(RegPath, "Export to Template", False)
-            RegistryUtils.WriteRegistry(RegPath, "Include Costing Link", False)
-            host.StartShortProcesses()
-            host.Answer("Export")
-            host.Answer("OK")
-            host.Click("ExportBOMCommand")
-            Assert.Equal("BOM exported to " & output, host.Messages.Last())
         End Using
     End Sub
 

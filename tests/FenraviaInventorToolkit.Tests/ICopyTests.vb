@@ -38,6 +38,7 @@ Public Class ICopyTests
             book.SaveAs(bookFile)
             xl.Quit()
 
+            host.StartShortProcesses()   ' processes starting and ending beside it don't upset its look for Excel
             host.Answer(Sub(f)
                             Host.ClickButton(f, "Browse")
                             Host.FindControl(Of TextBox)(f, "TextBoxStartCellForXYZ").Text = "B2"
@@ -59,41 +60,6 @@ Public Class ICopyTests
             Assert.Equal(3.0, wps("P1-1").Point.Z, 6)
             Assert.Equal(5.0, wps("P2-1").Point.X, 6)
             Assert.False(host.App.UserInterfaceManager.UserInteractionDisabled)
-        End Using
-    End Sub
-
-    ''' <summary>Processes starting and ending beside the Excel link don't upset its look for Excel processes: the sheet's point is read.</summary>
-    <Fact>
-    Public Sub ExcelLinkReadsTheSheetWhileShortProcessesStartAndEndBesideIt()
-        Using host As New Host()
-            Dim part As PartDocument = host.App.Documents.Add(DocumentTypeEnum.kPartDocumentObject)
-            part.SaveAs(Path.Combine(host.Folder, "Plate.ipt"), False)
-            Dim xl As New Excel.Application
-            Dim book = xl.Workbooks.Add()
-            Dim rows = {New Object() {"Name", "X", "Y", "Z"}, New Object() {"P1", 10, 20, 30}}
-            For r = 0 To 1
-                For c = 0 To 3
-                    book.Worksheets(1).Cells(r + 1, c + 1) = rows(r)(c)
-                Next
-            Next
-            Dim bookFile = Path.Combine(host.Folder, "Points.xlsx")
-            book.SaveAs(bookFile)
-            xl.Quit()
-
-            host.StartShortProcesses()
-            host.Answer(Sub(f)
-                            Host.ClickButton(f, "Browse")
-                            Host.FindControl(Of TextBox)(f, "TextBoxStartCellForXYZ").Text = "B2"
-                            Host.FindControl(Of TextBox)(f, "TextBoxNameColumns").Text = "1"
-                            Host.FindControl(Of RadioButton)(f, "RadioButtonAddFromExcel").Checked = True
-                            Host.ClickButton(f, "Generate")
-                            Host.ClickButton(f, "Cancel")
-                        End Sub)
-            host.Answer(Sub(f) ChooseFile(f, bookFile))
-            host.Answer("OK")
-            host.Click("ExcelLinkCommand")
-
-            Assert.Equal({"Center Point", "P1-1"}, part.ComponentDefinition.WorkPoints.Cast(Of WorkPoint).Select(Function(w) w.Name).ToArray())
         End Using
     End Sub
 
