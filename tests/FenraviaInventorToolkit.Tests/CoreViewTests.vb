@@ -73,8 +73,6 @@ Public Class CoreViewTests
 
     <Fact>
     Public Sub OpenExplorerShowsTheSelectedOccurrencesFile()
-        Dim log = IO.Path.GetTempFileName()
-        Environment.SetEnvironmentVariable("EXPLORER_LOG", log)
         Using host As New Host()
             Dim part As PartDocument = host.App.Documents.Add(DocumentTypeEnum.kPartDocumentObject)
             host.Answer("OK")
@@ -85,17 +83,8 @@ Public Class CoreViewTests
             part.SaveAs(partFile, False)
             Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
             asm.SelectSet.Select(asm.ComponentDefinition.Occurrences.Add(partFile, host.App.TransientGeometry.CreateMatrix()))
-            host.Click("OpenExplorerCommand")
-
-            Dim waited = 0
-            While IO.File.ReadAllText(log) = "" AndAlso waited < 100
-                Threading.Thread.Sleep(50)
-                waited += 1
-            End While
-            Assert.Equal(partFile, IO.File.ReadAllText(log).Trim())
+            Assert.Equal(partFile, Host.ExplorerShown(Sub() host.Click("OpenExplorerCommand")))
         End Using
-        Environment.SetEnvironmentVariable("EXPLORER_LOG", Nothing)
-        IO.File.Delete(log)
     End Sub
 
 End Class

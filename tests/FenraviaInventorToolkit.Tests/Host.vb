@@ -81,6 +81,24 @@ Public Class Host
         Return found
     End Function
 
+    ''' <summary>Runs the action with the Explorer stand-in logging to a file; what Explorer was asked to show.</summary>
+    Public Shared Function ExplorerShown(action As Action) As String
+        Dim log = Path.GetTempFileName()
+        Environment.SetEnvironmentVariable("EXPLORER_LOG", log)
+        Try
+            action()
+            Dim waited = 0
+            While System.IO.File.ReadAllText(log) = "" AndAlso waited < 100
+                Thread.Sleep(50)
+                waited += 1
+            End While
+            Return System.IO.File.ReadAllText(log).Trim()
+        Finally
+            Environment.SetEnvironmentVariable("EXPLORER_LOG", Nothing)
+            System.IO.File.Delete(log)
+        End Try
+    End Function
+
     ''' <summary>Starts short processes beside the job, eight at a time, one after another until the host is disposed (returning once each has ended one), so that some end while the job lists the running processes.</summary>
     Public Sub StartShortProcesses()
         Dim running As New CountdownEvent(8)

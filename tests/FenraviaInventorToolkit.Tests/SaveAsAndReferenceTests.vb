@@ -14,6 +14,17 @@ Public Class SaveAsAndReferenceTests
         Return doc
     End Function
 
+    ''' <summary>Frame.iam holding count occurrences of a saved, closed part of that name.</summary>
+    Private Shared Function Frame(host As Host, partName As String, count As Integer) As AssemblyDocument
+        Saved(host, DocumentTypeEnum.kPartDocumentObject, partName).Close()
+        Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+        For i = 1 To count
+            asm.ComponentDefinition.Occurrences.Add(Path.Combine(host.Folder, partName), Nothing)
+        Next
+        asm.SaveAs(Path.Combine(host.Folder, "Frame.iam"), False)
+        Return asm
+    End Function
+
     Private Shared Function References(fileName As String, host As Host) As String
         Dim doc As Document = host.App.Documents.Open(fileName, False)
         Return String.Join(";", doc.File.ReferencedFileDescriptors.Cast(Of FileDescriptor)().Select(Function(d) Path.GetFileName(d.FullFileName)))
@@ -124,17 +135,13 @@ Public Class SaveAsAndReferenceTests
     <Fact>
     Public Sub CopyAndReplaceComponentReplacesThePickedOccurrenceWithACopy()
         Using host As New Host()
-            Dim bolt = Saved(host, DocumentTypeEnum.kPartDocumentObject, "Bolt.ipt")
-            bolt.Close()
-            Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+            Dim asm = Frame(host, "Bolt.ipt", 2)
             Dim occs = asm.ComponentDefinition.Occurrences
-            occs.Add(bolt.FullFileName, Nothing)
-            occs.Add(bolt.FullFileName, Nothing)
-            asm.SaveAs(Path.Combine(host.Folder, "Frame.iam"), False)
+            Dim bolt = Path.Combine(host.Folder, "Bolt.ipt")
 
             ' A file the assembly already uses is refused.
             asm.SelectSet.Select(occs(2))
-            host.App.FileDialogAnswers.Enqueue(bolt.FullFileName)
+            host.App.FileDialogAnswers.Enqueue(bolt)
             host.Answer("OK")
             host.Click("CopyAndReplaceComponentCommand")
             Assert.Contains("Failed to overwrite file because it is referenced in the current assembly", host.Messages)
@@ -147,7 +154,7 @@ Public Class SaveAsAndReferenceTests
             host.Click("CopyAndReplaceComponentCommand")
 
             Assert.Equal(Path.Combine(host.Folder, "Bolt - Copy.ipt"), occs(1).ReferencedFileName)
-            Assert.Equal(bolt.FullFileName, occs(2).ReferencedFileName)
+            Assert.Equal(bolt, occs(2).ReferencedFileName)
             Assert.Same(asm, host.App.ActiveDocument)
             asm.Save()
             asm.Close()
@@ -158,11 +165,8 @@ Public Class SaveAsAndReferenceTests
     <Fact>
     Public Sub CopyAndReplaceComponentWithAPartWindowOpenReplacesTheOccurrence()
         Using host As New Host()
-            Dim bolt = Saved(host, DocumentTypeEnum.kPartDocumentObject, "Bolt.ipt")
-            bolt.Close()
-            Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
-            Dim occ = asm.ComponentDefinition.Occurrences.Add(bolt.FullFileName, Nothing)
-            asm.SaveAs(Path.Combine(host.Folder, "Frame.iam"), False)
+            Dim asm = Frame(host, "Bolt.ipt", 1)
+            Dim occ = asm.ComponentDefinition.Occurrences(1)
             Saved(host, DocumentTypeEnum.kPartDocumentObject, "Nut.ipt")   ' a part window opened after the assembly
             asm.Activate()
 
@@ -180,14 +184,8 @@ Public Class SaveAsAndReferenceTests
     <Fact>
     Public Sub CopyAndReplaceComponentOfEveryOccurrenceKeepsTheirNamesUnique()
         Using host As New Host()
-            Dim rail = Saved(host, DocumentTypeEnum.kPartDocumentObject, "Rail.ipt")
-            rail.Close()
-            Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+            Dim asm = Frame(host, "Rail.ipt", 3)
             Dim occs = asm.ComponentDefinition.Occurrences
-            For i = 1 To 3
-                occs.Add(rail.FullFileName, Nothing)
-            Next
-            asm.SaveAs(Path.Combine(host.Folder, "Frame.iam"), False)
 
             asm.SelectSet.Select(occs(2))
             host.App.FileDialogAnswers.Enqueue(Path.Combine(host.Folder, "Rail-S"))
@@ -200,37 +198,23 @@ Public Class SaveAsAndReferenceTests
 
     <Fact>
     Public Sub ContextMenuOfOneSelectedOccurrenceOpensItsLocationAndCopiesAndReplacesIt()
-        Dim log = Path.GetTempFileName()
-        Environment.SetEnvironmentVariable("EXPLORER_LOG", log)
         Using host As New Host()
-            Dim bolt = Saved(host, DocumentTypeEnum.kPartDocumentObject, "Bolt.ipt")
-            bolt.Close()
-            Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+            Dim asm = Frame(host, "Bolt.ipt", 2)
             Dim occs = asm.ComponentDefinition.Occurrences
-            occs.Add(bolt.FullFileName, Nothing)
-            occs.Add(bolt.FullFileName, Nothing)
-            asm.SaveAs(Path.Combine(host.Folder, "Frame.iam"), False)
+            Dim bolt = Path.Combine(host.Folder, "Bolt.ipt")
             asm.SelectSet.Select(occs(2))
 
             Dim menu = host.App.CommandManager.UserInputEvents.ShowContextMenu()
             Assert.Equal({"Open File Location", "Copy And Replace Component"}, menu.Controls.Cast(Of ControlDefinition)().Select(Function(c) c.DisplayName))
 
-            menu.Controls("Open File Location").Execute()
-            Dim waited = 0
-            While IO.File.ReadAllText(log) = "" AndAlso waited < 100
-                Threading.Thread.Sleep(50)
-                waited += 1
-            End While
-            Assert.Equal(bolt.FullFileName, IO.File.ReadAllText(log).Trim())
+            Assert.Equal(bolt, Host.ExplorerShown(Sub() menu.Controls("Open File Location").Execute()))
 
             host.App.FileDialogAnswers.Enqueue(Path.Combine(host.Folder, "Bolt - Copy"))
             host.Answer("No")
             menu.Controls("Copy And Replace Component").Execute()
-            Assert.Equal(bolt.FullFileName, occs(1).ReferencedFileName)
+            Assert.Equal(bolt, occs(1).ReferencedFileName)
             Assert.Equal(Path.Combine(host.Folder, "Bolt - Copy.ipt"), occs(2).ReferencedFileName)
         End Using
-        Environment.SetEnvironmentVariable("EXPLORER_LOG", Nothing)
-        IO.File.Delete(log)
     End Sub
 
 End Class

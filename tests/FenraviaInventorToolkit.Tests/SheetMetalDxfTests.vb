@@ -104,22 +104,27 @@ Public Class SheetMetalDxfTests
             refused()
             host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject).SaveAs(Path.Combine(host.Folder, "Bare.iam"), False)
             refused()
-            Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
-            asm.ComponentDefinition.Occurrences.Add(SheetMetalPart(host, "Plate", 1, True), host.App.TransientGeometry.CreateMatrix())
-            asm.SaveAs(Path.Combine(host.Folder, "Frame.iam"), False)
-            host.Answer(Sub(f)
-                            Host.ClickButton(f, "Export")
-                            Host.ClickButton(f, "Cancel")
-                        End Sub)
-            host.Answer("No")    ' don't show the list of files
-            host.Answer("No")    ' don't open the export folder
-            host.Answer("No")    ' don't view the log
-            host.Click("ExportSheetMetalDXFCommand")
+            ExportFrame(host, "Plate", 0.1)
 
             Assert.Contains(host.Messages, Function(t) t.StartsWith("This file has not yet been saved"))
             Assert.Contains(host.Messages, Function(t) t.StartsWith("No sheet metal parts found"))
             Assert.True(System.IO.File.Exists(Path.Combine(host.Folder, "PN-Plate-1-Quantity.dxf")))
         End Using
+    End Sub
+
+    ''' <summary>Saves Frame.iam holding one unfolded sheet-metal part and exports it with the settings stored.</summary>
+    Private Shared Sub ExportFrame(host As Host, partName As String, thickness As Double)
+        Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+        asm.ComponentDefinition.Occurrences.Add(SheetMetalPart(host, partName, 1, True, thickness), host.App.TransientGeometry.CreateMatrix())
+        asm.SaveAs(Path.Combine(host.Folder, "Frame.iam"), False)
+        host.Answer(Sub(f)
+                        Host.ClickButton(f, "Export")
+                        Host.ClickButton(f, "Cancel")
+                    End Sub)
+        host.Answer("No")    ' don't show the list of files
+        host.Answer("No")    ' don't open the export folder
+        host.Answer("No")    ' don't view the log
+        host.Click("ExportSheetMetalDXFCommand")
     End Sub
 
     ''' <summary>Exports the one part of an assembly with the settings stored as given; the lines of the file of that name.</summary>
@@ -132,17 +137,7 @@ Public Class SheetMetalDxfTests
         End Using
         Using host As New Host()
             host.App.DesignProjectManager.ActiveDesignProject.WorkspacePath = host.Folder
-            Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
-            asm.ComponentDefinition.Occurrences.Add(SheetMetalPart(host, "Base", 1, True, thickness), host.App.TransientGeometry.CreateMatrix())
-            asm.SaveAs(Path.Combine(host.Folder, "Frame.iam"), False)
-            host.Answer(Sub(f)
-                            Host.ClickButton(f, "Export")
-                            Host.ClickButton(f, "Cancel")
-                        End Sub)
-            host.Answer("No")    ' don't show the list of files
-            host.Answer("No")    ' don't open the export folder
-            host.Answer("No")    ' don't view the log
-            host.Click("ExportSheetMetalDXFCommand")
+            ExportFrame(host, "Base", thickness)
             Return System.IO.File.ReadAllLines(Path.Combine(host.Folder, fileName))
         End Using
     End Function
