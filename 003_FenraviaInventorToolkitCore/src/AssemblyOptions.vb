@@ -23,7 +23,7 @@ Public Class AssemblyOptions
     End Sub
 
     Public Sub AssemblyOptions_Set()
-        ' Saves the combo text, so a typed name not in the list is kept too.
+        ' Saves the combo text; a name not in the list is saved as Base.
         RandomColour.ColourScheme = cbColourScheme.Text
     End Sub
 

@@ -225,8 +225,7 @@ Partial Public Class RandomColourPaintCommand
             Return colorscheme.ToString
         End Get
         Set(ByVal Value As String)
-            ' Any unrecognised name falls back to Base in memory. The value written to the
-            ' registry is still the string that was passed in.
+            ' Any unrecognised name falls back to Base; the registry gets the name of the scheme chosen.
             Select Case Value
                 Case "Base"
                     colorscheme = Scheme.Base
@@ -237,7 +236,7 @@ Partial Public Class RandomColourPaintCommand
                 Case Else
                     colorscheme = Scheme.Base
             End Select
-            RegistryUtils.WriteRegistry(regpath, colourshemeRegkey, Value, RegistryHive.CurrentUser)
+            RegistryUtils.WriteRegistry(regpath, colourshemeRegkey, colorscheme.ToString, RegistryHive.CurrentUser)
         End Set
     End Property
 

@@ -46,6 +46,12 @@ Partial Public Class RenumberBalloonSelectionCommand
         m_interactionEvents.StatusBarText = "Select the balloon to renumber from"
     End Sub
 
+    Public Overrides Sub Dispose()
+        m_ClockCmd.Delete()
+        m_AntiClockCmd.Delete()
+        MyBase.Dispose()
+    End Sub
+
     Public Overrides Sub StopCommand()
         RemoveHandler m_application.CommandManager.UserInputEvents.OnContextMenu, AddressOf OnContextMenu
         MyBase.StopCommand()

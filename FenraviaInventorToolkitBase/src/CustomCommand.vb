@@ -75,7 +75,7 @@ Public MustInherit Class CustomCommand
         Return m_appLevel >= m_level
     End Function
 
-    ''' <summary>Lets the command's button and event handlers go.</summary>
+    ''' <summary>Deletes the command's buttons and lets its event handlers go.</summary>
     Public Overridable Sub Dispose()
         StopCommand()
         If m_buttonDefinition Is Nothing Then Return
@@ -83,6 +83,10 @@ Public MustInherit Class CustomCommand
         RemoveHandler m_application.ApplicationEvents.OnSaveDocument, AddressOf AppEvent_OnSaveDocument_Handler
         RemoveHandler m_application.ApplicationEvents.OnOpenDocument, AddressOf AppEvent_OnOpenDocument_Handler
         RemoveHandler m_application.FileUIEvents.OnPopulateFileMetadata, AddressOf OnPopulateFileMetadata
+        ' Its buttons go too, so that the add-in activated again can make them anew.
+        For Each button As ButtonDefinition In {m_buttonDefinition, m_SkipCmd, m_CancelCmd}
+            If button IsNot Nothing Then button.Delete()
+        Next
         m_buttonDefinition = Nothing
     End Sub
 

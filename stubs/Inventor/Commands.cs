@@ -46,7 +46,8 @@ namespace Inventor
         public object StandardIcon { get; set; }
         public object LargeIcon { get; set; }
         public virtual void Execute() { }
-        public void Delete() { }
+        internal ControlDefinitions owner;
+        public void Delete() => owner?.RemoveItem(this);
     }
 
     public partial class ButtonDefinition : ControlDefinition
@@ -73,6 +74,7 @@ namespace Inventor
                 DescriptionText = descriptionText, ToolTipText = toolTipText, StandardIcon = standardIcon,
                 LargeIcon = largeIcon, ButtonDisplay = buttonDisplay,
             };
+            b.owner = this;
             AddItem(b);
             return b;
         }

@@ -46,6 +46,15 @@ Public Class AssemblyToolsTests
         End Using
     End Sub
 
+    ''' <summary>Types the scheme in Settings > Assembly and saves with OK.</summary>
+    Private Shared Sub ChooseScheme(host As Host, scheme As String)
+        host.Answer(Sub(f)
+                        Host.FindControls(Of ComboBox)(f).First(Function(c) c.Name = "cbColourScheme").Text = scheme
+                        Host.ClickButton(f, "OK")
+                    End Sub)
+        host.Click("SettingsCommand")
+    End Sub
+
     <Fact>
     Public Sub RandomColoursPaintEachTopOccurrenceInTheSchemeChosenInTheSettings()
         ClearSettings()
@@ -63,11 +72,7 @@ Public Class AssemblyToolsTests
                 Assert.Null(occs(1).Appearance)
                 occs(1).ExitEdit()
 
-                host.Answer(Sub(f)
-                                Host.FindControls(Of ComboBox)(f).First(Function(c) c.Name = "cbColourScheme").Text = "Pastel"
-                                Host.ClickButton(f, "OK")
-                            End Sub)
-                host.Click("SettingsCommand")
+                ChooseScheme(host, "Pastel")
                 host.Click("RandomColourPaintCommand")
 
                 Assert.Equal("Pastel", Registry.CurrentUser.OpenSubKey(RegPrefix).GetValue("ColourScheme"))
@@ -75,6 +80,28 @@ Public Class AssemblyToolsTests
                 Assert.Equal({"Cadet Blue", "Canary", "Chrome - Polished", "Pink"},
                              occs.Cast(Of ComponentOccurrence)().Select(Function(o) o.Appearance.DisplayName).ToArray())
                 Assert.Same(asm.Assets.Item("Canary"), occs(2).Appearance)
+            End Using
+        Finally
+            ClearSettings()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AnEmptiedOrMistypedSchemeIsSavedAsBaseAndTheAddInStillLoads()
+        ClearSettings()
+        Try
+            Using host As New Host()
+                Dim asm = NewAssembly(host, BoxPart(host, "A", 1, 1, 1))
+                Dim buttons = host.App.CommandManager.ControlDefinitions.Count
+                For Each typed In {"", "Metalic"}
+                    ChooseScheme(host, typed)
+                    Assert.Equal("Base", Registry.CurrentUser.OpenSubKey(RegPrefix).GetValue("ColourScheme"))
+                    host.AddIn.Deactivate()
+                    host.AddIn.Activate(New ApplicationAddInSite(host.App), False)
+                    Assert.Equal(buttons, host.App.CommandManager.ControlDefinitions.Count)
+                Next
+                host.Click("RandomColourPaintCommand")
+                Assert.Equal("Base Colours", asm.ComponentDefinition.RepresentationsManager.ActiveDesignViewRepresentation.Name)
             End Using
         Finally
             ClearSettings()
