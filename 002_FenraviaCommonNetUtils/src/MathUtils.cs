@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 
 namespace Fenravia.Common.NetUtils
 {
@@ -51,7 +52,7 @@ namespace Fenravia.Common.NetUtils
 
             temp += "5";
 
-            return Math.Round(num - Convert.ToDouble(temp) / Math.Pow(10, decimalPlaces), decimalPlaces);
+            return Math.Round(num - Convert.ToDouble(temp, CultureInfo.InvariantCulture) / 10, decimalPlaces);
 
         }
     }
