@@ -427,7 +427,7 @@ Public Class IntersectionsCommand
 			sDouble = sDouble + "0"
 		Next
 		sDouble = sDouble + "5"
-		TruncateDoubletoDecimals = Math.Round(Num - sDouble / (10 ^ DecimalPlaces), DecimalPlaces)
+		TruncateDoubletoDecimals = Math.Round(Num - Val(sDouble) / (10 ^ DecimalPlaces), DecimalPlaces)
 	End Function
 
 	Shared Function DoublesIdenticalWithPrecision(ByVal Num1 As Double, ByVal Num2 As Double) As Boolean

@@ -411,7 +411,7 @@ Public Class CreateIntersectionWorkPoints
             EdgePrecisionStr = EdgePrecisionStr & "0"
         Next
         EdgePrecisionStr = EdgePrecisionStr & "5"
-        Return Math.Round(Num - CDbl(EdgePrecisionStr) / (10 ^ DecimalPlaces), DecimalPlaces)
+        Return Math.Round(Num - Val(EdgePrecisionStr) / (10 ^ DecimalPlaces), DecimalPlaces)
     End Function
     ''' <summary>
     ''' The tolerance is relative to Num1, so the test is not symmetric. For Num1 = 200 the

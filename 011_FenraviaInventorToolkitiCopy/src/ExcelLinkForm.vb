@@ -646,7 +646,7 @@ Public Class ExcelLinkForm
         RoundString = RoundString & "5"
 
         ' With one decimal place RoundString is "0.5", so ReductionNum is 0.5 / 10 = 0.05.
-        ReductionNum = CDbl(RoundString) / (10 ^ DecimalPlaces)
+        ReductionNum = Val(RoundString) / (10 ^ DecimalPlaces)
 
         ' Subtracting half a step and then rounding moves values down to the grid rather than
         ' toward zero. With one decimal place the reduction is 0.05, so 2.38 gives 2.3 and -2.31
