@@ -148,6 +148,18 @@ Public Class AssemblyToolsTests
         End Try
     End Sub
 
+    ''' <summary>Extents keys its volumes on two decimals: cut off, not rounded, also where the decimal separator is a comma.</summary>
+    <Fact>
+    Public Sub ExtentsKeysTruncateTheirDecimalsUnderACommaCulture()
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Assert.Equal(1.23, Fenravia.Common.NetUtils.MathUtils.TruncateDoubletoDecimals(1.239, 2))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ExtentsOnASheetMetalPartOpenInItsOwnWindowLeavesTheAssemblyActive()
         ClearSettings()
