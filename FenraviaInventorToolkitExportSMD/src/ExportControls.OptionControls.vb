@@ -1,7 +1,6 @@
 Imports Inventor
 
-' The members of ExportControls that the other pieces call but none of them holds: the text helpers,
-' the layer-name check, and the handlers of the option controls.
+' ExportControls' text helpers, its layer-name check, and the handlers of its option controls.
 Partial Public Class ExportControls
     Inherits System.Windows.Forms.Form
 
