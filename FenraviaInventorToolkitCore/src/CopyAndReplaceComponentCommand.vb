@@ -156,9 +156,9 @@ Public Class CopyAndReplaceComponentCommand
                                 ' Descriptors are 1-based. II keeps the matching index, and that
                                 ' same index is replaced on the copy, which relies on the copy
                                 ' listing its references in the same order.
-                                If DirectCast(drawToOpen, DrawingDocument).File.ReferencedFileDescriptors.Count > 0 Then
-                                    For II = 1 To DirectCast(drawToOpen, DrawingDocument).File.ReferencedFileDescriptors.Count
-                                        If DirectCast(drawToOpen, DrawingDocument).File.ReferencedFileDescriptors.Item(II).FullFileName = ComponentOccurrence.Definition.Document.FullFileName Then
+                                If drawToOpen.File.ReferencedFileDescriptors.Count > 0 Then
+                                    For II = 1 To drawToOpen.File.ReferencedFileDescriptors.Count
+                                        If drawToOpen.File.ReferencedFileDescriptors.Item(II).FullFileName = ComponentOccurrence.Definition.Document.FullFileName Then
                                             refFound = True
                                             Exit For
                                         End If

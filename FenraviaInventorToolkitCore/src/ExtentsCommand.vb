@@ -454,8 +454,7 @@ Public Class ExtentsCommand
             For Each oFace In oLargestFaces
                 'Get the rotation matrices and return ONLY BEST MATCH FOR ALIGNMENT MATRICES
 
-                Dim oRotationMatrices As List(Of Matrix) = GetRotationMatrices(CType(oFace, Face), CType(oParaPartDef,  _
-                                                                                                         PartComponentDefinition), oTB, _
+                Dim oRotationMatrices As List(Of Matrix) = GetRotationMatrices(oFace, oParaPartDef, oTB, _
                                                                                oTO, oTG, oNonParamFeats,  _
                                                                                oMatrixList, CollectAllMatrices)
                 If oRotationMatrices.Count = 0 Then
