@@ -415,8 +415,7 @@ Public Class ExtentsCommand
             Dim partDataDict As New Dictionary(Of String, Object) From {{"Part Document", oPartDoc},
                                                                         {"Part Number Prop", oPartDoc.PropertySets.Item("Design Tracking Properties").Item("Part Number")}}
             partDataDict.Add("Part Number Val", partDataDict("Part Number Prop").Value)
-            Dim strSolidBodyName As String = oTmpSB.Name
-            partDataDict.Add("SolidName", strSolidBodyName)
+            partDataDict.Add("SolidName", oTmpSB.Name)
             partDataDict.Add("Solid Body", oTmpSB)
 
             ' This is the same subtype test as in EtAlignedExtents. The two must stay in step,
@@ -440,7 +439,6 @@ Public Class ExtentsCommand
             'create list of faces & get area of largest non-hole face
             Dim oLargestFaces As List(Of Face) = Nothing
             Dim dAreaCheck As Double = 0.0#
-            dAreaCheck = 0.0
             oLargestFaces = FindLargestFace(CType(oTmpSB.Faces, Faces), dAreaCheck)
             If IsNothing(oLargestFaces) OrElse oLargestFaces.Count = 0 Then
                 iProcessCount += 1
