@@ -448,7 +448,7 @@ Public Class ExtentsCommand
             'Determine the minimum area face that has the maximum area to prevent trying to align to holes
 
             'Now gather all information needed to align finalized part orientation data into the dictionary, keyed by the decimal precision-expcifid facet surface body surface area
-            Dim dActualFacetArea As Double = 0.0
+            Dim dVolumeKey As Double = 0.0
             For Each oFace In oLargestFaces
                 'Get the rotation matrices and return ONLY BEST MATCH FOR ALIGNMENT MATRICES
 
@@ -472,22 +472,22 @@ Public Class ExtentsCommand
                 ' this exit.
                 If CollectAllMatrices = False Then Exit For
             Next
-            dActualFacetArea = 0.0
+            dVolumeKey = 0.0
             Try
                 ' The value passes through TruncateDoubletoDecimals with 2 before use as a key, so
                 ' bodies that agree after that step fall into one list. A failure here drops the
                 ' part.
-                dActualFacetArea = Fenravia.Common.NetUtils.MathUtils.TruncateDoubletoDecimals(oTmpSB.Volume(GeneralPrecision), 2)
+                dVolumeKey = Fenravia.Common.NetUtils.MathUtils.TruncateDoubletoDecimals(oTmpSB.Volume(GeneralPrecision), 2)
             Catch
                 iProcessCount += 1
                 Continue For
             End Try
-            If oSortedPartsData.ContainsKey(dActualFacetArea) Then
-                oSortedPartsData(dActualFacetArea).Add(partDataDict)
+            If oSortedPartsData.ContainsKey(dVolumeKey) Then
+                oSortedPartsData(dVolumeKey).Add(partDataDict)
             Else
                 Dim iPartList As List(Of Dictionary(Of String, Object))
                 iPartList = New List(Of Dictionary(Of String, Object)) From {partDataDict}
-                oSortedPartsData.Add(dActualFacetArea, iPartList)
+                oSortedPartsData.Add(dVolumeKey, iPartList)
             End If
             iProcessCount += 1
         Next
