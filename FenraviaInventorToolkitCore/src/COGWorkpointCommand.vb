@@ -65,12 +65,11 @@ Public Class COGWorkpointCommand
                 m_application.StatusBarText = "Unable to add/update COG Workpoint because of an error"
             End If
         ElseIf osDoc.DocumentType = DocumentTypeEnum.kPartDocumentObject Then
-            ' Same flow as the assembly branch; the variable holds a PartDocument despite its
-            ' name.
-            Dim oAssemblyDoc As PartDocument = osDoc
-            oTrans = m_application.TransactionManager.StartTransaction(oAssemblyDoc, "COG Workpoint")
-            oAssemblyDoc.Update2(True)
-            If UpdateCoG(oAssemblyDoc, True) Then
+            ' Same flow as the assembly branch.
+            Dim oPartDoc As PartDocument = osDoc
+            oTrans = m_application.TransactionManager.StartTransaction(oPartDoc, "COG Workpoint")
+            oPartDoc.Update2(True)
+            If UpdateCoG(oPartDoc, True) Then
 
                 oTrans.End()
             Else
