@@ -78,14 +78,14 @@ Public Class ReplaceDerivedReferenceCommand
 
                     CType(oIPTdoc.Parent, Inventor.Application).CreateFileDialog(oFileDlg)
                     ' With CancelError set, cancelling the dialog throws; the catch below
-                    ' turns that into importClicked = True, which here means cancelled.
+                    ' turns that into userCanceled = True.
                     oFileDlg.CancelError = True
 
                     'Set the file filters
                     oFileDlg.Filter = "Component Files (" & oCompExt & ")|*" & oCompExt
                     oFileDlg.FilterIndex = 1
                     oFileDlg.InitialDirectory = System.IO.Path.GetDirectoryName(filename)
-                    Dim importClicked As Boolean = False
+                    Dim userCanceled As Boolean = False
                     Try
 
                         If savecopy Then
@@ -102,10 +102,10 @@ Public Class ReplaceDerivedReferenceCommand
 
                     Catch
                         'if cancel or no selection return
-                        importClicked = True
+                        userCanceled = True
 
                     End Try
-                    If Not importClicked Then
+                    If Not userCanceled Then
 
 
                         Dim ModifiedcompFileName As String = oFileDlg.FileName
@@ -386,7 +386,7 @@ Public Class CopyReplaceReferenceCommand
                     oFileDlg.FilterIndex = 1
                     oFileDlg.InitialDirectory = System.IO.Path.GetDirectoryName(oIPNdoc.FullFileName)
                     oFileDlg.FileName = System.IO.Path.GetFileNameWithoutExtension(oIPNdoc.FullFileName) & ".iam"
-                    Dim importClicked As Boolean = False
+                    Dim userCanceled As Boolean = False
                     Try
                         If savecopy Then
 
@@ -399,10 +399,10 @@ Public Class CopyReplaceReferenceCommand
                         End If
                     Catch
                         'if cancel or no selection return
-                        importClicked = True
+                        userCanceled = True
 
                     End Try
-                    If Not importClicked Then
+                    If Not userCanceled Then
 
 
                         Dim ModifiedcompFileName As String = oFileDlg.FileName
