@@ -146,7 +146,7 @@ Public Class ReplaceDerivedReferenceCommand
 
                                     Dim oRefDrwDoc As DrawingDocument, copyref As Boolean
                                     Dim lrefnum As Integer
-                                    Dim filedeletedrawfilename As String
+                                    Dim newdrawfilename As String
 
                                     oRefDrwDoc = m_application.Documents.Open(processName, False)
                                     copyref = False
@@ -178,11 +178,11 @@ Public Class ReplaceDerivedReferenceCommand
                                                 ' The new drawing takes the new model's path with
                                                 ' the drawing's own extension, e.g. "D:\p\Copy of
                                                 ' A.ipt" gives "D:\p\Copy of A.idw".
-                                                filedeletedrawfilename = System.IO.Path.ChangeExtension(ModifiedcompFileName, ".idw")
+                                                newdrawfilename = System.IO.Path.ChangeExtension(ModifiedcompFileName, ".idw")
                                             Else
-                                                filedeletedrawfilename = System.IO.Path.ChangeExtension(ModifiedcompFileName, ".dwg")
+                                                newdrawfilename = System.IO.Path.ChangeExtension(ModifiedcompFileName, ".dwg")
                                             End If
-                                            Dim oNewDrwDoc As DrawingDocument = MCFileFunctions.SaveToNew(m_application, oRefDrwDoc, filedeletedrawfilename, True)
+                                            Dim oNewDrwDoc As DrawingDocument = MCFileFunctions.SaveToNew(m_application, oRefDrwDoc, newdrawfilename, True)
 
                                             ' Only the matched reference is redirected to the
                                             ' copied model; the copy's other references are left
