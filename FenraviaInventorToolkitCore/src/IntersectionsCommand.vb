@@ -456,7 +456,7 @@ Public Class IntersectionsCommand
 		Dim ReturnValue As Boolean = False
 		oFaces = Surf.Faces
 
-		Dim InputPointString As String
+		Dim ClosestPointString As String
 		Dim TestPointstring As String
 		Closestpoint = Nothing
 		Dim Num As Double
@@ -470,12 +470,12 @@ Public Class IntersectionsCommand
 		For Each oFace In oFaces
 			Closestpoint = oFace.GetClosestPointTo(InputPoint)
 			Num = TruncateDoubletoDecimals(Closestpoint.X, 1)
-			InputPointString = Num.ToString
+			ClosestPointString = Num.ToString
 			Num = TruncateDoubletoDecimals(Closestpoint.Y, 1)
-			InputPointString = InputPointString + Num.ToString
+			ClosestPointString = ClosestPointString + Num.ToString
 			Num = TruncateDoubletoDecimals(Closestpoint.Z, 1)
-			InputPointString = InputPointString + Num.ToString
-			If InputPointString = TestPointstring Then
+			ClosestPointString = ClosestPointString + Num.ToString
+			If ClosestPointString = TestPointstring Then
 				ReturnValue = True
 				Exit For
 			End If
