@@ -36,8 +36,8 @@ Friend Class SketchDimensionVisibilityCommand
             Dim planarsketches As New Dictionary(Of Inventor.PlanarSketch, Boolean)
             Dim planarSketch As Inventor.PlanarSketch = Nothing
             Dim SourcePlanarSketches As Inventor.PlanarSketches = oPartCompDef.Sketches
-            Dim sketch3D As New Dictionary(Of Inventor.Sketch3D, Boolean)
-            Dim sketch3Ds As Inventor.Sketch3D = Nothing
+            Dim sketches3D As New Dictionary(Of Inventor.Sketch3D, Boolean)
+            Dim sketch3D As Inventor.Sketch3D = Nothing
             Dim SourceSketch3Ds As Inventor.Sketches3D = oPartCompDef.Sketches3D
 
             Dim orefcomp As Inventor.ComponentOccurrence = Nothing
@@ -55,9 +55,9 @@ Friend Class SketchDimensionVisibilityCommand
                         planarsketches.Add(lvsketchg, lvsketchg.Visible)
                     Next
 
-                    For Each sketch3Ds In SourceSketch3Ds
-                        orefcomp.CreateGeometryProxy(sketch3Ds, lv3sketchg)
-                        sketch3D.Add(lv3sketchg, lv3sketchg.Visible)
+                    For Each sketch3D In SourceSketch3Ds
+                        orefcomp.CreateGeometryProxy(sketch3D, lv3sketchg)
+                        sketches3D.Add(lv3sketchg, lv3sketchg.Visible)
                     Next
                 End If
             Else
@@ -65,8 +65,8 @@ Friend Class SketchDimensionVisibilityCommand
                     planarsketches.Add(planarSketch, planarSketch.Visible)
                 Next
 
-                For Each sketch3Ds In SourceSketch3Ds
-                    sketch3D.Add(sketch3Ds, sketch3Ds.Visible)
+                For Each sketch3D In SourceSketch3Ds
+                    sketches3D.Add(sketch3D, sketch3D.Visible)
                 Next
             End If
             ' Collecting runs in its own transaction. That transaction ends before the view update
@@ -81,7 +81,7 @@ Friend Class SketchDimensionVisibilityCommand
                 sketchToHide.DimensionsVisible() = Visible
             Next
 
-            For Each sketchToHide In sketch3D.Keys
+            For Each sketchToHide In sketches3D.Keys
                 sketchToHide.DimensionsVisible() = Visible
             Next
             CommonInventor.PerformanceFinish(tran, ThisApplication)
