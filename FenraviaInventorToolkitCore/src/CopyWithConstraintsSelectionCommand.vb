@@ -116,11 +116,11 @@ Public Class CopyWithConstraintsSelectionCommand
             ' origin. The re-created constraints then move it.
             oTransGeo = m_application.TransientGeometry.CreateMatrix()
             Dim oCopiedOcc As ComponentOccurrence
-            Dim oTmpOcc As Document
-            oTmpOcc = oCompOcc.Definition.Document
+            Dim oTmpDoc As Document
+            oTmpDoc = oCompOcc.Definition.Document
             ' Adds the same file again, so the copy references the source's document rather than a
             ' new file.
-            oCopiedOcc = oAssyCompDef.Occurrences.Add(oTmpOcc.FullDocumentName, oTransGeo)
+            oCopiedOcc = oAssyCompDef.Occurrences.Add(oTmpDoc.FullDocumentName, oTransGeo)
 
             Try
                 For Each savedConstraint As ClsMCConstraintSaver In oConstraintsArrayList
