@@ -113,7 +113,7 @@ Module MultipleViewRepCreation
             DictEachValueCollector(PropName).Add(key:="True_" & PropValue, value:=Obj1)
             Dim Obj2 As ObjectCollection = ThisApp.TransientObjects.CreateObjectCollection
             DictEachValueCollector(PropName).Add(key:="False_" & PropValue, value:=Obj2)
-            RepNamesMult = CInt(RepNamesMult) + 1
+            RepNamesMult = RepNamesMult + 1
         End If
     End Sub
 
