@@ -8,7 +8,7 @@ Module MultipleViewRepCreation
     ''' </summary>
     Public Function BuildDictEachValueColl(RowGenList As List(Of Integer), ByRef oDoc As AssemblyDocument, ByRef DictPropstoCheck As Dictionary(Of String, String), ThisApp As Inventor.Application, ByRef RepNamesCount As Integer, ByRef DictMultAttrs As Dictionary(Of String, String), IgnoreCase As Boolean, DGV As DataGridView, AllLevels As Boolean, PartsAndAssemblies As Boolean) As Dictionary(Of String, Dictionary(Of String, ObjectCollection))
         Dim IgnoreCaseOrdinal As Boolean = True
-        Dim ListofMultQuery As New List(Of Dictionary(Of String, String))
+        Dim ListofMultQuery As List(Of Dictionary(Of String, String))
         Dim CurrentProp As String
 
         Dim DictEachValueCollector As New Dictionary(Of String, Dictionary(Of String, ObjectCollection))
