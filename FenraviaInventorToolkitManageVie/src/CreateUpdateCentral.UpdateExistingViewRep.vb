@@ -53,9 +53,9 @@ Partial Module CreateUpdateCentral
         Dim oFirstCompOcc As ComponentOccurrence = Nothing
         Dim VVisible As Boolean
         Dim bPassesRule As Boolean
-        ' bOKAY is True only when no grid was passed. Every grid step runs only while it is False,
+        ' bNoGrid is True only when no grid was passed. Every grid step runs only while it is False,
         ' so a call without a grid never touches rows.
-        Dim bOKAY As Boolean = IsNothing(DataGridView1)
+        Dim bNoGrid As Boolean = IsNothing(DataGridView1)
 
 
         '####################################################################################################################
@@ -65,7 +65,7 @@ Partial Module CreateUpdateCentral
 
             '####################################################################################################################
             ' Only work with the grid when one has been supplied
-            If bOKAY = False Then
+            If bNoGrid = False Then
 
                 ' Get the grid row index for the current view rep
                 i = oDict.Item("Index")
@@ -86,10 +86,10 @@ Partial Module CreateUpdateCentral
 
             '####################################################################################################################
             ' Store the name of the current view rep and then get a handle on the current view rep
-            Dim VRNameWhite As String = oDict.Item("VRName")
+            Dim VRName As String = oDict.Item("VRName")
             ' The name is used exactly as stored in the rule; it must match an existing rep in
             ' oViewReps.
-            Dim oExistingViewRep As DesignViewRepresentation = oViewReps.Item(VRNameWhite)
+            Dim oExistingViewRep As DesignViewRepresentation = oViewReps.Item(VRName)
             ' The rep is made active before any occurrence's Visible is read or changed below, so
             ' those reads and changes concern this rep.
             oExistingViewRep.Activate()
@@ -4952,7 +4952,7 @@ Partial Module CreateUpdateCentral
             If LockAfter = True Then oExistingViewRep.Locked = True
             '####################################################################################################################
 
-            If bOKAY = False Then
+            If bNoGrid = False Then
 
                 ' Revert bold font back to non bold
                 MultipleViewRepCreation.MakeGVRowNotBold(i, DataGridView1)
