@@ -107,8 +107,8 @@ Public Class QuickUpdate
         Dim ListofMultQueryDict As New List(Of Dictionary(Of String, String))
         Dim DictPropstoCheck As New Dictionary(Of String, String)
         Dim DictPropsAndComps As New Dictionary(Of ComponentDefinition, Dictionary(Of String, String))
-        Dim DictMultAttrs As New Dictionary(Of String, Dictionary(Of String, ObjectCollection))
-        Dim DictHasMatchesForColor As New Dictionary(Of String, String)
+        Dim DictEachValueColl As New Dictionary(Of String, Dictionary(Of String, ObjectCollection))
+        Dim DictMultAttrs As New Dictionary(Of String, String)
         Dim DictProcessedSimple As New Dictionary(Of String, Byte)
 
         '--- Get Single Valued and Multi/Single using FES attributes to get default VR/Colors. Multi - PARAMETER attributes and BOMAttribute 
@@ -122,11 +122,11 @@ Public Class QuickUpdate
         GetAllAttributes(InvApp, oListQuickSingAttributes, oListQuickMultAttributes, oListQuickBOMAttributes, DictProcessedSimple)
         ' BuildDictEachValueCollQuick adds each per-value property to DictPropstoCheck with Add,
         ' which throws on a repeat. It must therefore run before BuildDictPropstoCheck below,
-        ' which skips keys already present. Its fourth argument fills DictHasMatchesForColor with
+        ' which skips keys already present. Its fourth argument fills DictMultAttrs with
         ' property name to full attribute string.
         If oListQuickMultAttributes.Count > 0 Then
             ListofMultQueryDict = BuildListofQueryDictQuick(oListQuickMultAttributes)
-            DictMultAttrs = BuildDictEachValueCollQuick(oDoc, DictPropstoCheck, InvApp, DictHasMatchesForColor, ListofMultQueryDict,
+            DictEachValueColl = BuildDictEachValueCollQuick(oDoc, DictPropstoCheck, InvApp, DictMultAttrs, ListofMultQueryDict,
                                                         IgnoreCase, AllLevels, PartsAndAssemblies)
         End If
         If oListQuickSingAttributes.Count > 0 Then
@@ -143,15 +143,15 @@ Public Class QuickUpdate
 
         BuildDictPropstoCheck(DictPropstoCheck, ListofSingQueryDict)
 
-        Dim TotalChanged As New List(Of Integer)
-        Dim ListAllVisProps As New List(Of Integer)
-        Dim automaticColorCount As New List(Of Integer)
-        Dim CompsForColorDict As New List(Of Dictionary(Of String, String))
+        Dim ListVRALL As New List(Of Integer)
+        Dim ListVRCreate As New List(Of Integer)
+        Dim ListVRUpdate As New List(Of Integer)
+        Dim ListofQueryDictCreate As New List(Of Dictionary(Of String, String))
         Dim DatagridView As DataGridView = Nothing
         CreateUpdateCentral.MainCode(InvApp, oCompDef, oDoc,
                                                 WIPViewRepName, attributeSetName, oViewReps, DictProcessedSimple,
-                                                TotalChanged, ListAllVisProps, automaticColorCount, oListQuickMultAttributes.Count, DictHasMatchesForColor,
-                                                DictPropstoCheck, DictMultAttrs, DictPropsAndComps, CompsForColorDict, ListofSingQueryDict, DatagridView,
+                                                ListVRALL, ListVRCreate, ListVRUpdate, oListQuickMultAttributes.Count, DictMultAttrs,
+                                                DictPropstoCheck, DictEachValueColl, DictPropsAndComps, ListofQueryDictCreate, ListofSingQueryDict, DatagridView,
                                                 IgnoreCase, IncludeVirtual, PartsAndAssemblies, AllLevels, LockAfter, originalcount, FitToScreenOnCreate)
 
         ResetOriginalViewRep(oMgr, oViewReps)
