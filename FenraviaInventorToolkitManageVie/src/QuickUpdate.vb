@@ -261,7 +261,7 @@ Public Class QuickUpdate
     Function BuildDictEachValueCollQuick(ByRef oDoc As AssemblyDocument, ByRef DictPropstoCheck As Dictionary(Of String, String), ByVal ThisApp As Inventor.Application, ByRef DictMultAttrs As Dictionary(Of String, String),
                                     ByVal ListofMultQuery As List(Of Dictionary(Of String, String)),
                             ByVal IgnoreCase As Boolean, ByVal Allevels As Boolean, ByVal PartsAndAssemblies As Boolean) As Dictionary(Of String, Dictionary(Of String, ObjectCollection))
-        Dim UseIFFunctionCall As Boolean = True
+        Dim IgnoreCaseOrdinal As Boolean = True
         Dim Prop1 As String
         Dim ReturnDict As New Dictionary(Of String, Dictionary(Of String, ObjectCollection))
         Dim PropertyValueDict, NewPropertyValueDict As Dictionary(Of String, ObjectCollection)
@@ -274,7 +274,7 @@ Public Class QuickUpdate
             ' one collection.
             Select Case IgnoreCase 'case insensitive read-only property 
                 Case True
-                    If IgnoreCase = UseIFFunctionCall Then
+                    If IgnoreCase = IgnoreCaseOrdinal Then
                         PropertyValueDict = New Dictionary(Of String, ObjectCollection)(StringComparer.OrdinalIgnoreCase)
                         ReturnDict.Add(Prop1, PropertyValueDict)
                     End If
