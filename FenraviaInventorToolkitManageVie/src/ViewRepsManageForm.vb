@@ -1339,13 +1339,13 @@ Public Class ViewRepsManageForm
         Dim CheckedListSP As New List(Of Integer)
         Dim CheckedList As New List(Of Integer) 'Index of listview rows
         Dim QueryDictSingleList As New List(Of Dictionary(Of String, String))
-        Dim QueryDictMultList As New List(Of Dictionary(Of String, String))
+        Dim QueryDictUpdateList As New List(Of Dictionary(Of String, String))
         Dim DictPropstoCheck As New Dictionary(Of String, String)
-        Dim DictMultList As New Dictionary(Of ComponentDefinition, Dictionary(Of String, String))
+        Dim DictDefProps As New Dictionary(Of ComponentDefinition, Dictionary(Of String, String))
         Dim DictEachValueCollection As New Dictionary(Of String, Dictionary(Of String, Inventor.ObjectCollection))
         Dim InitialQtyMsg As String = ""
         Dim InitialQty As Integer = 0
-        Dim BlankMultiple As New Dictionary(Of String, String)
+        Dim DictMultAttrs As New Dictionary(Of String, String)
         Dim oTrans As Transaction = Nothing
         Dim oViewRep As DesignViewRepresentation = Nothing
 
@@ -1383,7 +1383,7 @@ Public Class ViewRepsManageForm
         'Count Total Qt<from Multiple rows
         If CheckedListM.Count > 0 Then
 
-            DictEachValueCollection = MultipleViewRepCreation.BuildDictEachValueColl(CheckedListM, oDoc, DictPropstoCheck, invApp, InitialQty, BlankMultiple, ignoreCase, DGV1, AllLevels, PartsAndAssemblies)
+            DictEachValueCollection = MultipleViewRepCreation.BuildDictEachValueColl(CheckedListM, oDoc, DictPropstoCheck, invApp, InitialQty, DictMultAttrs, ignoreCase, DGV1, AllLevels, PartsAndAssemblies)
             ViewRepsManageForm.InitialCountAllMultReps(DictEachValueCollection, InitialQtyMsg)
             TotalCount = TotalCount + InitialQty
 
@@ -1476,14 +1476,14 @@ Public Class ViewRepsManageForm
             End If
 
             If CheckedList.Count > 0 Then
-                QueryDictMultList = BuildListofQueryDict(DGV1, CheckedList)
-                BuildDictPropstoCheck(DictPropstoCheck, QueryDictMultList)
+                QueryDictUpdateList = BuildListofQueryDict(DGV1, CheckedList)
+                BuildDictPropstoCheck(DictPropstoCheck, QueryDictUpdateList)
             End If
             'Call the MainCode. MultipleViewReps DictEachValueCollection is passed ByRef to be updated.....
             CreateUpdateCentral.MainCode(invApp, oDef, oDoc, WIPViewRepName, AttributeSetName, oViewReps,
                                          ViewrepNamesD, CheckedListSP, CheckedListS, CheckedList,
-                                         CheckedListM.Count, BlankMultiple, DictPropstoCheck, DictEachValueCollection, DictMultList,
-                                         QueryDictSingleList, QueryDictMultList, DGV1, ignoreCase, includeVirtual, PartsAndAssemblies, AllLevels, lockafter, 0, fittoscreenoncreate)
+                                         CheckedListM.Count, DictMultAttrs, DictPropstoCheck, DictEachValueCollection, DictDefProps,
+                                         QueryDictSingleList, QueryDictUpdateList, DGV1, ignoreCase, includeVirtual, PartsAndAssemblies, AllLevels, lockafter, 0, fittoscreenoncreate)
 
         End If
 
