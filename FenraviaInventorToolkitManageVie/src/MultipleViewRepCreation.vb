@@ -266,8 +266,8 @@ Module MultipleViewRepCreation
                                         ' to "False_<value>" to be hidden, and a matching one that
                                         ' is already visible is left out.
                                         MatchStatus = VirtOcc.Key.Visible
-                                        Dim Query As Boolean = Match(actual:=VirtOcc.Value.Item(PropUnique), Query:=CleanVal)
-                                        If MatchStatus <> Query Then
+                                        Dim IsMatch As Boolean = Match(actual:=VirtOcc.Value.Item(PropUnique), Query:=CleanVal)
+                                        If MatchStatus <> IsMatch Then
                                             EachValueCollector((Not MatchStatus).ToString & "_" & CleanVal).Add(VirtOcc.Key)
                                         End If
                                     Next
@@ -290,8 +290,8 @@ Module MultipleViewRepCreation
                                 If IncludeVirt = True Then
                                     For Each VirtOcc As KeyValuePair(Of ComponentOccurrence, Dictionary(Of String, String)) In oDictVirtOccProps
                                         MatchStatus = VirtOcc.Key.Visible
-                                        Dim Query As Boolean = MatchIgnoreCase(actual:=VirtOcc.Value.Item(PropUnique), Query:=CleanVal)
-                                        If MatchStatus <> Query Then
+                                        Dim IsMatch As Boolean = MatchIgnoreCase(actual:=VirtOcc.Value.Item(PropUnique), Query:=CleanVal)
+                                        If MatchStatus <> IsMatch Then
                                             EachValueCollector((Not MatchStatus).ToString & "_" & CleanVal).Add(VirtOcc.Key)
                                         End If
                                     Next
