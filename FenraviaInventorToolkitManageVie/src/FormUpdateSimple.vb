@@ -97,10 +97,10 @@ Public Class FormUpdateSimple
         If IsQuickUpdate = True Then
             Dim t0 As Date = Now
             quickUpdater.MainCode2()
-            Dim t19 As Date = Now
+            Dim t1 As Date = Now
             ' Wall-clock time from Now. For example, 12.3456 seconds prints as "12.35".
-            Dim t20 As TimeSpan = t19.Subtract(t0)
-            InvApp.StatusBarText = "Update Complete....All Managed View Reps Processed in " & (t20.TotalSeconds).ToString("0.00") & " Seconds..."
+            Dim elapsed As TimeSpan = t1.Subtract(t0)
+            InvApp.StatusBarText = "Update Complete....All Managed View Reps Processed in " & (elapsed.TotalSeconds).ToString("0.00") & " Seconds..."
             Exit Sub
         End If
 
