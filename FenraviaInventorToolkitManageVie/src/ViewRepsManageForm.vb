@@ -503,8 +503,8 @@ Public Class ViewRepsManageForm
         End Try
         If IsNothing(oOcc) = False Then
 
-            Dim oAssyDef As ComponentDefinition = oOcc.Definition
-            Dim StringArray() As String = PopulatePropsList(oAssyDef)
+            Dim oOccDef As ComponentDefinition = oOcc.Definition
+            Dim StringArray() As String = PopulatePropsList(oOccDef)
             ComboProperty1.Items.Clear()
             ComboProperty1.Items.AddRange(StringArray)
             ComboProperty1.Text = "Part Number"
