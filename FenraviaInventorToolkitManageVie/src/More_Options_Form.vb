@@ -118,44 +118,44 @@ Public Class More_Options_Form
         '''''''''''''''''''''''''''''''''''
         'TOOLTIPS FOR VARIOUS FUNCTIONS'
         '''''''''''''''''''''''''''''''''''
-        Dim toolTip_Sheetnames_Maintain As New ToolTip()
+        Dim toolTip_MoreOptions As New ToolTip()
         ' Set up the delays for the ToolTip.
-        toolTip_Sheetnames_Maintain.AutoPopDelay = 8000
+        toolTip_MoreOptions.AutoPopDelay = 8000
         ' Delays are in milliseconds. The tip appears after 1 s, stays for 8 s, and moving to
         ' another control reshows after 0.5 s. ShowAlways lets tips appear even when the form is
         ' not the active window.
-        toolTip_Sheetnames_Maintain.InitialDelay = 1000
-        toolTip_Sheetnames_Maintain.ReshowDelay = 500
-        toolTip_Sheetnames_Maintain.ShowAlways = True
+        toolTip_MoreOptions.InitialDelay = 1000
+        toolTip_MoreOptions.ReshowDelay = 500
+        toolTip_MoreOptions.ShowAlways = True
 
         ' Set up the ToolTip text for the Object.
-        toolTip_Sheetnames_Maintain.SetToolTip(CheckBoxIncludeVirtual, "When ticked, any virtual components in the assembly will be included (assuming they are" + ControlChars.Lf + "visible in the 'Structured' Bill of Materials - i.e. they have not been set to 'phantom' or 'reference')." _
+        toolTip_MoreOptions.SetToolTip(CheckBoxIncludeVirtual, "When ticked, any virtual components in the assembly will be included (assuming they are" + ControlChars.Lf + "visible in the 'Structured' Bill of Materials - i.e. they have not been set to 'phantom' or 'reference')." _
                                                                 & ControlChars.Lf & ControlChars.Lf & "Note: As virtual components do not contain geometry, they will only be visible in the assembly browser, and any parts lists that are filtered using the view rep. " & ControlChars.Lf _
                                                                 & "Leave this option unticked unless you specifically require virtual components in filtered parts lists - as it requires extra processing and will slow down updates...")
 
-        toolTip_Sheetnames_Maintain.SetToolTip(CheckBoxLockAfter, "When ticked, all view representations will be automatically locked after creation." & ControlChars.Lf & ControlChars.Lf _
+        toolTip_MoreOptions.SetToolTip(CheckBoxLockAfter, "When ticked, all view representations will be automatically locked after creation." & ControlChars.Lf & ControlChars.Lf _
                                                             & "Note - this has the benefit of preventing overrides to view representation contents between updates" & ControlChars.Lf _
                                                             & "but adds ~25% to the time the tool takes to run.")
 
-        toolTip_Sheetnames_Maintain.SetToolTip(CheckBoxFitToScreen, "Ensure that the visible components are 'fit to screen' when using the 'View selected' button in the manage dialogue box." & ControlChars.Lf & ControlChars.Lf _
+        toolTip_MoreOptions.SetToolTip(CheckBoxFitToScreen, "Ensure that the visible components are 'fit to screen' when using the 'View selected' button in the manage dialogue box." & ControlChars.Lf & ControlChars.Lf _
                                                            & "Note this will not ensure that view reps are fit to screen when viewing them manually through the Inventor representations browser as normal - see option above for this....")
-        toolTip_Sheetnames_Maintain.SetToolTip(CheckBoxZoomWithTransition, "When ticked, use of the forward and reverse tools will perform smooth transitions between view representations." & ControlChars.Lf _
+        toolTip_MoreOptions.SetToolTip(CheckBoxZoomWithTransition, "When ticked, use of the forward and reverse tools will perform smooth transitions between view representations." & ControlChars.Lf _
                                                            & "(Leave this box unticked for fastest user operation.)")
         ' The tip is attached to the label, so hovering over the spinner itself shows nothing.
-        toolTip_Sheetnames_Maintain.SetToolTip(NotifyLabel, "Receive an information message box if the quantity of view representations you are about to generate exceeds" & ControlChars.Lf _
+        toolTip_MoreOptions.SetToolTip(NotifyLabel, "Receive an information message box if the quantity of view representations you are about to generate exceeds" & ControlChars.Lf _
                                                                 & "this amount. (Otherwise the user may not be aware of this quantity if 'Multiple' view representations are being added - i.e. one view rep for each value of the 'Description' iProperty...)")
-        toolTip_Sheetnames_Maintain.SetToolTip(CheckBoxFitToScreenOnCreate, "Ensure that the visible components are 'fit to screen' when any view representation is automatically created or updated.")
-        toolTip_Sheetnames_Maintain.SetToolTip(CheckBoxFastUpdate, "Tick this box for fastest update operations - (the screen may flicker while update is occurring).")
-        toolTip_Sheetnames_Maintain.SetToolTip(CheckBoxRenumberBOM, "When ticked, the assembly BOM (Bill of Materials) will be automatically" & ControlChars.Lf & "renumbered sequentially (starting from 1) every time the 'Create/Update' button is clicked." & ControlChars.Lf & ControlChars.Lf _
+        toolTip_MoreOptions.SetToolTip(CheckBoxFitToScreenOnCreate, "Ensure that the visible components are 'fit to screen' when any view representation is automatically created or updated.")
+        toolTip_MoreOptions.SetToolTip(CheckBoxFastUpdate, "Tick this box for fastest update operations - (the screen may flicker while update is occurring).")
+        toolTip_MoreOptions.SetToolTip(CheckBoxRenumberBOM, "When ticked, the assembly BOM (Bill of Materials) will be automatically" & ControlChars.Lf & "renumbered sequentially (starting from 1) every time the 'Create/Update' button is clicked." & ControlChars.Lf & ControlChars.Lf _
                                                            & "Note - this helps to maintain links between view representations and drawing views/parts lists, as BOM rows (and hence view representations)" & ControlChars.Lf _
                                                            & "will not be renumbered as the assembly grows. However ticking this option will add a small time penalty.")
-        toolTip_Sheetnames_Maintain.SetToolTip(CheckBoxOneOccurrenceOnly, "When ticked, only one component occurrence will be made visible in each view rep." & ControlChars.Lf _
+        toolTip_MoreOptions.SetToolTip(CheckBoxOneOccurrenceOnly, "When ticked, only one component occurrence will be made visible in each view rep." & ControlChars.Lf _
                                                            & "In cases where multiple different components are merged in the same BOM row, only the first instance will be added." & ControlChars.Lf & ControlChars.Lf _
                                                            & "Note - for Inventor 2015 and previous versions, making only a single component visible does not affect the" & ControlChars.Lf & "QTY shown in a parts list, when filtered using that view representation.")
 
         ' The property behind this box is IncludeFNInBOM, so the control and property names do not
         ' match.
-        toolTip_Sheetnames_Maintain.SetToolTip(CheckBoxBOMIncludeFN, "When ticked, the first filename found in each BOM row will be added to the name of the view representation.")
+        toolTip_MoreOptions.SetToolTip(CheckBoxBOMIncludeFN, "When ticked, the first filename found in each BOM row will be added to the name of the view representation.")
     End Sub
     ''' <summary>
     ''' The user has clicked on the Save button
