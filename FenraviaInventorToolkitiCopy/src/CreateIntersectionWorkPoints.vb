@@ -234,9 +234,9 @@ Public Class CreateIntersectionWorkPoints
         'Create work points once all sketches are solved and valid.
         If CreatePoints Then
 
-            ' Despite its name, this holds the points to keep. Every work point not in it, apart
+            ' This holds the points to keep. Every work point not in it, apart
             ' from the first one in the collection, is deleted after the loop.
-            Dim PtsToDelete As New Dictionary(Of Inventor.WorkPoint, Byte)
+            Dim PtsToKeep As New Dictionary(Of Inventor.WorkPoint, Byte)
 
             'Build two collections of the inputs: work points and 3D sketches containing line geometry
             'Get rid of points not touching something visible
@@ -286,8 +286,8 @@ Public Class CreateIntersectionWorkPoints
                                     End If
 
                                     If oPoint IsNot Nothing Then
-                                        If PtsToDelete.ContainsKey(oPoint) = False Then
-                                            PtsToDelete.Add(oPoint, 0)
+                                        If PtsToKeep.ContainsKey(oPoint) = False Then
+                                            PtsToKeep.Add(oPoint, 0)
                                         End If
                                     Else
                                         Continue For
@@ -308,7 +308,7 @@ Public Class CreateIntersectionWorkPoints
             For Each ThisPoint In oPts
                 ' The first item in the collection is never queued for deletion.
                 If i > 0 Then 'We need the origin point (always the first in the collection) so we can use the Generate Reference Geometries command
-                    If PtsToDelete.ContainsKey(ThisPoint) = False Then
+                    If PtsToKeep.ContainsKey(ThisPoint) = False Then
                         ObjColl.Add(ThisPoint)
                     End If
                 End If
@@ -439,13 +439,13 @@ Public Class CreateIntersectionWorkPoints
         Dim fcs As Inventor.Faces = Surf.Faces
         Dim FaceFound As Boolean = False
         Dim ClosestWP As Inventor.Point = Nothing
-        Dim ClosestWPasString As String = TruncateDoubletoDecimals(InputPoint.X, 1).ToString & TruncateDoubletoDecimals(InputPoint.Y, 1).ToString & TruncateDoubletoDecimals(InputPoint.Z, 1).ToString
+        Dim InputPointAsString As String = TruncateDoubletoDecimals(InputPoint.X, 1).ToString & TruncateDoubletoDecimals(InputPoint.Y, 1).ToString & TruncateDoubletoDecimals(InputPoint.Z, 1).ToString
 
         For Each f As Inventor.Face In fcs
             ClosestWP = f.GetClosestPointTo(InputPoint)
             Dim CurrentPointAsString As String = TruncateDoubletoDecimals(ClosestWP.X, 1).ToString & TruncateDoubletoDecimals(ClosestWP.Y, 1).ToString & TruncateDoubletoDecimals(ClosestWP.Z, 1).ToString
 
-            If CurrentPointAsString = ClosestWPasString Then 'We are inside or outside by as little as a point which is invisible to us.
+            If CurrentPointAsString = InputPointAsString Then 'We are inside or outside by as little as a point which is invisible to us.
                 FaceFound = True
                 Exit For
             End If

@@ -204,7 +204,7 @@ Public Class ExcelLinkForm
 
         Dim ObjectName As String
         Dim Loc As String
-        Dim ClosenessToOrigin As String
+        Dim PointLoc As String
         Dim XCord As String
         Dim YCord As String
         Dim ZCord As String
@@ -219,14 +219,14 @@ Public Class ExcelLinkForm
             ' value "Z-" value, each value passed through TruncateDoubletoDecimals with one
             ' place). A point only counts as unchanged when both strings match, so changing either
             ' format makes every existing point read as moved.
-            ClosenessToOrigin = "X-" & XCord & "Y-" & YCord & "Z-" & ZCord
+            PointLoc = "X-" & XCord & "Y-" & YCord & "Z-" & ZCord
 
             ' Model points are keyed by name, so two points with the same name stop the run before
             ' anything is changed.
             If Not ModelPoints.ContainsKey(ObjectName) Then
                 ModelPoint = New Dictionary(Of String, Object) From {
                         {"Point", oCPt},
-                        {"Loc", ClosenessToOrigin},
+                        {"Loc", PointLoc},
                         {"Processed", False}
                         }
                 ModelPoints.Add(ObjectName, ModelPoint)
@@ -553,11 +553,11 @@ Public Class ExcelLinkForm
 
     Public Shared Function GetExcelColNum(ColName As String) As Integer
         Dim CName As String
-        Dim temp1 As Integer
-        Dim temp2 As Integer
+        Dim ColNum As Integer
+        Dim LetterCount As Integer
 
-        temp1 = 0
-        temp2 = 0
+        ColNum = 0
+        LetterCount = 0
 
         CName = ColName.ToUpper
 
@@ -565,17 +565,17 @@ Public Class ExcelLinkForm
         ' gives 1 * 26 + 2 = 28, and "E5" gives 5.
         For Each chara As Char In CName
             If Not (IsNumeric(chara)) Then
-                temp2 = temp2 + 1
-                If temp2 = 1 Then
-                    temp1 = temp1 + (Asc(chara) - 64)
+                LetterCount = LetterCount + 1
+                If LetterCount = 1 Then
+                    ColNum = ColNum + (Asc(chara) - 64)
                 Else
-                    temp1 = temp1 * 26
-                    temp1 = temp1 + (Asc(chara) - 64)
+                    ColNum = ColNum * 26
+                    ColNum = ColNum + (Asc(chara) - 64)
                 End If
             End If
         Next
 
-        GetExcelColNum = temp1
+        GetExcelColNum = ColNum
     End Function
 
     Public Shared Function GetExcelColName(ColNumber As Integer) As String
@@ -596,7 +596,7 @@ Public Class ExcelLinkForm
     End Function
 
     Private Function GetExcelProcesses()
-        Dim ExcelApp As String = "EXCEL"
+        Dim ExcelProcessName As String = "EXCEL"
         Dim ExcelProcessCollect As New Dictionary(Of String, Byte)
 
 
@@ -607,7 +607,7 @@ Public Class ExcelLinkForm
             ' as strings. A process that has exited since the list was taken has no name to read
             ' and is skipped.
             Try
-                If p.ProcessName.ToUpper.Contains(ExcelApp) Then
+                If p.ProcessName.ToUpper.Contains(ExcelProcessName) Then
                     ExcelProcessCollect.Add(p.Id.ToString, New Byte)
                 End If
             Catch ex As InvalidOperationException
@@ -617,14 +617,14 @@ Public Class ExcelLinkForm
     End Function
 
     Public Function CheckAllEntriesOK() As Boolean
-        Dim TBsList As New List(Of Label) From {
+        Dim LabelsList As New List(Of Label) From {
                LabelStartCellForXYZ,
                LabelSpreadsheet,
                LabelNameColumns
            }
         Dim ct As Label
         ct = Nothing
-        For Each ct In TBsList
+        For Each ct In LabelsList
             ' Invalid entries are signalled only by a DarkRed label. Labels inside a disabled
             ' group report Enabled as False, so they are skipped while GroupBoxExcelFormat is
             ' disabled.

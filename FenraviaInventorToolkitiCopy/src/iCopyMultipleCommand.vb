@@ -29,8 +29,8 @@ Public Class iCopyMultipleCommand
         ButtonDefinition.Enabled = False
         Try
 
-            Dim CopyButton As New ICopy(m_application, True, regArea, Me)
-            CopyButton.CopyDesign()
+            Dim MyCopy As New ICopy(m_application, True, regArea, Me)
+            MyCopy.CopyDesign()
 
         Catch ex As Exception
             ' Only the exception message is shown, without inner exception or stack trace.
