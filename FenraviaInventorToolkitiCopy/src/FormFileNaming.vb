@@ -201,8 +201,7 @@ Public Class FormFileNaming
         ' and a period is rejected.
         Dim illegalchars = "[`~!@#$%^&*()+={}\[\]\\|:;""'<>,.?/]"
         Dim junk As New System.Text.RegularExpressions.Regex(illegalchars)
-        Dim normalEntry As Boolean = Not junk.IsMatch(Entry)
-        Return normalEntry
+        Return Not junk.IsMatch(Entry)
     End Function
 
     Private Sub TextBoxFileSuffix_Leave(sender As Object, e As EventArgs) Handles TextBoxFileSuffix.Leave

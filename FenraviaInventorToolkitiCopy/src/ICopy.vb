@@ -977,13 +977,11 @@ End6th:
                 ' list of attachment workpoints}. Both indexes start at 1, and entry (1, 1) is
                 ' the copy PlaceFirst has already placed.
                 Dim oOutputWPArraySecond As New Dictionary(Of Integer, Dictionary(Of Integer, Dictionary(Of String, Object)))
-                oOutputWPArraySecond.Clear()
                 ThisApplication.StatusBarText = "Collecting origin points..."
                 ' Row 1 must run first. Its two-point search sets LastOriginPointIndex, the
                 ' stride every later row reuses with GetOriginPointsUsingPointAndVector.
                 For i As Integer = 1 To oOutputWPArrayFirst.Count
                     Dim oOutputWPArrayDict As New Dictionary(Of Integer, Dictionary(Of String, Object))
-                    oOutputWPArrayDict.Clear()
                     Dim firstRow As Boolean = (i = 1)
                     WP = oOutputWPArrayFirst(i)
                     PointInputPoint = WP.Point
@@ -1165,7 +1163,6 @@ End6th:
                     MsgBox("No attachment points could be found with those inputs - please check and try again.", MsgBoxStyle.OkOnly, Title)
                 End If
 
-                Dim ScrollThroughWPs As String = ""
                 Dim Counter5 As Integer = 1
                 For Counter1 As Integer = 1 To oOutputWPArraySecond.Count
                     For Counter2 As Integer = 1 To oOutputWPArraySecond(Counter1).Count
@@ -1199,20 +1196,17 @@ End6th:
                                     For pointIndex As Integer = 0 To SourceWPS.Count - 2
                                         If pointIndex = OriginPointIndex Then
                                             WP = oOutputWPArraySecond(Counter1)(Counter2)("Origin")
-                                            ScrollThroughWPs = WP.Name
-                                            TargetWPNamesList.Add(ScrollThroughWPs)
+                                            TargetWPNamesList.Add(WP.Name)
                                         End If
                                         WP = oOutputWPArraySecond(Counter1)(Counter2)("Points").Item(pointIndex)
-                                        ScrollThroughWPs = WP.Name
-                                        TargetWPNamesList.Add(ScrollThroughWPs)
+                                        TargetWPNamesList.Add(WP.Name)
                                     Next
                                     ' When the origin was the last target pick
                                     ' (OriginPointIndex = SourceWPS.Count - 1), the loop never
                                     ' reaches that slot, so the origin is appended here.
                                     If TargetWPNamesList.Count < SourceWPS.Count Then
                                         WP = oOutputWPArraySecond(Counter1)(Counter2)("Origin")
-                                        ScrollThroughWPs = WP.Name
-                                        TargetWPNamesList.Add(ScrollThroughWPs)
+                                        TargetWPNamesList.Add(WP.Name)
                                     End If
 
                                     PlaceAndConstrain(TargetiCopyAsmDoc, GAOccs, TargetAsmFilename, oTG, _
