@@ -24,7 +24,7 @@ Partial Public Class PackandGoForm
     ''' showing the form. Each assignment raises the matching change handler, which writes the same
     ''' value back.
     ''' </summary>
-    Private Sub FrmMCSupportRequest_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub PackandGoForm_Load(sender As Object, e As EventArgs) Handles Me.Load
 
         'Set up the dialog from the form properties.
 
@@ -53,7 +53,7 @@ Partial Public Class PackandGoForm
     ''' <summary>
     ''' F1 goes through the Help button, so both routes show the same help.
     ''' </summary>
-    Private Sub FrmMCPropertiesDynamic_HelpRequested(sender As Object, hlpevent As HelpEventArgs) Handles Me.HelpRequested
+    Private Sub PackandGoForm_HelpRequested(sender As Object, hlpevent As HelpEventArgs) Handles Me.HelpRequested
         CmdHelp.PerformClick()
     End Sub
 
