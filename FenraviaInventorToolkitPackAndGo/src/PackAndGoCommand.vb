@@ -179,8 +179,7 @@ Partial Public Class PackAndGoCommand
 
             End If
 
-            Dim res As Collection = CommonInventor.GetReferencedFiles(oDoc)
-            refFiles = CommonInventor.CollectionStringtoHashsetString(res)
+            refFiles = CommonInventor.CollectionStringtoHashsetString(CommonInventor.GetReferencedFiles(oDoc))
 
             'ilogic or post files
             If includeotherfiles Then
@@ -341,8 +340,7 @@ Partial Public Class PackAndGoCommand
 
     Private Sub PromptUserToOpenZipFolder(ExportLocation As String)
         'prompts the user to open the zip location or not.
-        Dim rc As MsgBoxResult = MsgBox("Open location of zip?", MsgBoxStyle.YesNo, Me.cmdDisplayName)
-        If rc = MsgBoxResult.Yes Then
+        If MsgBox("Open location of zip?", MsgBoxStyle.YesNo, Me.cmdDisplayName) = MsgBoxResult.Yes Then
             Dim FolderPath As String = System.IO.Path.GetDirectoryName(System.IO.Path.GetDirectoryName(ExportLocation))
             ' "/select," opens Explorer with the zip highlighted. The quotes keep paths with
             ' spaces as one argument.
