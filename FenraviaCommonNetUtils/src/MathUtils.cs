@@ -19,9 +19,8 @@ namespace Fenravia.Common.NetUtils
         private static Dictionary<string, int> DecToFrac(double decimalNum)
         {
             Dictionary<string, int> retDict = new Dictionary<string, int>();
-            var intPart = 0;
             var decScale = 1.0 / decimalNum;
-            intPart = (int)decScale;
+            var intPart = (int)decScale;
             var xValue = Math.Abs(Math.Abs(decScale) - (int)Math.Abs(decScale));
             if ((1.0 / (xValue + 0.0001)) < 1000)
             {

@@ -40,12 +40,10 @@ namespace Fenravia.Common.NetUtils
                 {
                     if (rv.Equals("True"))
                     {
-                        rv = null;
                         rv = true;
                     }
                     else if (rv.Equals("False"))
                     {
-                        rv = null;
                         rv = false;
                     }
                 }
