@@ -9,11 +9,11 @@ Partial Public Class ExportControls
         ' Open any files that have currently failed
         Visible = False
         Dim Row As DataGridViewRow
-        Dim SelectedRow As DataGridViewCell
+        Dim RowCell As DataGridViewCell
 
         For Each Row In DGV.Rows
-            For Each SelectedRow In Row.Cells
-                If SelectedRow.Style.BackColor = System.Drawing.Color.Salmon Then
+            For Each RowCell In Row.Cells
+                If RowCell.Style.BackColor = System.Drawing.Color.Salmon Then
                     Dim FileNameDGV As String = Row.Cells("Filename").Value
                     For Each Part In oDictDefs
                         Dim PartFileName As String = Part.Key.Document.FullFileName
@@ -371,7 +371,7 @@ Partial Public Class ExportControls
             End Try
         End If
     End Sub
-    Private Sub ContextMenuStrip1_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ContextMenuFailedParts.Opening
+    Private Sub ContextMenuFailedParts_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ContextMenuFailedParts.Opening
         'Make sure on right-click that a cell is actually selected
         Dim AtLeastOne As Boolean = False
         For Each row As DataGridViewRow In DGV.SelectedRows
@@ -401,7 +401,7 @@ Partial Public Class ExportControls
 
 #End Region
 #Region "Layers"
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonLayerSettings.Click
+    Private Sub ButtonLayerSettings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonLayerSettings.Click
         Dim Layers As New LayerSettings(Title, Me)
 
         Layers.OuterProfileVisibility = OuterProfileVisibility

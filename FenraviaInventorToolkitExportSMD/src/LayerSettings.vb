@@ -109,7 +109,7 @@ Public Class LayerSettings
         SetLabelOuterProfileLineType()
         SetLabelInnerProfileLineType()
         SetLabelBendUpLineType()
-        SetLabelLabelBendDownLineType()
+        SetLabelBendDownLineType()
         LabelOuterProfileName.Text = OuterProfileName
         LabelInnerProfileName.Text = InnerProfileName
         LabelBendUpName.Text = BendUpName
@@ -291,7 +291,7 @@ Public Class LayerSettings
         End If
     End Sub
 
-    Private Sub SetLabelLabelBendDownLineType()
+    Private Sub SetLabelBendDownLineType()
         If BendDownLineType = "Solid" Then LabelBendDownLineType.Image = My.Resources.ResourceManager.GetObject("Solid") _
         Else LabelBendDownLineType.Image = My.Resources.ResourceManager.GetObject("Dashed")
     End Sub
