@@ -197,8 +197,7 @@ Partial Public Class ExportControls
         Else
             ComboBoxFilenameProps.SelectedIndex = 0
         End If
-        Dim strStringBuilder As String = PropStringBuilder.ToString
-        Dim strFNPreview As String = RemovePROPFromFilename(strStringBuilder)
+        Dim strFNPreview As String = RemovePROPFromFilename(PropStringBuilder.ToString)
 
         ' The "[" markers are stripped for display, and ".dxf" is added only to the preview.
         TextBoxTextBuilder.Text = vbCrLf & vbCrLf & "Export Filename: " & vbLf & vbLf & Replace(strFNPreview, "[", "") & ".dxf"
@@ -212,15 +211,13 @@ Partial Public Class ExportControls
             ' format is split on "[". A "[", "<" or ">" typed inside the text would be read as
             ' another delimiter.
             PropStringBuilder.Append("[" & TextBoxFreeText.Text & "[")
-            Dim strStringBuilder As String = PropStringBuilder.ToString
-            Dim strFNPreview As String = RemovePROPFromFilename(strStringBuilder)
+            Dim strFNPreview As String = RemovePROPFromFilename(PropStringBuilder.ToString)
             TextBoxTextBuilder.Text = vbCrLf & vbCrLf & "Export Filename: " & Replace(strFNPreview, "[", "") & ".dxf"
         End If
     End Sub
 
     Private Sub ButtonSaveFileNameFormat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSaveFileNameFormat.Click
-        Dim strStringBuilder As String = PropStringBuilder.ToString()
-        Dim strFNRemoveDelim As String = Replace(strStringBuilder, "[", "")
+        Dim strFNRemoveDelim As String = Replace(PropStringBuilder.ToString(), "[", "")
         Dim strReadableName As String = Replace(strFNRemoveDelim, "<", "{")
         ExportFileFormatReadable = Replace(strReadableName, ">", "}")
         ' Properties are stored as "<NamePROP>" and free text as "[text[". Turning both angle
@@ -516,8 +513,7 @@ Partial Public Class ExportControls
         Else
             ComboBoxDXFTextProps.SelectedIndex = 0
         End If
-        Dim strStringBuilder As String = PropStringBuilder.ToString
-        Dim strFNPreview As String = RemovePROPFromFilename(strStringBuilder)
+        Dim strFNPreview As String = RemovePROPFromFilename(PropStringBuilder.ToString)
         strFNPreview = strFNPreview.Replace(DXFNewLineEntry, "")
 
         TextBoxTextBuilder.Text = vbCrLf & vbCrLf & "Text to Add Inside DXF: " & vbCrLf & vbCrLf & Replace(strFNPreview, "[", "")
@@ -526,8 +522,7 @@ Partial Public Class ExportControls
     End Sub
 
     Private Sub ButtonSaveDXFTextFormat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSaveDXFTextFormat.Click
-        Dim strStringBuilder As String = PropStringBuilder.ToString()
-        Dim strFNRemoveDelim As String = Replace(strStringBuilder, "[", "")
+        Dim strFNRemoveDelim As String = Replace(PropStringBuilder.ToString(), "[", "")
         strFNRemoveDelim = strFNRemoveDelim.Replace(DXFNewLineEntry, "")
 
         Dim strReadableName As String = Replace(strFNRemoveDelim, "<", "{")

@@ -25,7 +25,7 @@ Partial Public Class ExportControls
         ' If the delimeters are actually "included" in the string, then we will break the file format up if it contains any "[" symbols...
         Dim oDelimChars() As String = Split(ExportFileFormat, "[")
 
-        Dim ExportWholeStr As New List(Of String)
+        Dim ExportWholeStr As List(Of String)
         ' Splitting on "[" gives pieces that GetAllFNInfo either swaps for a property value or
         ' copies as literal text. For example, "[A[-[B" splits into "", "A", "-", "B". The empty
         ' first piece is skipped, A and B become property values if they are keys, and "-" is
