@@ -136,12 +136,11 @@ Partial Public Class ExportControls
         End If
 
 
-        ' The style flags add up to a Yes/No/Cancel box, since AbortRetryIgnore (2) plus OkCancel
-        ' (1) is 3. DefaultButton2 makes "No" the default, and "No" goes straight on to the
+        ' DefaultButton2 makes "No" the default, and "No" goes straight on to the
         ' export.
         Dim msgboxans As MsgBoxResult = MsgBox("This operation will create a total of " & PartQTY & " export files" & (vbLf) & (vbLf) _
                                                & "Would you like to see the list of files?" & (vbLf) & (vbLf) _
-                                               & "Hit 'No' to proceed", MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2 + MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.OkCancel, Title.Replace("_", " "))
+                                               & "Hit 'No' to proceed", MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2 + MsgBoxStyle.YesNoCancel, Title.Replace("_", " "))
 
         If msgboxans = MsgBoxResult.Yes Then
 
