@@ -180,8 +180,7 @@ Public Class ExportBOMOptions
         Me.SetCostingLinkControlEnable(includeCostingLink)
         If includeCostingLink = True Then
             Dim firstCostingSheetName As String = ""
-            Dim check As String = Me.costingSpreadsheet
-            If Me.DoesSpreadsheetExist(check) = True AndAlso
+            If Me.DoesSpreadsheetExist(costingSpreadsheet) = True AndAlso
                Me.GetFirstWorksheetInWorkbook(costingSpreadsheet, firstCostingSheetName, True) Then
 
                 Me.CostingWorksheetName = firstCostingSheetName
