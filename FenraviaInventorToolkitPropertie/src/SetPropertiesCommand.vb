@@ -625,7 +625,7 @@ Public Class SetPropertiesCommand
                     If value <> "Not Found" Then
                         'are the documents open to allow manipulating the properties here, so cant set core properties
                         'would need to rework setting to incorporate the equivalent core property
-                        InventorProperty.GetOrSetProp(odoc, InventorProperty.Propsetenum.Custom, sKey, CStr(value), True)
+                        InventorProperty.GetOrSetProp(odoc, InventorProperty.Propsetenum.Custom, sKey, value, True)
                         odoc.PropertySets.Item("User Defined Properties").Item(sKey).Delete()
                     End If
                 End If
@@ -674,7 +674,7 @@ Public Class SetPropertiesCommand
             Dim NewFileName As String = ""
             Try
 
-                NewFileName = Trim(CStr(InventorProperty.GetOrSetProp(oDoc, InventorProperty.Propsetenum.Custom, "filepropertyexpression", autofilenameproperty, True)))
+                NewFileName = Trim(InventorProperty.GetOrSetProp(oDoc, InventorProperty.Propsetenum.Custom, "filepropertyexpression", autofilenameproperty, True))
                 NewFileName = TextUtils.RemoveInvalidFileNameCharacters(NewFileName)
 
             Catch ex As Exception
