@@ -501,9 +501,7 @@ Public Class SetPropertiesCommand
 
             If formdata._Property.Rows.Count > 0 Then
                 'should now work again for ding doc seeing as this has been updated to compare the file name as well as display name
-                Dim sRegpath As String = regpath
-                Dim sAppdir As String = appdir
-                Dim fService As New FrmMCPropertiesDynamic(odoc, sRegpath, sAppdir, Me)
+                Dim fService As New FrmMCPropertiesDynamic(odoc, regpath, appdir, Me)
 
                 If automatic = True Then
                     fService.automatic = automatic
