@@ -290,9 +290,9 @@ Public Class AutoPropertiesCommand
                             ' A part with no flat pattern fails here. This Try keeps mass,
                             ' volume and area, which are already written, from being affected.
                             Try
-                                Dim partdocument As SheetMetalComponentDefinition = odoc.ComponentDefinition
-                                Setparameter(odoc, "FLAT_PATTERN_EXTENTS_LENGTH", partdocument.FlatPattern.Length, LenghtUnits)
-                                Setparameter(odoc, "FLAT_PATTERN_EXTENTS_WIDTH", partdocument.FlatPattern.Width, LenghtUnits)
+                                Dim sheetMetalDef As SheetMetalComponentDefinition = odoc.ComponentDefinition
+                                Setparameter(odoc, "FLAT_PATTERN_EXTENTS_LENGTH", sheetMetalDef.FlatPattern.Length, LenghtUnits)
+                                Setparameter(odoc, "FLAT_PATTERN_EXTENTS_WIDTH", sheetMetalDef.FlatPattern.Width, LenghtUnits)
                             Catch e As Exception
 
                             End Try

@@ -183,13 +183,13 @@ Public Class FrmMCPropertiesDynamic
                                 ' example, Bolt's becomes 'Bolt''s'.
                                 rowview.RowFilter = "ListName='" & currowview.ListName.Replace("'", "''") & "'"
                                 rowview.Sort = "ListEntry Asc"
-                                Dim frm As PropertyDef.ListTablesRow
-                                frm = dataclass.ListTables.FindByListName(currowview.ListName)
+                                Dim listrow As PropertyDef.ListTablesRow
+                                listrow = dataclass.ListTables.FindByListName(currowview.ListName)
                                 Dim FriendNames As Boolean
                                 ' A list with no ListTables row, or with no FriendlyNameList
                                 ' value, falls back to a plain list.
                                 Try
-                                    FriendNames = frm.FriendlyNameList
+                                    FriendNames = listrow.FriendlyNameList
                                 Catch
                                     FriendNames = False
                                 End Try
