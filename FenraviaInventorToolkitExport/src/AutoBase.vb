@@ -334,9 +334,7 @@ Public MustInherit Class AutoBase
             publishFileName = FileNameBuildFromiPropertiesValue
             ' Splitting on "<" gives segments like "Part Number>_". The text before ">" is the
             ' tag. Segments without ">" are literal text only and are dropped.
-            Dim xyz As String() = Split(publishFileName, "<")
-            Dim CleanList As List(Of String) = New List(Of String)
-            CleanList = xyz.ToList
+            Dim CleanList As List(Of String) = Split(publishFileName, "<").ToList
             'Clean up empty strings and stringbuilded tags
             For i As Integer = CleanList.Count - 1 To 0 Step -1
                 Dim s As String = CleanList.Item(i)
