@@ -960,7 +960,7 @@ Public Class FileExportOptionsForm
 
     End Sub
 
-    Private Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxFileNameBuildFromProperties.TextChanged
+    Private Sub TextBoxFileNameBuildFromProperties_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxFileNameBuildFromProperties.TextChanged
         If Initialized Then
             If Not CheckIfEntryOk(sender.Text) Then
                 MsgBox("Invalid character(s)......", MsgBoxStyle.Information, Me.Title.Replace("_", " "))
@@ -1054,11 +1054,11 @@ Public Class FileExportOptionsForm
     ''' InitializeComponent and Load. While the mode is on, each keystroke in the box is stored
     ''' straight into FixedFolder.
     ''' </summary>
-    Private Sub txtFixedFolder_ModifiedChanged(sender As Object, e As EventArgs) Handles txtFixedFolder.TextChanged
+    Private Sub txtFixedFolder_TextChanged(sender As Object, e As EventArgs) Handles txtFixedFolder.TextChanged
         SetFixedFolderLocationLabel(sender.Text)
     End Sub
 
-    Private Sub txtMirrorFolder_ModifiedChanged(sender As Object, e As EventArgs) Handles txtMirrorFolder.TextChanged
+    Private Sub txtMirrorFolder_TextChanged(sender As Object, e As EventArgs) Handles txtMirrorFolder.TextChanged
         SetMirrorFolderLocationLabel(sender.Text)
     End Sub
 

@@ -36,9 +36,9 @@ Public Class NotifyForm
         LabelNotification.Text = NotifyText
 
         'Center the form on Inventor's active view
-        Dim App = ThisApplication.ActiveView
+        Dim oView = ThisApplication.ActiveView
         Dim Top As Long, Left As Long, Height As Long, Width As Long
-        App.GetWindowExtents(Top, Left, Height, Width)
+        oView.GetWindowExtents(Top, Left, Height, Width)
         ' Centres the form on the view. For example, Left 100, Width 800 and a form width of 565
         ' give 100 + 400 - 282.5 = 217.5, which is rounded when assigned.
         Me.Left = Left + Width / 2 - Me.Width / 2
