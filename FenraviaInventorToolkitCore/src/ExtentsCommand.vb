@@ -447,7 +447,7 @@ Public Class ExtentsCommand
             partDataDict.Add("LargestFaceArea", dAreaCheck)
             'Determine the minimum area face that has the maximum area to prevent trying to align to holes
 
-            'Now gather all information needed to align finalized part orientation data into the dictionary, keyed by the decimal precision-expcifid facet surface body surface area
+            'Now gather all information needed to align finalized part orientation data into the dictionary, keyed by the body volume truncated to two decimals
             Dim dVolumeKey As Double = 0.0
             For Each oFace In oLargestFaces
                 'Get the rotation matrices and return ONLY BEST MATCH FOR ALIGNMENT MATRICES
