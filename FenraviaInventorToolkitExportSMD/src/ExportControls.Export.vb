@@ -136,8 +136,7 @@ Partial Public Class ExportControls
         End If
 
 
-        ' DefaultButton2 makes "No" the default, and "No" goes straight on to the
-        ' export.
+        ' DefaultButton2 makes "No" the default, and "No" goes straight on to the export.
         Dim msgboxans As MsgBoxResult = MsgBox("This operation will create a total of " & PartQTY & " export files" & (vbLf) & (vbLf) _
                                                & "Would you like to see the list of files?" & (vbLf) & (vbLf) _
                                                & "Hit 'No' to proceed", MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2 + MsgBoxStyle.YesNoCancel, Title.Replace("_", " "))
