@@ -1,6 +1,6 @@
 Imports Inventor
 
-' ExportControls' text helpers, its layer-name check, and the handlers of its option controls.
+' ExportControls' text helpers, its check for forbidden characters, and the handlers of its option controls.
 Partial Public Class ExportControls
     Inherits System.Windows.Forms.Form
 
