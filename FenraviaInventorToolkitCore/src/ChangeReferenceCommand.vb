@@ -63,7 +63,7 @@ Public Class ReplaceDerivedReferenceCommand
     ''' catch.
     ''' </summary>
     Friend Sub ChangeReference(savecopy As Boolean, ByRef oIPTdoc As PartDocument, cmdName As String)
-        Dim oRefDoc As Document
+        Dim oRefDoc As Document = Nothing
         Try
             If Not oIPTdoc.FullFileName = "" Then
                 If oIPTdoc.File.ReferencedFileDescriptors.Count > 0 Then
@@ -206,6 +206,7 @@ Public Class ReplaceDerivedReferenceCommand
                                 End If
                             End If
                             oRefDoc.Close(True)
+                            oRefDoc = Nothing
                         End If
 
                         ' Runs in both modes. ReplaceReference fails unless the new file
@@ -221,6 +222,7 @@ Public Class ReplaceDerivedReferenceCommand
                 MsgBox("File must first be saved", , cmdName)
             End If
         Catch ex As Exception
+            If oRefDoc IsNot Nothing Then oRefDoc.Close(True)
             MsgBox("Unable to Replace Reference. Replacement component must originally be a copy of the current component.", , cmdName)
         End Try
 
