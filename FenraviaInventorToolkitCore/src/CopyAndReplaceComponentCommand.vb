@@ -107,7 +107,7 @@ Public Class CopyAndReplaceComponentCommand
                 Dim fullFilePath As String
                 ' The source extension is appended when the user typed none or another one. For
                 ' example, "Bracket - Copy" becomes "Bracket - Copy.ipt".
-                If Not (System.IO.Path.GetExtension(saveDialog.FileName) = fileExt) Then
+                If Not String.Equals(System.IO.Path.GetExtension(saveDialog.FileName), fileExt, StringComparison.OrdinalIgnoreCase) Then
                     fullFilePath = saveDialog.FileName & fileExt
                 Else : fullFilePath = saveDialog.FileName
                 End If
