@@ -85,7 +85,10 @@ Friend Class SketchDimensionVisibilityCommand
                 sketchToHide.DimensionsVisible() = Visible
             Next
             CommonInventor.PerformanceFinish(tran, ThisApplication)
-        Catch
+        Catch ex As Exception
+            ThisApplication.UserInterfaceManager.UserInteractionDisabled = False
+            ThisApplication.SilentOperation = False
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         Finally
             iView.Update()
             ThisApplication.UserInterfaceManager.UserInteractionDisabled = False
