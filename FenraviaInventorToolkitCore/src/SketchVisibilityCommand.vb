@@ -254,7 +254,10 @@ Friend Class SketchVisibilityCommand
                 End If
             End If
 
-        Catch
+        Catch ex As Exception
+            ThisApplication.UserInterfaceManager.UserInteractionDisabled = False
+            ThisApplication.SilentOperation = False
+            MsgBox("Sketch visibility could not be changed: " & ex.Message, MsgBoxStyle.Exclamation, "Sketch Visibility")
         Finally
             ' Runs after success or failure, so the UI is never left locked. Ending the
             ' current transaction is wrapped because a failure may leave one open or none may

@@ -41,7 +41,9 @@ Public Class SketchVisibilityTests
     Public Sub OnWithTheAssemblyItselfActiveFailsButLeavesTheScreenUpdating()
         Using host As New Host()
             host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+            host.Answer("OK")
             host.Click("SketchVisibilityOnCommand")
+            Assert.StartsWith("Sketch visibility could not be changed", host.Messages.Single())
             Assert.True(host.App.ScreenUpdating)
             Assert.False(host.App.SilentOperation)
         End Using
