@@ -127,7 +127,12 @@ Class SolidBodiesVisibilityCommand
             End If
             PerformanceFinish(TempTransaction, ThisApplication)
 
-        Catch
+        Catch ex As Exception
+            Try
+                ThisApplication.TransactionManager.CurrentTransaction.Abort()
+            Catch
+            End Try
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "Visibility")
 
         Finally
             ' Runs on every exit path so the UI is not left disabled or silent.
