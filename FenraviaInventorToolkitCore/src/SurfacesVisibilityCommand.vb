@@ -97,6 +97,9 @@ Class SurfacesVisibilityCommand
                                     ' same form as the recorded keys.
                                     oCurrentSurface = CType(CType(oPickedEntity, Inventor.FaceProxy).NativeObject.SurfaceBody.Parent, Inventor.WorkSurface)
                                     oOcc.CreateGeometryProxy(oCurrentSurface, oCurrentSurfaceProxy)
+                                    For Each key In colWorkSurfaces.Keys
+                                        If CType(key, Inventor.WorkSurfaceProxy).NativeObject Is oCurrentSurface Then oCurrentSurfaceProxy = CType(key, Inventor.WorkSurfaceProxy)
+                                    Next
                                     colPickedSurfaces.Add(oCurrentSurfaceProxy, 1)
                                     oCurrentSurfaceProxy.Visible = False
                                     CountSurface = CountSurface + 1
@@ -162,8 +165,8 @@ Class SurfacesVisibilityCommand
 
             PerformanceFinish(TempTransaction, ThisApplication)
 
-        Catch
-
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "Visibility")
         Finally
             ' Runs on every exit path so the UI is not left disabled or silent.
             oActiveView.Update()
