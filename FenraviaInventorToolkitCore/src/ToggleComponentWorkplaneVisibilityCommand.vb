@@ -164,6 +164,9 @@ Public Class ToggleComponentWorkplaneVisibilityCommand
                             ThisApplication.UserInterfaceManager.UserInteractionDisabled = False
                             ' Exit Sub still runs the Finally block but skips re-selecting the
                             ' picks at the end.
+                            For Each pickedOcc As ComponentOccurrence In selectedCompOccDic.Keys
+                                pickedOcc.Enabled = True
+                            Next
                             Exit Sub
                         End If
                         ' Try to select something else.
@@ -337,7 +340,8 @@ Public Class ToggleComponentWorkplaneVisibilityCommand
             Call CommonInventor.PerformanceFinish(Asmtrans, ThisApplication)
 
         Catch ex As Exception
-            ' Prevent a crash on exit and just exit the command.
+            ' Prevent a crash, tell the user and exit the command.
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, cmdDisplayName)
         Finally
             ' Hands control back to the user and turns silent mode off on every path.
             ThisApplication.UserInterfaceManager.UserInteractionDisabled = False
