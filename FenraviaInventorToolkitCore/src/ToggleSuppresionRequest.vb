@@ -75,7 +75,7 @@ Friend Class ToggleSuppresionRequest
             oMasterLODRep.Activate(True)
 
         Catch ex2 As Exception
-
+            MsgBox("Suppression could not be toggled in all levels of detail: " & ex2.Message, MsgBoxStyle.Critical, "Suppress in All Level of Detail")
         End Try
     End Sub
 
