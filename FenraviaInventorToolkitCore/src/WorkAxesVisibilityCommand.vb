@@ -194,7 +194,10 @@ Friend Class WorkAxesVisibilityCommand
             Call CommonInventor.PerformanceFinish(oTransaction, ThisApplication)
 
 
-        Catch
+        Catch ex As Exception
+            ThisApplication.UserInterfaceManager.UserInteractionDisabled = False
+            ThisApplication.SilentOperation = False
+            MsgBox("The command could not be completed: " & ex.Message, MsgBoxStyle.Exclamation, "WorkAxesVisibility")
         Finally
             ' Runs after success or failure, so the UI is never left locked. Ending the
             ' current transaction is wrapped because a failure may leave one open or none may
