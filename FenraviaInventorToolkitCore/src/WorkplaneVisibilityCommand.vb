@@ -194,7 +194,10 @@ Friend Class WorkplaneVisibilityCommand
             Call CommonInventor.PerformanceFinish(oTransaction, ThisApplication)
 
 
-        Catch
+        Catch ex As System.Exception
+            ThisApplication.UserInterfaceManager.UserInteractionDisabled = False
+            ThisApplication.SilentOperation = False
+            MsgBox("Work plane visibility could not be changed: " & ex.Message, MsgBoxStyle.Exclamation, "WorkplaneVisibility")
         Finally
             ' Runs after success or failure, so the UI is never left locked. Ending the
             ' current transaction is wrapped because a failure may leave one open or none may
