@@ -16,6 +16,11 @@ Class WorkpointVisibilityCommand
         ' While this is True, PerformanceStart and PerformanceFinish are never called, so the
         ' changes run without them.
         Dim DebugTestNotUsingProxyAtAll As Boolean = True
+        Dim colWorkPoints As New Dictionary(Of Object, Boolean)
+        Dim oAsmDoc As Inventor.AssemblyDocument = Nothing
+        Dim WorkPointsOriginWP As Boolean = False
+        Dim WorkPointsUserWP As Boolean = False
+        Dim bObjectVisibilitySaved As Boolean = False
         Try
             ThisApplication.UserInterfaceManager.UserInteractionDisabled = True
             ThisApplication.SilentOperation = True
@@ -36,19 +41,14 @@ Class WorkpointVisibilityCommand
                 TempTransaction = PerformanceStart(oDoc, ThisApplication, "WorkPointVisibility", True)
             End If
             Dim oCompDef As Inventor.PartComponentDefinition = oDoc.ComponentDefinition
-            Dim colWorkPoints As New Dictionary(Of Object, Boolean)
 
             Dim oWorkPoint As Inventor.WorkPoint = Nothing
             Dim oWorkPoints As Inventor.WorkPoints = oCompDef.WorkPoints
 
             Dim oOcc As Inventor.ComponentOccurrence = Nothing
-            Dim oAsmDoc As Inventor.AssemblyDocument = Nothing
 
 
             Dim oWorkPointProxy As Inventor.WorkPointProxy = Nothing
-
-            Dim WorkPointsOriginWP As Boolean = False
-            Dim WorkPointsUserWP As Boolean = False
 
             If IsAssDoc Then
 
@@ -61,6 +61,7 @@ Class WorkpointVisibilityCommand
                         WorkPointsOriginWP = oAsmDoc.ObjectVisibility.OriginWorkPoints
                         oAsmDoc.ObjectVisibility.OriginWorkPoints = True
                         WorkPointsUserWP = oAsmDoc.ObjectVisibility.UserWorkPoints
+                        bObjectVisibilitySaved = True
                         oAsmDoc.ObjectVisibility.UserWorkPoints = True
                         If WorkPointsOriginWP = False OrElse WorkPointsUserWP = False Then 'If they were both true, they are true now, so we wouldn't have to ask. If they were false, they are true now.
                             If MsgBox("The 'Object Visibility' settings are currently specifying that origin and user work points should be invisible in assembly context. Do you want to change this to allow the work geometry to be visible?", MsgBoxStyle.YesNo, "Workpoint Visbility") = MsgBoxResult.Yes Then
@@ -170,7 +171,19 @@ Class WorkpointVisibilityCommand
                 PerformanceFinish(TempTransaction, ThisApplication)
             End If
 
-        Catch
+        Catch ex As Exception
+            ' Work points and Object Visibility settings go back to their recorded state.
+            Try
+                For Each WorkPointPair As KeyValuePair(Of Object, Boolean) In colWorkPoints
+                    CType(WorkPointPair.Key, Inventor.WorkPoint).Visible = WorkPointPair.Value
+                Next
+                If bObjectVisibilitySaved Then
+                    oAsmDoc.ObjectVisibility.OriginWorkPoints = WorkPointsOriginWP
+                    oAsmDoc.ObjectVisibility.UserWorkPoints = WorkPointsUserWP
+                End If
+            Catch
+            End Try
+            MsgBox("Work point visibility could not be changed: " & ex.Message, MsgBoxStyle.OkOnly, "Work Feature Visibility")
 
         Finally
             ' Runs on every exit path so the UI is not left disabled or silent.
