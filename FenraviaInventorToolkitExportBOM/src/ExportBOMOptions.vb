@@ -196,6 +196,7 @@ Public Class ExportBOMOptions
                 ToolTip1.SetToolTip(Me.LabelCostingSpreadsheet, costingSpreadsheet)
                 Me.TextBoxPriceColumn.Text = priceColumn
             End If
+            Me.CheckIntegerBoxEntry(Me.TextBoxPriceColumn, Me.LabelPriceColumn)
 
             ' The list is filled even when the costing spreadsheet is missing. If costing starts
             ' unchecked, the list stays empty until the box is checked.
@@ -531,6 +532,19 @@ Public Class ExportBOMOptions
                 Me.TextBoxPriceColumn.Text = priceColumn
             End If
             If sender.Checked = True Then
+                Dim firstCostingSheetName As String = ""
+                If Me.DoesSpreadsheetExist(costingSpreadsheet) = True AndAlso
+                   Me.GetFirstWorksheetInWorkbook(costingSpreadsheet, firstCostingSheetName, True) Then
+                    Me.CostingWorksheetName = firstCostingSheetName
+                    Me.LabelCostingSpreadsheet.ForeColor = Color.Black
+                    Me.LabelCostingSpreadsheet.Text = "Master Cost Spreadsheet: " & TrimInteriorOfString(
+                                                          IO.Path.GetFileName(costingSpreadsheet), 30)
+                Else
+                    Me.LabelCostingSpreadsheet.ForeColor = Color.DarkRed
+                    Me.LabelCostingSpreadsheet.Text = "Master Cost Spreadsheet: " & Path.GetFileName(costingSpreadsheet) &
+                                                      " *CAN'T LOCATE*"
+                End If
+                ToolTip1.SetToolTip(Me.LabelCostingSpreadsheet, costingSpreadsheet)
                 ' Filled only when enabling, because Load skips it when costing starts unchecked.
                 PopulateComboBox(m_application.ActiveEditDocument.ComponentDefinition)
             End If
@@ -641,8 +655,8 @@ Public Class ExportBOMOptions
                 Catch
                     ' When the used range yields no array, fixed fallback sizes are stored and the
                     ' method still goes on to return True.
-                    CostingWorksheetUsedRangeRows = 20
-                    CostingWorksheetUsedRangeColumns = 20000
+                    CostingWorksheetUsedRangeRows = 20000
+                    CostingWorksheetUsedRangeColumns = 20
                     MsgBox("Unable to read " & WSName & " in the costing spreadsheet that is currently specified")
                 End Try
 
@@ -777,10 +791,15 @@ Public Class ExportBOMOptions
                 objSheet = objExcel.Workbooks.Open(exportTemplate).Worksheets(1)
 
                 ' The instance is shown and left running for the user; it is not closed here.
-                ' Exceptions after it starts are ignored.
+                ' If the workbook cannot be opened, the hidden instance is quit.
                 objExcel.Visible = True
-            Catch
-
+            Catch ex As Exception
+                MsgBox("Unable to open " & exportTemplate & vbLf & vbLf & ex.Message, vbInformation, title)
+                Try
+                    objExcel.Quit()
+                    Marshal.ReleaseComObject(objExcel)
+                Catch
+                End Try
             End Try
 
         Else
@@ -811,8 +830,13 @@ Public Class ExportBOMOptions
                 objSheet = objExcel.Workbooks.Open(costingSpreadsheet).Worksheets(1)
 
                 objExcel.Visible = True
-            Catch
-
+            Catch ex As Exception
+                MsgBox("Unable to open " & costingSpreadsheet & vbLf & vbLf & ex.Message, vbInformation, title)
+                Try
+                    objExcel.Quit()
+                    Marshal.ReleaseComObject(objExcel)
+                Catch
+                End Try
             End Try
 
         Else
