@@ -369,7 +369,11 @@ Module DXFProcessing
         ' Vertex number within the current polyline, counted from 1 and reset after each SEQEND.
         Dim i = 0
 
+        ' The file's numbers always use a dot as decimal separator.
+        Dim PrevCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
+
         Try
+            System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.InvariantCulture
             'set up stores
             Dim outputLineText As New System.Text.StringBuilder
 
@@ -640,7 +644,7 @@ Module DXFProcessing
                                             ' Only vertices with a bulge hold three values. The
                                             ' bulge shapes the segment from vertex v to vertex v +
                                             ' 1, so v stops one short of the last vertex.
-                                            If DictVertex(v).Count = 3 Then
+                                            If DictVertex(v).Count = 3 AndAlso Math.Round(CDec(CDbl(DictVertex(v)(2))), 4, MidpointRounding.ToEven) <> 0 Then
                                                 Dim ArcDataFromBulge As List(Of Object) = GetArcDataFromBulge(
                                                     {CDbl(DictVertex(v)(0)), CDbl(DictVertex(v)(1))},
                                                     {CDbl(DictVertex(v + 1)(0)), CDbl(DictVertex(v + 1)(1))},
@@ -787,8 +791,11 @@ Module DXFProcessing
             End Using
 
         Catch
-            ' The lines read so far are still returned.
+            ' The read is abandoned and the error is passed to the caller.
             AddTextSucceeded = False
+            Throw
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = PrevCulture
         End Try
 
         Return DXFContents
