@@ -279,9 +279,9 @@ Partial Public Class ExportControls
 
 #Region "Free Text Boxes"
     Private Sub HighlightText1(ByRef Sender As System.Windows.Forms.TextBox)
-        ' Only the placeholder is selected, so typing replaces it. This also clears the red
-        ' background set by CheckEntryFreeText.
-        If Sender.Text = "Enter Text Here..." Then
+        ' Only the placeholder or the error message is selected, so typing replaces it. This also
+        ' clears the red background set by CheckEntryFreeText.
+        If Sender.Text = "Enter Text Here..." OrElse Sender.Text = "Please Enter!" Then
             Sender.Select()
             Sender.SelectionStart = 0
             Sender.SelectionLength = Sender.Text.Length
