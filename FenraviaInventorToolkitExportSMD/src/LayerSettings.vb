@@ -387,10 +387,10 @@ Public Class LayerSettings
         ' InvalidChars.
         If Initialized Then
             If Not exportcontrolsfrm.CheckIfEntryOk(sender.Text) Then
-                ' Assigning Text raises TextChanged again, so this check reruns on the shortened
-                ' text and keeps trimming one character per pass until CheckIfEntryOk accepts it.
+                ' Only the characters CheckIfEntryOk rejects are dropped, wherever they are; the
+                ' rerun of this check on the new text then passes.
                 exportcontrolsfrm.InvalidChars()
-                sender.Text = sender.Text.Remove(sender.Text.Length - 1)
+                RemoveInvalidChars(CType(sender, TextBox))
             End If
         End If
     End Sub
@@ -399,7 +399,7 @@ Public Class LayerSettings
         If Initialized Then
             If Not exportcontrolsfrm.CheckIfEntryOk(sender.Text) Then
                 exportcontrolsfrm.InvalidChars()
-                sender.Text = sender.Text.Remove(sender.Text.Length - 1)
+                RemoveInvalidChars(CType(sender, TextBox))
             End If
         End If
     End Sub
@@ -408,7 +408,7 @@ Public Class LayerSettings
         If Initialized Then
             If Not exportcontrolsfrm.CheckIfEntryOk(sender.Text) Then
                 exportcontrolsfrm.InvalidChars()
-                sender.Text = sender.Text.Remove(sender.Text.Length - 1)
+                RemoveInvalidChars(CType(sender, TextBox))
             End If
         End If
     End Sub
@@ -417,9 +417,24 @@ Public Class LayerSettings
         If Initialized Then
             If Not exportcontrolsfrm.CheckIfEntryOk(sender.Text) Then
                 exportcontrolsfrm.InvalidChars()
-                sender.Text = sender.Text.Remove(sender.Text.Length - 1)
+                RemoveInvalidChars(CType(sender, TextBox))
             End If
         End If
+    End Sub
+
+    Private Sub RemoveInvalidChars(ByVal Box As TextBox)
+        Dim original As String = Box.Text
+        Dim caret As Integer = Box.SelectionStart
+        Dim kept As String = ""
+        For i As Integer = 0 To original.Length - 1
+            If exportcontrolsfrm.CheckIfEntryOk(kept & original(i)) Then
+                kept &= original(i)
+            ElseIf i < Box.SelectionStart Then
+                caret -= 1
+            End If
+        Next
+        Box.Text = kept
+        Box.SelectionStart = Math.Min(Math.Max(caret, 0), kept.Length)
     End Sub
 
 End Class
