@@ -57,6 +57,7 @@ Public Class DeleteOrphanedDimensionsCommand
                 System.Windows.Forms.MessageBox.Show("Please open a drawing document to run this command", "Inventor Tools", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation)
             End If
         Catch ex As Exception
+            System.Windows.Forms.MessageBox.Show("Could not delete orphaned dimensions: " & ex.Message, "Inventor Tools", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
         Finally
             ButtonDefinition.Pressed = False
         End Try
