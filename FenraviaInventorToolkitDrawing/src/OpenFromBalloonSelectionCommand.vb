@@ -137,6 +137,7 @@ Partial Public Class OpenFromBalloonSelectionCommand
                     m_application.Documents.Open(FilePath, True)
                 End If
             Catch ex As Exception
+                MsgBox("The referenced file could not be opened." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation)
             End Try
         End Sub
     End Class
