@@ -113,7 +113,7 @@ Partial Public Class PackAndGoCommand
 
             'attach to email
             If success Then
-                ' CreateZip returns False without a message on failure, so then neither email
+                ' CreateZip shows a message and returns False on failure, so then neither email
                 ' nor folder prompt follows.
                 If email Then AttachToEmail(zipName) Else PromptUserToOpenZipFolder(zipName)
             End If
@@ -254,8 +254,8 @@ Partial Public Class PackAndGoCommand
 
 
             For Each fname In zipinInforMap
-                ' If a file cannot be read or written, that entry is left out, the loop goes
-                ' on, and the zip is still reported as created.
+                ' If a file cannot be read or written, packing stops and the zip is not
+                ' reported as created.
                 Try
                     packform.Txtprogress.Text = fname.fileinzipname
                     ' Lets the form repaint the progress text, since this loop runs on the UI
@@ -281,7 +281,7 @@ Partial Public Class PackAndGoCommand
 
                     zipout.Write(buffer, 0, buffer.Length)
                 Catch ex As Exception
-
+                    Throw New IOException(fname.filename & ": " & ex.Message, ex)
 
                 End Try
 
@@ -291,6 +291,7 @@ Partial Public Class PackAndGoCommand
             Return True
 
         Catch ex As Exception
+            MsgBox(ex.Message, , "Pack and Go Command failed")
             Return False
 
         Finally
