@@ -242,7 +242,7 @@ Public Module InventorProperty
                         End If
                         functionReturnString = CStr(propertyx.Value)
                     Else
-                        functionReturnString = GetOrSetProp(odoc, Propsetenum.User_Defined_Properties, propertyname, newpropvalueordefaultwhennotfound, SetProp)
+                        functionReturnString = GetOrSetProp(odoc, Propsetenum.User_Defined_Properties, propertyname, newpropvalueordefaultwhennotfound, SetProp, expressionpropvalue)
                     End If
                 Else
                     functionReturnString = newpropvalueordefaultwhennotfound
@@ -276,6 +276,11 @@ Public Module InventorProperty
                 Case Propsetenum.User_Defined_Properties
                     propertysetx = CType(odoc.PropertySets.Item("User Defined Properties"), PropertySet)
                 Case Propsetenum.Inventor_Tools_Properties
+                    Try
+                        propertysetx = CType(odoc.PropertySets.Item("Inventor Tools"), PropertySet)
+                    Catch ex As Exception
+                        propertysetx = CType(odoc.PropertySets.Add("Inventor Tools"), PropertySet)
+                    End Try
             End Select
             For Each propertyx In propertysetx
                 If UCase(propertyx.DisplayName) = UCase(propertyname) Then
@@ -304,7 +309,7 @@ Public Module InventorProperty
                         propertyx = propertysetx.Add(newpropvalueorvaluewhennotfound, propertyname)
                         Return CDate(propertyx.Value)
                     Else
-                        Return GetOrSetProp(odoc, Propsetenum.User_Defined_Properties, propertyname, newpropvalueorvaluewhennotfound, True)
+                        Return GetOrSetDateProp(odoc, Propsetenum.User_Defined_Properties, propertyname, newpropvalueorvaluewhennotfound, True)
 
                     End If
                 Else
