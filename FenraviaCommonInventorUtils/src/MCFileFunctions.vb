@@ -143,7 +143,7 @@ Public Module MCFileFunctions
                     osubdoc.Close()
                     ' The drawing was closed to release the copied model, then reopened visibly
                     ' with its new reference.
-                    oApp.Documents.Open(sfnew, True)
+                    odwgdoc = oApp.Documents.Open(sfnew, True)
                 End If
             Else
                 'Model type, primary document is a part or assembly.
