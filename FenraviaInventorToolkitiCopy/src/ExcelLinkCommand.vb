@@ -29,9 +29,10 @@ Public Class ExcelLinkCommand
     Public Overrides Sub ExecuteCommand()
 
         Try
-            Dim iForm As New ExcelLinkForm(m_application, Me)
-            ' The dialog is modal, so ExecuteCommand returns only after the form closes.
-            iForm.ShowDialog()
+            Using iForm As New ExcelLinkForm(m_application, Me)
+                ' The dialog is modal, so ExecuteCommand returns only after the form closes.
+                iForm.ShowDialog()
+            End Using
 
 
         Catch ex As Exception
