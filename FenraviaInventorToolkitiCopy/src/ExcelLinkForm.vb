@@ -275,6 +275,10 @@ Public Class ExcelLinkForm
                 theWorkBooks = ExcelApp.Workbooks.Open(ImportSpreadsheet)
             Catch
                 ThisApplication.UserInterfaceManager.UserInteractionDisabled = False
+                Try
+                    ExcelApp.Quit()
+                Catch
+                End Try
                 MsgBox("Unable to open Excel spreadsheet: " & ImportSpreadsheet & " - please check that this spreadsheet can be opened manually.",
                        MsgBoxStyle.OkOnly, Title)
                 sender.Enabled = True
@@ -303,10 +307,9 @@ Public Class ExcelLinkForm
             Dim StartRowNumber As Integer = CInt(TextBoxStartCellForXYZ.Text.Last.ToString)
 
             Dim ExcelCellVal As String
-            ' UsedRange.Value is a 1-based array indexed from the used range's top-left cell. The
-            ' row and column numbers below match sheet rows and columns only when the used range
-            ' starts at A1.
-            Dim ValuesArr(,) As Object = sheet1.UsedRange.Value
+            ' The array is read from A1 to the bottom-right cell of the used range, so its 1-based
+            ' row and column numbers match sheet rows and columns.
+            Dim ValuesArr(,) As Object = sheet1.Range(sheet1.Cells(1, 1), sheet1.UsedRange.Cells(sheet1.UsedRange.Rows.Count, sheet1.UsedRange.Columns.Count)).Value
             MaxRowNum = ValuesArr.GetUpperBound(0)
             MaxColNum = ValuesArr.GetUpperBound(1)
 
@@ -429,6 +432,7 @@ Public Class ExcelLinkForm
             MsgBox("Unable to read Excel data from spreadsheet: " & ImportSpreadsheet & " - " &
                    "please open spreadsheet to check data is in correct format, and consult help file for this tool if necessary.",
                    MsgBoxStyle.OkOnly, Title)
+            Finish(OurProcessID)
             sender.Enabled = True
             Me.Close()
             Me.Dispose()

@@ -150,6 +150,12 @@ namespace Microsoft.Office.Interop.Excel
 
         public int Row => row1;
         public int Column => col1;
+        /// <summary>The range's own cells: Cells(row, column) counts from its top-left cell.</summary>
+        public Range Cells => this;
+        /// <summary>One cell per row (Rows.Count) or per column (Columns.Count) of the range.</summary>
+        public Range Rows => new Range(sheet, row1, col1, row2, col1);
+        public Range Columns => new Range(sheet, row1, col1, row1, col2);
+        public int Count => (row2 - row1 + 1) * (col2 - col1 + 1);
         public string Address => sheet.Cell(row1, col1).Address.ToString() + (row2 != row1 || col2 != col1 ? ":" + sheet.Cell(row2, col2).Address : "");
 
         /// <summary>The cell at (row, column) counted from this range's top-left cell; setting it sets that cell's value.</summary>
