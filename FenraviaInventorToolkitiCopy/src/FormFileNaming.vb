@@ -222,6 +222,9 @@ Public Class FormFileNaming
         'CHECK SENDER TEXTBOX FOR ILLEGAL CHARACTERS
         If CheckIfEntryOk(Sender.Text) = False Then
             MsgBox("Entry is not valid - character(s) not permitted......", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, Title)
+            Sender.Text = System.Text.RegularExpressions.Regex.Replace(Sender.Text, "[`~!@#$%^&*()+={}\[\]\\|:;""'<>,.?/]", "")
+            HighlightText1(Sender)
+            Exit Sub
         End If
         'CHECK SENDER TEXTBOX LEN() AND SIZE APPROPRIATELY
         If Len(Sender.Text) > MaxNameLength Then
@@ -261,7 +264,7 @@ Public Class FormFileNaming
         Try
             sendercommand.Showhelp()
         Catch
-            MsgBox(Chr(10) + "Failed to locate the PDF help file." + Chr(10), MsgBoxStyle.YesNo, Title)
+            MsgBox(Chr(10) + "Failed to locate the PDF help file." + Chr(10), MsgBoxStyle.OkOnly, Title)
         End Try
     End Sub
 
