@@ -120,6 +120,7 @@ Public Class ReuseReplaceForm
         Dim reuse As Drawing.Icon = My.Resources.ReuseIcon
         Dim copy As Drawing.Icon = My.Resources.CopyIcon
 
+        If e.RowIndex < 0 Then Exit Sub
         ' Cells(3) is the hidden FullFileName column and Cells(1) is the OpImage column.
         Dim cellFileName = CType(DGV.Rows(e.RowIndex).Cells(3).Value, String)
         Dim cell As DataGridViewImageCell = DGV.Rows(e.RowIndex).Cells(1)
