@@ -184,10 +184,10 @@ Public Class AutoPropertiesCommand
                 Dim WorkSpace As String = oDoc.Parent.FileLocations.Workspace
                 Dim FilePath As String = System.IO.Path.GetDirectoryName(oDoc.FullFileName)
                 Dim InventorPath As String = ""
-                ' When the workspace occurs in the path, the +2 also skips the separator after
+                ' When the path lies in the workspace folder, the +2 also skips the separator after
                 ' it: "C:\Work\Parts\Bolts" with workspace "C:\Work" gives "Parts\Bolts".
                 ' Otherwise the first 3 characters, the drive such as "D:\", are dropped.
-                If InStr(FilePath, WorkSpace) Then
+                If InStr(FilePath & System.IO.Path.DirectorySeparatorChar, WorkSpace & System.IO.Path.DirectorySeparatorChar) = 1 Then
                     InventorPath = InventorPath & Mid(FilePath, Len(WorkSpace) + 2)
                 Else
                     InventorPath = InventorPath & Mid(FilePath, 4)
