@@ -303,7 +303,7 @@ Partial Class FrmMCEditPropertyDef
         Me.CmdCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.CmdCancel.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.CmdCancel.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.CmdCancel.Location = New System.Drawing.Point(1274, 608)
+        Me.CmdCancel.Location = New System.Drawing.Point(827, 608)
         Me.CmdCancel.Margin = New System.Windows.Forms.Padding(2)
         Me.CmdCancel.Name = "CmdCancel"
         Me.CmdCancel.RightToLeft = System.Windows.Forms.RightToLeft.No
@@ -319,7 +319,7 @@ Partial Class FrmMCEditPropertyDef
         Me.CmdApply.Cursor = System.Windows.Forms.Cursors.Default
         Me.CmdApply.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.CmdApply.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.CmdApply.Location = New System.Drawing.Point(1146, 608)
+        Me.CmdApply.Location = New System.Drawing.Point(695, 608)
         Me.CmdApply.Margin = New System.Windows.Forms.Padding(2)
         Me.CmdApply.Name = "CmdApply"
         Me.CmdApply.RightToLeft = System.Windows.Forms.RightToLeft.No
