@@ -101,8 +101,7 @@ Public Class FrmMCEditPropertyDef
             DataGridProperties.Sort(DataGridProperties.Columns("proporder"), ListSortDirection.Ascending)
 
 
-            ' After sorting, renumber to a contiguous 0..n-1 so Swaprows and CloneWithValues can
-            ' rely on it.
+            ' After sorting, renumber to a contiguous 0..n-1 so Swaprows can rely on it.
             For i As Integer = 0 To DataGridProperties.Rows.Count - 2
                 DataGridProperties.Rows(i).Cells("proporder").Value() = i
 
@@ -266,10 +265,15 @@ Public Class FrmMCEditPropertyDef
             currentrow = row.DataBoundItem.row
             newrow = currentrow.Table.NewRow()
             newrow.ItemArray = currentrow.ItemArray
-            ' Rows.Count - 1 equals the number of data rows, which is one past the highest order
-            ' when numbering is contiguous. Example: orders 0..4 give Count 6, so the clone gets
-            ' 5.
-            newrow.Item("proporder") = row.DataGridView.Rows.Count - 1
+            ' The clone gets one past the highest order among the data rows, so it stays unique
+            ' even when deletions have left gaps. Example: orders 0, 1, 3 give the clone 4.
+            Dim maxorder As Integer = -1
+            For Each orderrow As DataGridViewRow In CType(row.DataGridView.Rows(), System.Collections.IEnumerable)
+                If Not orderrow.IsNewRow AndAlso IsNumeric(orderrow.Cells("proporder").Value) Then
+                    If CInt(orderrow.Cells("proporder").Value) > maxorder Then maxorder = CInt(orderrow.Cells("proporder").Value)
+                End If
+            Next
+            newrow.Item("proporder") = maxorder + 1
             currentrow.Table.Rows.Add(newrow)
 
             row.DataGridView.Refresh()
