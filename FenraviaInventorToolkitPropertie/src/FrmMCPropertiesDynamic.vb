@@ -516,7 +516,7 @@ Public Class FrmMCPropertiesDynamic
     Private Sub CmdCancel_Click(sender As Object, e As EventArgs) Handles CmdCancel.Click
         If automatic Then
             ' In automatic mode cancelling also cancels the save, so the user must confirm it.
-            If MsgBox("Cancelling set properties will result in the save being cancelled! Do you still want to cancel?", MsgBoxStyle.Critical Or MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Cancel Set Properties") = MsgBoxResult.No Then
+            If MsgBox("Cancelling set properties will result in the save being cancelled! Do you still want to cancel?", MsgBoxStyle.Critical Or MsgBoxStyle.YesNo, "Cancel Set Properties") = MsgBoxResult.No Then
 
                 cancelclose = True
             Else
