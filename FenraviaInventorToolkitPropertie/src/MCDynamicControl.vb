@@ -192,7 +192,7 @@ Public Class MCDynamicControl
                     Dim le As TextEdit
                     le = LookupComboBox1
                     TextValue = le.Text
-                    le.SelectedText = ""
+                    le.SelectionLength = 0
             End Select
         End Get
         Set(ByVal Value As String)
