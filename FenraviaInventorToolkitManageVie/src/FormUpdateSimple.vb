@@ -118,6 +118,9 @@ Public Class FormUpdateSimple
     ''' </summary>
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
         Me.Close()
+        If e.Error IsNot Nothing Then
+            System.Windows.Forms.MessageBox.Show("Update failed: " & e.Error.Message)
+        End If
         Me.Dispose()
     End Sub
 End Class
