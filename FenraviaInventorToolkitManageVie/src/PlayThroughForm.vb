@@ -41,6 +41,9 @@ Public Class PlayThroughForm
             oASMDoc = CType(InvApp.ActiveEditDocument, Inventor.AssemblyDocument)
         Catch
             MsgBox("The assembly file must be active to use this command", MsgBoxStyle.OkOnly, title)
+            Me.Close()
+            oMainFormRef.Visible = True
+            Return
         End Try
 
 
@@ -84,7 +87,7 @@ Public Class PlayThroughForm
         Dim currentRep As Inventor.DesignViewRepresentation = oMGR.ActiveDesignViewRepresentation
         ' One-based position; a name missing from the list gives 0.
         currentLoc = oListReps.IndexOf(currentRep.Name) + 1
-        If currentLoc <> 1 Then
+        If currentLoc > 1 Then
             repName = oListReps.Item(currentLoc - 2)
             oViewReps.Item(repName).Activate()
             ' Now zero-based for the label: at 3 of 5, Item(1) is activated and the label shows 2
