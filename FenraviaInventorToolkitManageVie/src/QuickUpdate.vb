@@ -81,12 +81,14 @@ Public Class QuickUpdate
         End If
 
         Dim originaltab As Boolean = False
+        Dim originalPane As BrowserPane = Nothing
         ' When another browser tab is open, the Model tab is activated so every component is
-        ' processed. The flag makes the end of the run switch to the tab named "Vault", whichever
-        ' tab was open before. If activation fails the user is told, but the update still
+        ' processed. The flag makes the end of the run switch back to the tab that was open
+        ' before. If activation fails the user is told, but the update still
         ' proceeds.
         If Not ((InvApp.ActiveEditDocument.BrowserPanes.ActivePane.Name.ToUpper).Contains("MODEL")) Then
             originaltab = True
+            originalPane = InvApp.ActiveEditDocument.BrowserPanes.ActivePane
             Try '---- Activate MODEL tab to ensure we process every component.....
                 InvApp.ActiveEditDocument.BrowserPanes("Model").Activate()
             Catch
@@ -96,85 +98,88 @@ Public Class QuickUpdate
                     vbInformation, Title)
             End Try
         End If
-        ' Everything up to PerformanceFinishAsm runs inside this transaction. Any new exit path
-        ' between the two needs the finish call too.
+        ' Everything up to PerformanceFinishAsm runs inside this transaction, and the Finally
+        ' below ends it on every exit.
         oTrans = CreateUpdateCentral.PerformanceStartAsm(InvApp, oDoc, "Assembly FilteringMain3", FastUpdate)
-        Dim oCompDef As AssemblyComponentDefinition = oDoc.ComponentDefinition
-        Dim oMgr As RepresentationsManager = oCompDef.RepresentationsManager
-        Dim oViewReps As DesignViewRepresentations = oMgr.DesignViewRepresentations
-        Dim oTransMgr As TransactionManager = InvApp.TransactionManager
-        Dim ListofSingQueryDict As New List(Of Dictionary(Of String, String))
-        Dim ListofMultQueryDict As New List(Of Dictionary(Of String, String))
-        Dim DictPropstoCheck As New Dictionary(Of String, String)
-        Dim DictPropsAndComps As New Dictionary(Of ComponentDefinition, Dictionary(Of String, String))
-        Dim DictEachValueColl As New Dictionary(Of String, Dictionary(Of String, ObjectCollection))
-        Dim DictMultAttrs As New Dictionary(Of String, String)
-        Dim DictProcessedSimple As New Dictionary(Of String, Byte)
+        Try
+            Dim oCompDef As AssemblyComponentDefinition = oDoc.ComponentDefinition
+            Dim oMgr As RepresentationsManager = oCompDef.RepresentationsManager
+            Dim oViewReps As DesignViewRepresentations = oMgr.DesignViewRepresentations
+            Dim oTransMgr As TransactionManager = InvApp.TransactionManager
+            Dim ListofSingQueryDict As New List(Of Dictionary(Of String, String))
+            Dim ListofMultQueryDict As New List(Of Dictionary(Of String, String))
+            Dim DictPropstoCheck As New Dictionary(Of String, String)
+            Dim DictPropsAndComps As New Dictionary(Of ComponentDefinition, Dictionary(Of String, String))
+            Dim DictEachValueColl As New Dictionary(Of String, Dictionary(Of String, ObjectCollection))
+            Dim DictMultAttrs As New Dictionary(Of String, String)
+            Dim DictProcessedSimple As New Dictionary(Of String, Byte)
 
-        '--- Get Single Valued and Multi/Single using FES attributes to get default VR/Colors. Multi - PARAMETER attributes and BOMAttribute 
-        Dim oListQuickSingAttributes As New List(Of Dictionary(Of String, String))
-        Dim oListQuickMultAttributes As New List(Of Dictionary(Of String, String))
-        Dim oListQuickBOMAttributes As New List(Of String)
-        ' Besides sorting attributes, this records the active view representation in
-        ' CurrViewRepName and refills DictProcessedSimple with every view name. It has to run
-        ' before the work view is created or any view is activated, or the restore at the end
-        ' returns to the wrong view.
-        GetAllAttributes(InvApp, oListQuickSingAttributes, oListQuickMultAttributes, oListQuickBOMAttributes, DictProcessedSimple)
-        ' BuildDictEachValueCollQuick adds each per-value property to DictPropstoCheck with Add,
-        ' which throws on a repeat. It must therefore run before BuildDictPropstoCheck below,
-        ' which skips keys already present. Its fourth argument fills DictMultAttrs with
-        ' property name to full attribute string.
-        If oListQuickMultAttributes.Count > 0 Then
-            ListofMultQueryDict = BuildListofQueryDictQuick(oListQuickMultAttributes)
-            DictEachValueColl = BuildDictEachValueCollQuick(oDoc, DictPropstoCheck, InvApp, DictMultAttrs, ListofMultQueryDict,
-                                                        IgnoreCase, AllLevels, PartsAndAssemblies)
-        End If
-        If oListQuickSingAttributes.Count > 0 Then
-            ListofSingQueryDict = BuildListofQueryDictQuick(oListQuickSingAttributes)
-        End If
-        ' Counts per-value and single-valued views but not the BOM view, so 2 per-value plus 3
-        ' single gives 5.
-        Dim originalcount As Integer = oListQuickMultAttributes.Count + oListQuickSingAttributes.Count
-        If oListQuickBOMAttributes.Count > 0 Then
-            oWIPRep = CreateUpdateCentral.CreateWIPVR(oViewReps, oMgr, WIPViewRepName)
-            BOMViewRepCreation.CreateOrUpdateBOM(oWIPRep, InvApp, Title, InstallLoc, BOMViewRepID, BOMAttr, RenumberBOM, IncludeVirtual, FitToScreen,
-                                                 ZoomWithTransition, LockAfter, FitToScreenOnCreate, includeFNInBOM, OneOccurrenceOnly, attributeSetName)
-        End If
+            '--- Get Single Valued and Multi/Single using FES attributes to get default VR/Colors. Multi - PARAMETER attributes and BOMAttribute 
+            Dim oListQuickSingAttributes As New List(Of Dictionary(Of String, String))
+            Dim oListQuickMultAttributes As New List(Of Dictionary(Of String, String))
+            Dim oListQuickBOMAttributes As New List(Of String)
+            ' Besides sorting attributes, this records the active view representation in
+            ' CurrViewRepName and refills DictProcessedSimple with every view name. It has to run
+            ' before the work view is created or any view is activated, or the restore at the end
+            ' returns to the wrong view.
+            GetAllAttributes(InvApp, oListQuickSingAttributes, oListQuickMultAttributes, oListQuickBOMAttributes, DictProcessedSimple)
+            ' BuildDictEachValueCollQuick adds each per-value property to DictPropstoCheck with Add,
+            ' which throws on a repeat. It must therefore run before BuildDictPropstoCheck below,
+            ' which skips keys already present. Its fourth argument fills DictMultAttrs with
+            ' property name to full attribute string.
+            If oListQuickMultAttributes.Count > 0 Then
+                ListofMultQueryDict = BuildListofQueryDictQuick(oListQuickMultAttributes)
+                DictEachValueColl = BuildDictEachValueCollQuick(oDoc, DictPropstoCheck, InvApp, DictMultAttrs, ListofMultQueryDict,
+                                                            IgnoreCase, AllLevels, PartsAndAssemblies)
+            End If
+            If oListQuickSingAttributes.Count > 0 Then
+                ListofSingQueryDict = BuildListofQueryDictQuick(oListQuickSingAttributes)
+            End If
+            ' Counts per-value and single-valued views but not the BOM view, so 2 per-value plus 3
+            ' single gives 5.
+            Dim originalcount As Integer = oListQuickMultAttributes.Count + oListQuickSingAttributes.Count
+            If oListQuickBOMAttributes.Count > 0 Then
+                oWIPRep = CreateUpdateCentral.CreateWIPVR(oViewReps, oMgr, WIPViewRepName)
+                BOMViewRepCreation.CreateOrUpdateBOM(oWIPRep, InvApp, Title, InstallLoc, BOMViewRepID, BOMAttr, RenumberBOM, IncludeVirtual, FitToScreen,
+                                                     ZoomWithTransition, LockAfter, FitToScreenOnCreate, includeFNInBOM, OneOccurrenceOnly, attributeSetName)
+            End If
 
-        BuildDictPropstoCheck(DictPropstoCheck, ListofSingQueryDict)
+            BuildDictPropstoCheck(DictPropstoCheck, ListofSingQueryDict)
 
-        Dim ListVRALL As New List(Of Integer)
-        Dim ListVRCreate As New List(Of Integer)
-        Dim ListVRUpdate As New List(Of Integer)
-        Dim ListofQueryDictCreate As New List(Of Dictionary(Of String, String))
-        Dim DatagridView As DataGridView = Nothing
-        CreateUpdateCentral.MainCode(InvApp, oCompDef, oDoc,
-                                                WIPViewRepName, attributeSetName, oViewReps, DictProcessedSimple,
-                                                ListVRALL, ListVRCreate, ListVRUpdate, oListQuickMultAttributes.Count, DictMultAttrs,
-                                                DictPropstoCheck, DictEachValueColl, DictPropsAndComps, ListofQueryDictCreate, ListofSingQueryDict, DatagridView,
-                                                IgnoreCase, IncludeVirtual, PartsAndAssemblies, AllLevels, LockAfter, originalcount, FitToScreenOnCreate)
+            Dim ListVRALL As New List(Of Integer)
+            Dim ListVRCreate As New List(Of Integer)
+            Dim ListVRUpdate As New List(Of Integer)
+            Dim ListofQueryDictCreate As New List(Of Dictionary(Of String, String))
+            Dim DatagridView As DataGridView = Nothing
+            CreateUpdateCentral.MainCode(InvApp, oCompDef, oDoc,
+                                                    WIPViewRepName, attributeSetName, oViewReps, DictProcessedSimple,
+                                                    ListVRALL, ListVRCreate, ListVRUpdate, oListQuickMultAttributes.Count, DictMultAttrs,
+                                                    DictPropstoCheck, DictEachValueColl, DictPropsAndComps, ListofQueryDictCreate, ListofSingQueryDict, DatagridView,
+                                                    IgnoreCase, IncludeVirtual, PartsAndAssemblies, AllLevels, LockAfter, originalcount, FitToScreenOnCreate)
 
-        ResetOriginalViewRep(oMgr, oViewReps)
-        ' This runs after the original view is restored, so the work view is no longer active when
-        ' deleted. A missing work view is ignored.
-        Try : oViewReps.Item(WIPViewRepName).Delete() : Catch
-        End Try    '---- Delete WIP ViewRep, if exists
-        Dim temp As NativeBrowserNodeDefinition
-        ' Item(Count) is the last view representation, since the index is 1-based. Its first
-        ' browser node is scrolled into view, and because this runs after the deletion the work
-        ' view is not the one picked.
-        temp = oDoc.BrowserPanes.GetNativeBrowserNodeDefinition(oViewReps.Item(oViewReps.Count))
-        oDoc.BrowserPanes.ActivePane.TopNode.AllReferencedNodes(temp)(1).EnsureVisible()
+            ResetOriginalViewRep(oMgr, oViewReps)
+            ' This runs after the original view is restored, so the work view is no longer active when
+            ' deleted. A missing work view is ignored.
+            Try : oViewReps.Item(WIPViewRepName).Delete() : Catch
+            End Try    '---- Delete WIP ViewRep, if exists
+            Dim temp As NativeBrowserNodeDefinition
+            ' Item(Count) is the last view representation, since the index is 1-based. Its first
+            ' browser node is scrolled into view, and because this runs after the deletion the work
+            ' view is not the one picked.
+            temp = oDoc.BrowserPanes.GetNativeBrowserNodeDefinition(oViewReps.Item(oViewReps.Count))
+            oDoc.BrowserPanes.ActivePane.TopNode.AllReferencedNodes(temp)(1).EnsureVisible()
 
-        '=========================================
+            '=========================================
 
-        '--- Turn on UI Updating
-        CreateUpdateCentral.PerformanceFinishAsm(InvApp, oDoc, oTrans, FastUpdate)
+        Finally
+            '--- Turn on UI Updating
+            CreateUpdateCentral.PerformanceFinishAsm(InvApp, oDoc, oTrans, FastUpdate)
+        End Try
 
 
         If originaltab Then
-            Try '---- Activate VAULT tab if it was active....
-                InvApp.ActiveEditDocument.BrowserPanes("Vault").Activate()
+            Try '---- Activate the tab that was active....
+                originalPane.Activate()
             Catch
             End Try
         End If
