@@ -47,7 +47,7 @@ Partial Public Class RandomColourPaintCommand
     Public Overrides Sub ExecuteCommand()
         ' ActiveEditObject is checked, so the command needs the assembly itself to be the object
         ' being edited.
-        If m_application.ActiveEditObject Is Nothing OrElse m_application.ActiveEditObject.Type <> ObjectTypeEnum.kDocumentObject OrElse m_application.ActiveEditObject.DocumentType <> DocumentTypeEnum.kAssemblyDocumentObject Then
+        If m_application.ActiveEditObject Is Nothing OrElse Not TypeOf m_application.ActiveEditObject Is Inventor.Document OrElse m_application.ActiveEditObject.DocumentType <> DocumentTypeEnum.kAssemblyDocumentObject Then
             MsgBox("Please open/activate an assembly document to run this command", vbExclamation)
             Return
         End If

@@ -45,7 +45,7 @@ public class FlagiLogicPartCommand : CustomCommand
 
         Document oDoc = (Document)m_application.ActiveEditObject;
         var rawActiveDoc = CommonInventor.GetRealActiveDoc(m_application, oDoc);
-        if (rawActiveDoc == null || rawActiveDoc.Type != ObjectTypeEnum.kDocumentObject || (rawActiveDoc.DocumentType != DocumentTypeEnum.kAssemblyDocumentObject && rawActiveDoc.DocumentType != DocumentTypeEnum.kPartDocumentObject))
+        if (rawActiveDoc == null || (rawActiveDoc.DocumentType != DocumentTypeEnum.kAssemblyDocumentObject && rawActiveDoc.DocumentType != DocumentTypeEnum.kPartDocumentObject))
         {
             System.Windows.Forms.MessageBox.Show("Please open/activate an assembly or part document to run this command", "Invalid",
                 System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation);

@@ -42,7 +42,7 @@ public class GenerateiLogicPartsCommand : CustomCommand
     {
         Document oDoc = (Document)m_application.ActiveEditObject;
         var rawActiveDoc = Fenravia.Common.InventorUtils.CommonInventor.GetRealActiveDoc(m_application, oDoc);
-        if (rawActiveDoc == null || rawActiveDoc.Type != ObjectTypeEnum.kDocumentObject || rawActiveDoc.DocumentType != DocumentTypeEnum.kAssemblyDocumentObject)
+        if (rawActiveDoc == null || rawActiveDoc.DocumentType != DocumentTypeEnum.kAssemblyDocumentObject)
         {
             System.Windows.Forms.MessageBox.Show("Please open/activate an assembly document to run this command", "Invalid",
                 System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation);

@@ -175,6 +175,7 @@ namespace Inventor
     {
         public PartDocument() { ComponentDefinition = new PartComponentDefinition(this); }
         public override DocumentTypeEnum DocumentType => DocumentTypeEnum.kPartDocumentObject;
+        public override ObjectTypeEnum Type => ObjectTypeEnum.kPartDocumentObject;
         protected override string Extension => ".ipt";
         public new PartComponentDefinition ComponentDefinition { get; internal set; }
         internal override ComponentDefinition Definition => ComponentDefinition;
@@ -188,6 +189,7 @@ namespace Inventor
     {
         public AssemblyDocument() { ComponentDefinition = new AssemblyComponentDefinition(this); }
         public override DocumentTypeEnum DocumentType => DocumentTypeEnum.kAssemblyDocumentObject;
+        public override ObjectTypeEnum Type => ObjectTypeEnum.kAssemblyDocumentObject;
         protected override string Extension => ".iam";
         public new AssemblyComponentDefinition ComponentDefinition { get; internal set; }
         internal override ComponentDefinition Definition => ComponentDefinition;
@@ -210,12 +212,14 @@ namespace Inventor
     public partial class DrawingDocument : Document
     {
         public override DocumentTypeEnum DocumentType => DocumentTypeEnum.kDrawingDocumentObject;
+        public override ObjectTypeEnum Type => ObjectTypeEnum.kDrawingDocumentObject;
         protected override string Extension => ".idw";
     }
 
     public partial class PresentationDocument : Document
     {
         public override DocumentTypeEnum DocumentType => DocumentTypeEnum.kPresentationDocumentObject;
+        public override ObjectTypeEnum Type => ObjectTypeEnum.kPresentationDocumentObject;
         protected override string Extension => ".ipn";
     }
 
