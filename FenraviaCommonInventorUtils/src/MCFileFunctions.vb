@@ -72,7 +72,7 @@ Public Module MCFileFunctions
 
             ' A name typed without the original extension gets it appended. For example, "B200"
             ' becomes "B200.ipt", and "B200.stp" becomes "B200.stp.ipt".
-            If Not System.IO.Path.GetExtension(foptions.FileName) = sfext Then
+            If Not String.Equals(System.IO.Path.GetExtension(foptions.FileName), sfext, StringComparison.OrdinalIgnoreCase) Then
                 sfnew = foptions.FileName & sfext
             Else
                 sfnew = foptions.FileName
@@ -278,7 +278,7 @@ Public Module MCFileFunctions
             ' format.
             If (odoc.DocumentType = DocumentTypeEnum.kDrawingDocumentObject) Then
                 Dim draw = CType(odoc, DrawingDocument)
-                If System.IO.Path.GetExtension(newfilename) = ".dwg" Then
+                If String.Equals(System.IO.Path.GetExtension(newfilename), ".dwg", StringComparison.OrdinalIgnoreCase) Then
                     draw.SaveAsInventorDWG(newfilename, True)
                 Else
                     ' True saves a copy, so odoc stays bound to its old file and must be reopened
