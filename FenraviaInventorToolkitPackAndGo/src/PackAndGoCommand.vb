@@ -222,14 +222,14 @@ Partial Public Class PackAndGoCommand
                     oproject = oDoc.Parent.FileLocations.Workspace
 
                     s = IO.Path.GetDirectoryName(zippedNamesWin)
-                    Dim i As Integer = InStr(s, oproject)
+                    Dim i As Integer = InStr(s & IO.Path.DirectorySeparatorChar, oproject & IO.Path.DirectorySeparatorChar)
 
-                    If oproject <> "" AndAlso i <> 0 Then
+                    If oproject <> "" AndAlso i = 1 Then
                         ' With workspace "C:\Work" and folder "C:\Work\Parts\A", Mid starts at
                         ' 9 (length 7 plus 2, skipping the separator) and gives "Parts\A".
                         s1 = Mid(s, Len(oproject) + 2)
                     Else
-                        ' When the workspace is not in the path, the first three characters
+                        ' When the folder is not inside the workspace, the first three characters
                         ' are dropped, so "C:\Parts\Sub" becomes "Parts\Sub".
                         s1 = Mid(s, 4)
                     End If
