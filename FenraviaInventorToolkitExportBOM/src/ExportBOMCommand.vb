@@ -43,8 +43,9 @@ Public Class ExportBOMCommand
         End If
 
         Try
-            Dim oForm As New ExportBOMOptions(m_application, cmdDisplayName, regArea, Me)
-            oForm.ShowDialog()
+            Using oForm As New ExportBOMOptions(m_application, cmdDisplayName, regArea, Me)
+                oForm.ShowDialog()
+            End Using
         Catch ex As Exception
             MsgBox("Unexpected error. Please check your inputs and contact developer if necessary." & vbLf & vbLf & "Error message:" & vbLf & vbLf & If(ex.InnerException IsNot Nothing, ex.InnerException.ToString, ex.ToString), MsgBoxStyle.Exclamation, cmdDisplayName)
         End Try
