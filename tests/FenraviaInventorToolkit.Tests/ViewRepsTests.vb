@@ -128,6 +128,26 @@ Public Class ViewRepsTests
     End Sub
 
     <Fact>
+    Public Sub PlayThroughBackFromARepOutsideTheListWrapsToTheLastListed()
+        Using host As New Host()
+            Dim asm = NewAssembly(host)
+            Dim f = OpenForm(host)
+            Click(f, "ButtonMainAddBOM")
+            Click(f, "ButtonGenAll")
+            WaitForUpdate()
+            Dim mgr = asm.ComponentDefinition.RepresentationsManager
+            Host.FindControl(Of DataGridView)(f, "DataGridView1").Rows(0).Selected = True
+            Click(f, "ButtonViewCurrent")
+            Dim player = System.Windows.Forms.Application.OpenForms.OfType(Of PlayThroughForm)().Single()
+            mgr.DesignViewRepresentations("Master").Activate()   ' activated outside the toolbar
+            Click(player, "ButtonReverse")
+            Assert.Equal("BOM ITEM 3 Sub.iam", mgr.ActiveDesignViewRepresentation.Name)
+            Click(player, "Button3")
+            Click(f, "ButtonCancel")
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EachValueViewOfASecondRowHoldsOnlyItsOwnOccurrences()
         Using host As New Host()
             Dim asm = NewAssembly(host)
