@@ -145,4 +145,25 @@ Public Class ExportBOMTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub RefusesToExportWhenCostingIsTickedWithNoCostingSpreadsheetStored()
+        Using host As New Host()
+            Dim topFile = MakeAssembly(host)
+            RegistryUtils.WriteRegistry(RegPath, "Export to Template", False)
+            RegistryUtils.WriteRegistry(RegPath, "Include Costing Link", False)
+            RegistryUtils.WriteRegistry(RegPath, "Costing Spreadhseet", "")
+
+            host.Answer(Sub(f)
+                            Host.FindControl(Of CheckBox)(f, "CheckBoxIncludeCostingLink").Checked = True
+                            Host.FindControl(Of TextBox)(f, "TextBoxPriceColumn").Text = "3"
+                            Host.ClickButton(f, "Export")
+                            f.Close()
+                        End Sub)
+            host.Answer("OK")
+            host.Click("ExportBOMCommand")
+            Assert.Equal("Please correct the entries in red before continuing...", host.Messages.Last())
+            Assert.False(System.IO.File.Exists(Path.ChangeExtension(topFile, ".xlsx")))
+        End Using
+    End Sub
+
 End Class

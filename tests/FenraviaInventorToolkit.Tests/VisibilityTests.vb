@@ -133,4 +133,22 @@ Public Class VisibilityTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ComponentWorkplaneVisibilityCancelledAfterAWrongPickEnablesThePickedOccurrenceAgain()
+        Using host As New Host()
+            Dim partFile = IO.Path.Combine(host.Folder, "Plate.ipt")
+            NewPart(host).SaveAs(partFile, False)
+            Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+            Dim occ = asm.ComponentDefinition.Occurrences.Add(partFile, host.App.TransientGeometry.CreateMatrix())
+
+            host.App.CommandManager.Picks.Enqueue(occ)
+            host.App.CommandManager.Picks.Enqueue(New Object())   ' not an occurrence
+            host.Answer("Cancel")
+            host.Click("ToggleComponentWorkplaneVisibilityCommand")
+
+            Assert.Contains("Please select an assembly occurrence", host.Messages)
+            Assert.True(occ.Enabled)
+        End Using
+    End Sub
+
 End Class
