@@ -155,4 +155,50 @@ Public Class SheetMetalDxfTests
         Assert.Equal(4, dxf.Count(Function(l) l = "VERTEX"))
     End Sub
 
+    ''' <summary>On a machine whose decimal separator is a comma (de-DE), the text still goes in the middle of the 100 x 50 outline, sized from its diagonal.</summary>
+    <Fact>
+    Public Sub TextIsPlacedFromTheOutlineWhereTheDecimalSeparatorIsAComma()
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Dim dxf As String()
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            dxf = ExportOne(0.1, "PN-Base-1-Quantity.dxf", "AddTextInsideDXF", "True", "DXFTextLocation", "Centre", "DXFTextSizeIsFixed", "False", "DXFTextSizeScaled", "1/10")
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Dim text = Array.IndexOf(dxf, "TEXT")
+        ' x 50, baseline 25 + 12 / 2 - 12 = 19, height ceiling(111.8 / 10) = 12
+        Assert.Equal({"50", "19", "12"}, {dxf(text + 6), dxf(text + 8), dxf(text + 12)})
+    End Sub
+
+    ''' <summary>A forbidden character typed inside a layer name is dropped alone, with one warning.</summary>
+    <Fact>
+    Public Sub AForbiddenCharacterInsideALayerNameIsDroppedAlone()
+        Registry.CurrentUser.DeleteSubKeyTree(RegKey, False)
+        Using host As New Host()
+            host.App.DesignProjectManager.ActiveDesignProject.WorkspacePath = host.Folder
+            Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+            asm.ComponentDefinition.Occurrences.Add(SheetMetalPart(host, "Plate", 1, True), host.App.TransientGeometry.CreateMatrix())
+            asm.SaveAs(Path.Combine(host.Folder, "Frame.iam"), False)
+            Dim name As String = Nothing
+            host.Answer(Sub(f)
+                            Ctl(Of Button)(f, "ButtonLayerSettings").PerformClick()
+                            Host.ClickButton(f, "Cancel")
+                        End Sub)
+            host.Answer(Sub(f)
+                            Dim outer = Ctl(Of TextBox)(f, "LabelOuterProfileName")
+                            outer.Text = "OUT<ER"
+                            name = outer.Text
+                            Ctl(Of Button)(f, "ButtonSaveLayerSettings").PerformClick()
+                        End Sub)
+            host.Answer("OK")    ' the characters not permitted
+            host.Answer("OK")    ' (once more for each character dropped from the end, should it come again)
+            host.Answer("OK")
+            host.Click("ExportSheetMetalDXFCommand")
+
+            Assert.Equal("OUTER", name)
+            Assert.Single(host.Messages, Function(t) t.StartsWith("The following characters are not permitted"))
+        End Using
+    End Sub
+
 End Class
