@@ -70,6 +70,28 @@ Public Class PropertiesTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AutoPropertiesTreatsASiblingFolderNamedLikeTheWorkspaceAsOutsideIt()
+        Using host As New Host()
+            host.Answer(Sub(f)
+                            For Each box In Host.FindControls(Of CheckBox)(Page(f, "Automatic Properties"))
+                                box.Checked = True
+                            Next
+                            Host.ClickButton(f, "OK")
+                        End Sub)
+            host.Click("SettingsCommand")
+            host.App.FileLocations.Workspace = Path.Combine(host.Folder, "Work")
+            Dim folder = Path.Combine(host.Folder, "Work2", "Parts")
+            Directory.CreateDirectory(folder)
+            Dim part As PartDocument = host.App.Documents.Add(DocumentTypeEnum.kPartDocumentObject)
+            part.SaveAs(Path.Combine(folder, "P-1.ipt"), False)
+            part.Save()
+
+            ' The outside-workspace branch: the folder minus its first 3 characters (a drive such as "D:\"), then "\".
+            Assert.Equal(folder.Substring(3) & "\", UserProp(part, "FilePath"))
+        End Using
+    End Sub
+
     ''' <summary>Sets up the definitions in the design data folder and opens the form on a part.</summary>
     Private Shared Function NewPart(host As Host) As PartDocument
         host.App.FileLocations.DesignDataPath = host.Folder & Path.DirectorySeparatorChar
@@ -207,6 +229,44 @@ Public Class PropertiesTests
             written.ReadXml(Path.Combine(host.Folder, "PropertyDef.xml"))
             Dim order = written.Tables("Property").Rows.Cast(Of DataRow)().OrderBy(Function(r) CInt(r("proporder"))).Select(Function(r) CStr(r("PropertyName")))
             Assert.Equal(shown, order.ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EditorClonesARowAfterADeleteWithAnOrderNoOtherRowHas()
+        Using host As New Host()
+            NewPart(host)
+            Dim fault As Exception = Nothing
+            host.Answer(Sub(f)
+                            Host.FindControls(Of Button)(Page(f, "Set Properties")).First(Function(b) b.Text = "Edit...").PerformClick()
+                            Host.ClickButton(f, "OK")
+                        End Sub)
+            host.Answer(Sub(editor)
+                            Try
+                                Page(editor, "Properties")
+                                Dim grid = Host.FindControl(Of DataGridView)(editor, "DataGridProperties")
+                                Dim press = GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+                                Dim header = Function(row As Integer) grid.GetCellDisplayRectangle(-1, row, False)
+                                ' The user clicks the second row's header and presses Delete, leaving orders 0, 2, 3.
+                                press.Invoke(grid, {New MouseEventArgs(MouseButtons.Left, 1, header(1).X + 2, header(1).Y + 2, 0)})
+                                GetType(DataGridView).GetMethod("ProcessDataGridViewKey", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(grid,
+                                    {New KeyEventArgs(Keys.Delete)})
+                                ' Then right-clicks the first row's header and picks Clone.
+                                press.Invoke(grid, {New MouseEventArgs(MouseButtons.Right, 1, header(0).X + 2, header(0).Y + 2, 0)})
+                                grid.ContextMenuStrip.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "Clone").PerformClick()
+                            Catch ex As Exception
+                                fault = ex
+                            End Try
+                            Host.ClickButton(editor, "OK")
+                        End Sub)
+            host.Click("SettingsCommand")
+
+            Assert.Null(fault)
+            Dim written As New PropertyDef()
+            written.ReadXml(Path.Combine(host.Folder, "PropertyDef.xml"))
+            Dim orders = written.Tables("Property").Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("proporder"))).OrderBy(Function(o) o).ToArray()
+            Assert.Equal(4, orders.Length)
+            Assert.Equal(orders.Distinct(), orders)
         End Using
     End Sub
 
