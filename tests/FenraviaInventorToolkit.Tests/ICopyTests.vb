@@ -82,6 +82,46 @@ Public Class ICopyTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ExcelLinkReadsASheetWhoseFirstRowIsBlank()
+        Using host As New Host()
+            Dim part As PartDocument = host.App.Documents.Add(DocumentTypeEnum.kPartDocumentObject)
+            part.SaveAs(Path.Combine(host.Folder, "Plate.ipt"), False)
+
+            ' Row 1 left blank: names in column A, X Y Z in millimetres from B3.
+            Dim xl As New Excel.Application
+            Dim book = xl.Workbooks.Add()
+            Dim sheet = book.Worksheets(1)
+            Dim rows = {New Object() {"Name", "X", "Y", "Z"}, New Object() {"P1", 10, 20, 30},
+                        New Object() {"P2", 50, 0, 0}, New Object() {"P3", 30, 30, 30}}
+            For r = 0 To 3
+                For c = 0 To 3
+                    sheet.Cells(r + 2, c + 1) = rows(r)(c)
+                Next
+            Next
+            Dim bookFile = Path.Combine(host.Folder, "Points.xlsx")
+            book.SaveAs(bookFile)
+            xl.Quit()
+
+            host.Answer(Sub(f)
+                            Host.ClickButton(f, "Browse")
+                            Host.FindControl(Of TextBox)(f, "TextBoxStartCellForXYZ").Text = "B3"
+                            Host.FindControl(Of TextBox)(f, "TextBoxNameColumns").Text = "1"
+                            Host.FindControl(Of RadioButton)(f, "RadioButtonAddFromExcel").Checked = True
+                            Host.ClickButton(f, "Generate")
+                            Host.ClickButton(f, "Cancel")
+                        End Sub)
+            host.Answer(Sub(f) ChooseFile(f, bookFile))
+            host.Answer("OK")
+            host.Click("ExcelLinkCommand")
+
+            Dim wps = part.ComponentDefinition.WorkPoints
+            Assert.Equal({"Center Point", "P1-1", "P2-1", "P3-1"}, wps.Cast(Of WorkPoint).Select(Function(w) w.Name).ToArray())
+            Assert.Equal(3.0, wps("P1-1").Point.Z, 6)
+            Assert.Equal(5.0, wps("P2-1").Point.X, 6)
+        End Using
+    End Sub
+
     ''' <summary>Saves a part holding named work points (cm).</summary>
     Private Shared Function SavePart(host As Host, file As String, ParamArray points As Object()) As PartDocument
         Dim part As PartDocument = host.App.Documents.Add(DocumentTypeEnum.kPartDocumentObject)
@@ -208,6 +248,38 @@ Public Class ICopyTests
             Assert.Equal("Continue placing?", host.Messages.Last())
             Assert.True(IO.File.Exists(Path.Combine(host.Folder, "Templates", "Bay-2", "LayoutA007-2.ipt")))
             Assert.Equal({"T1=G11", "T2=G12", "T3=G21", "T1=G12", "T2=G13", "T3=G22"}, Mated(ga))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ICopyStripsForbiddenCharactersFromTheProjectNumber()
+        Using host As New Host()
+            host.App.DesignProjectManager.ActiveDesignProject.WorkspacePath = host.Folder
+            Dim t = Path.Combine(host.Folder, "Templates")
+            SavePart(host, Path.Combine(t, "Frame.ipt"))
+            Dim bay As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+            bay.ComponentDefinition.Occurrences.Add(Path.Combine(t, "Frame.ipt"), host.App.TransientGeometry.CreateMatrix())
+            bay.SaveAs(Path.Combine(t, "Bay.iam"), False)
+            bay.Close(True)
+            Dim ga As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+            ga.SaveAs(Path.Combine(host.Folder, "GA.iam"), False)
+            Dim box As TextBox = Nothing
+            host.Answer(Sub(f) ChooseFile(f, Path.Combine(t, "Bay.iam")))
+            host.Answer("OK")
+            host.Answer("OK")
+            host.Answer(Sub(f)
+                            box = Host.FindControl(Of TextBox)(f, "TextBoxProjectNo")
+                            box.Text = "P/12"
+                            Host.ClickButton(f, "OK")
+                        End Sub)
+            host.Answer("OK")    ' Entry is not valid
+            host.App.CommandManager.Picks.Enqueue(Nothing)
+            host.Answer("No")    ' No workpoints were selected - try again?
+            host.Click("iCopySingleCommand")
+
+            Assert.Contains("Entry is not valid - character(s) not permitted......", host.Messages)
+            Assert.Equal("P12", box.Text)
+            Assert.Equal("P12", Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Fenravia\InventorToolkit\iCopy").GetValue("ProjectNo"))
         End Using
     End Sub
 
