@@ -268,7 +268,7 @@ Public Class FrmMCEditPropertyDef
             ' The clone gets one past the highest order among the data rows, so it stays unique
             ' even when deletions have left gaps. Example: orders 0, 1, 3 give the clone 4.
             Dim maxorder As Integer = -1
-            For Each orderrow As DataGridViewRow In CType(row.DataGridView.Rows(), System.Collections.IEnumerable)
+            For Each orderrow As DataGridViewRow In row.DataGridView.Rows
                 If Not orderrow.IsNewRow AndAlso IsNumeric(orderrow.Cells("proporder").Value) Then
                     If CInt(orderrow.Cells("proporder").Value) > maxorder Then maxorder = CInt(orderrow.Cells("proporder").Value)
                 End If
@@ -277,7 +277,7 @@ Public Class FrmMCEditPropertyDef
             currentrow.Table.Rows.Add(newrow)
 
             row.DataGridView.Refresh()
-            For Each rowswap As DataGridViewRow In CType(row.DataGridView.Rows(), System.Collections.IEnumerable)
+            For Each rowswap As DataGridViewRow In row.DataGridView.Rows
                 rowswap.Selected = False
             Next
 
@@ -320,7 +320,7 @@ Public Class FrmMCEditPropertyDef
 
             changerow = Finddatagridviewrowwithproporder(propvalue2, grid)
 
-            For Each rowswap As DataGridViewRow In CType(grid.Rows(), System.Collections.IEnumerable)
+            For Each rowswap As DataGridViewRow In grid.Rows
                 rowswap.Selected = False
             Next
 
