@@ -38,7 +38,7 @@ Public Class COGWorkpointCommand
 #Region " ExecuteCommand "
 
     Public Overrides Sub ExecuteCommand()
-        ' The Type check rejects edit objects that are not documents, such as an active
+        ' The TypeOf check rejects edit objects that are not documents, such as an active
         ' sketch; only part and assembly documents get past.
         If (m_application.ActiveEditObject Is Nothing) OrElse (Not TypeOf m_application.ActiveEditObject Is Inventor.Document) OrElse (m_application.ActiveEditObject.DocumentType <> DocumentTypeEnum.kAssemblyDocumentObject And m_application.ActiveEditObject.DocumentType <> DocumentTypeEnum.kPartDocumentObject) Then
             MsgBox("Please open/activate an assembly document to run this command", MsgBoxStyle.Exclamation)
