@@ -179,23 +179,8 @@ Public Class ExportBOMOptions
         'costing options
         Me.SetCostingLinkControlEnable(includeCostingLink)
         If includeCostingLink = True Then
-            Dim firstCostingSheetName As String = ""
-            If Me.DoesSpreadsheetExist(costingSpreadsheet) = True AndAlso
-               Me.GetFirstWorksheetInWorkbook(costingSpreadsheet, firstCostingSheetName, True) Then
-
-                Me.CostingWorksheetName = firstCostingSheetName
-                Me.LabelCostingSpreadsheet.ForeColor = Color.Black
-                Me.LabelCostingSpreadsheet.Text = "Master Cost Spreadsheet: " & TrimInteriorOfString(
-                                                      IO.Path.GetFileName(costingSpreadsheet), 30)
-                ToolTip1.SetToolTip(Me.LabelCostingSpreadsheet, costingSpreadsheet)
-                Me.TextBoxPriceColumn.Text = priceColumn
-            Else
-                Me.LabelCostingSpreadsheet.ForeColor = Color.DarkRed
-                Me.LabelCostingSpreadsheet.Text = "Master Cost Spreadsheet: " & Path.GetFileName(costingSpreadsheet) &
-                                                  " *CAN'T LOCATE*"
-                ToolTip1.SetToolTip(Me.LabelCostingSpreadsheet, costingSpreadsheet)
-                Me.TextBoxPriceColumn.Text = priceColumn
-            End If
+            Me.ShowCostingSpreadsheet()
+            Me.TextBoxPriceColumn.Text = priceColumn
             Me.CheckIntegerBoxEntry(Me.TextBoxPriceColumn, Me.LabelPriceColumn)
 
             ' The list is filled even when the costing spreadsheet is missing. If costing starts
@@ -532,24 +517,33 @@ Public Class ExportBOMOptions
                 Me.TextBoxPriceColumn.Text = priceColumn
             End If
             If sender.Checked = True Then
-                Dim firstCostingSheetName As String = ""
-                If Me.DoesSpreadsheetExist(costingSpreadsheet) = True AndAlso
-                   Me.GetFirstWorksheetInWorkbook(costingSpreadsheet, firstCostingSheetName, True) Then
-                    Me.CostingWorksheetName = firstCostingSheetName
-                    Me.LabelCostingSpreadsheet.ForeColor = Color.Black
-                    Me.LabelCostingSpreadsheet.Text = "Master Cost Spreadsheet: " & TrimInteriorOfString(
-                                                          IO.Path.GetFileName(costingSpreadsheet), 30)
-                Else
-                    Me.LabelCostingSpreadsheet.ForeColor = Color.DarkRed
-                    Me.LabelCostingSpreadsheet.Text = "Master Cost Spreadsheet: " & Path.GetFileName(costingSpreadsheet) &
-                                                      " *CAN'T LOCATE*"
-                End If
-                ToolTip1.SetToolTip(Me.LabelCostingSpreadsheet, costingSpreadsheet)
+                Me.ShowCostingSpreadsheet()
                 ' Filled only when enabling, because Load skips it when costing starts unchecked.
                 PopulateComboBox(m_application.ActiveEditDocument.ComponentDefinition)
             End If
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' Reads the first worksheet of the stored costing spreadsheet and shows the file in its label:
+    ''' black when found, dark red (which blocks the export) when it can't be located.
+    ''' </summary>
+    Private Sub ShowCostingSpreadsheet()
+        Dim firstCostingSheetName As String = ""
+        If Me.DoesSpreadsheetExist(costingSpreadsheet) = True AndAlso
+           Me.GetFirstWorksheetInWorkbook(costingSpreadsheet, firstCostingSheetName, True) Then
+
+            Me.CostingWorksheetName = firstCostingSheetName
+            Me.LabelCostingSpreadsheet.ForeColor = Color.Black
+            Me.LabelCostingSpreadsheet.Text = "Master Cost Spreadsheet: " & TrimInteriorOfString(
+                                                  IO.Path.GetFileName(costingSpreadsheet), 30)
+        Else
+            Me.LabelCostingSpreadsheet.ForeColor = Color.DarkRed
+            Me.LabelCostingSpreadsheet.Text = "Master Cost Spreadsheet: " & Path.GetFileName(costingSpreadsheet) &
+                                              " *CAN'T LOCATE*"
+        End If
+        ToolTip1.SetToolTip(Me.LabelCostingSpreadsheet, costingSpreadsheet)
     End Sub
 
     Public Sub SetCostingLinkControlEnable(ByVal Enbld As Boolean)
