@@ -196,10 +196,11 @@ Public Class FormFileNaming
 
     End Sub
 
+    ' This is a regex character class. Letters, digits, spaces, hyphens and underscores pass,
+    ' and a period is rejected.
+    Private Const illegalchars As String = "[`~!@#$%^&*()+={}\[\]\\|:;""'<>,.?/]"
+
     Private Function CheckIfEntryOk(Entry As String) As Boolean
-        ' This is a regex character class. Letters, digits, spaces, hyphens and underscores pass,
-        ' and a period is rejected.
-        Dim illegalchars = "[`~!@#$%^&*()+={}\[\]\\|:;""'<>,.?/]"
         Dim junk As New System.Text.RegularExpressions.Regex(illegalchars)
         Return Not junk.IsMatch(Entry)
     End Function
@@ -222,7 +223,7 @@ Public Class FormFileNaming
         'CHECK SENDER TEXTBOX FOR ILLEGAL CHARACTERS
         If CheckIfEntryOk(Sender.Text) = False Then
             MsgBox("Entry is not valid - character(s) not permitted......", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, Title)
-            Sender.Text = System.Text.RegularExpressions.Regex.Replace(Sender.Text, "[`~!@#$%^&*()+={}\[\]\\|:;""'<>,.?/]", "")
+            Sender.Text = System.Text.RegularExpressions.Regex.Replace(Sender.Text, illegalchars, "")
             HighlightText1(Sender)
             Exit Sub
         End If
