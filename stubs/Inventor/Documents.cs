@@ -15,7 +15,6 @@ namespace Inventor
         internal string displayName;
         internal bool displayNameOverridden;
 
-        public override ObjectTypeEnum Type => ObjectTypeEnum.kDocumentObject;
         public abstract DocumentTypeEnum DocumentType { get; }
         protected abstract string Extension { get; }
         public Application Application => app;
