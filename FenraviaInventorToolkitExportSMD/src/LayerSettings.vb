@@ -427,7 +427,7 @@ Public Class LayerSettings
         Dim caret As Integer = Box.SelectionStart
         Dim kept As String = ""
         For i As Integer = 0 To original.Length - 1
-            If exportcontrolsfrm.CheckIfEntryOk(kept & original(i)) Then
+            If exportcontrolsfrm.CheckIfEntryOk(original(i)) Then
                 kept &= original(i)
             ElseIf i < Box.SelectionStart Then
                 caret -= 1
