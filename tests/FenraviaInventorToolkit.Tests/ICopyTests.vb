@@ -12,6 +12,24 @@ Public Class ICopyTests
         Host.ClickButton(f, "Open")
     End Sub
 
+    ''' <summary>Saves Points.xlsx: a header row and the points P1 to P3 (mm), starting at the given sheet row.</summary>
+    Private Shared Function PointsBook(host As Host, firstRow As Integer) As String
+        Dim xl As New Excel.Application
+        Dim book = xl.Workbooks.Add()
+        Dim sheet = book.Worksheets(1)
+        Dim rows = {New Object() {"Name", "X", "Y", "Z"}, New Object() {"P1", 10, 20, 30},
+                    New Object() {"P2", 50, 0, 0}, New Object() {"P3", 30, 30, 30}}
+        For r = 0 To 3
+            For c = 0 To 3
+                sheet.Cells(r + firstRow, c + 1) = rows(r)(c)
+            Next
+        Next
+        Dim bookFile = Path.Combine(host.Folder, "Points.xlsx")
+        book.SaveAs(bookFile)
+        xl.Quit()
+        Return bookFile
+    End Function
+
     <Fact>
     Public Sub ExcelLinkAddsMovesAndThenMatchesTheSheet()
         Using host As New Host()
@@ -23,20 +41,7 @@ Public Class ICopyTests
             wps.AddFixed(tg.CreatePoint(9, 9, 9)).Name = "Old-1"
             part.SaveAs(Path.Combine(host.Folder, "Plate.ipt"), False)
 
-            ' Names in column A, X Y Z in millimetres from B2.
-            Dim xl As New Excel.Application
-            Dim book = xl.Workbooks.Add()
-            Dim sheet = book.Worksheets(1)
-            Dim rows = {New Object() {"Name", "X", "Y", "Z"}, New Object() {"P1", 10, 20, 30},
-                        New Object() {"P2", 50, 0, 0}, New Object() {"P3", 30, 30, 30}}
-            For r = 0 To 3
-                For c = 0 To 3
-                    sheet.Cells(r + 1, c + 1) = rows(r)(c)
-                Next
-            Next
-            Dim bookFile = Path.Combine(host.Folder, "Points.xlsx")
-            book.SaveAs(bookFile)
-            xl.Quit()
+            Dim bookFile = PointsBook(host, 1)   ' names in column A, X Y Z in millimetres from B2
 
             host.StartShortProcesses()   ' processes starting and ending beside it don't upset its look for Excel
             host.Answer(Sub(f)
@@ -88,20 +93,7 @@ Public Class ICopyTests
             Dim part As PartDocument = host.App.Documents.Add(DocumentTypeEnum.kPartDocumentObject)
             part.SaveAs(Path.Combine(host.Folder, "Plate.ipt"), False)
 
-            ' Row 1 left blank: names in column A, X Y Z in millimetres from B3.
-            Dim xl As New Excel.Application
-            Dim book = xl.Workbooks.Add()
-            Dim sheet = book.Worksheets(1)
-            Dim rows = {New Object() {"Name", "X", "Y", "Z"}, New Object() {"P1", 10, 20, 30},
-                        New Object() {"P2", 50, 0, 0}, New Object() {"P3", 30, 30, 30}}
-            For r = 0 To 3
-                For c = 0 To 3
-                    sheet.Cells(r + 2, c + 1) = rows(r)(c)
-                Next
-            Next
-            Dim bookFile = Path.Combine(host.Folder, "Points.xlsx")
-            book.SaveAs(bookFile)
-            xl.Quit()
+            Dim bookFile = PointsBook(host, 2)   ' row 1 left blank: names in column A, X Y Z in millimetres from B3
 
             host.Answer(Sub(f)
                             Host.ClickButton(f, "Browse")
