@@ -29,16 +29,21 @@ Public Class PropertiesTests
         Return tab
     End Function
 
+    ''' <summary>Ticks every box on the settings' Automatic Properties tab and confirms.</summary>
+    Private Shared Sub TurnOnAutomaticProperties(host As Host)
+        host.Answer(Sub(f)
+                        For Each box In Host.FindControls(Of CheckBox)(Page(f, "Automatic Properties"))
+                            box.Checked = True
+                        Next
+                        Host.ClickButton(f, "OK")
+                    End Sub)
+        host.Click("SettingsCommand")
+    End Sub
+
     <Fact>
     Public Sub AutoPropertiesWritesPathUnitsMassFlatPatternOnSaveAndViewScaleSheetSizeOnClick()
         Using host As New Host()
-            host.Answer(Sub(f)
-                            For Each box In Host.FindControls(Of CheckBox)(Page(f, "Automatic Properties"))
-                                box.Checked = True
-                            Next
-                            Host.ClickButton(f, "OK")
-                        End Sub)
-            host.Click("SettingsCommand")
+            TurnOnAutomaticProperties(host)
             host.App.FileLocations.Workspace = host.Folder
             Dim part As PartDocument = host.App.Documents.Add(DocumentTypeEnum.kPartDocumentObject)
             part.SubType = PartDocument.SheetMetalSubType
@@ -73,13 +78,7 @@ Public Class PropertiesTests
     <Fact>
     Public Sub AutoPropertiesTreatsASiblingFolderNamedLikeTheWorkspaceAsOutsideIt()
         Using host As New Host()
-            host.Answer(Sub(f)
-                            For Each box In Host.FindControls(Of CheckBox)(Page(f, "Automatic Properties"))
-                                box.Checked = True
-                            Next
-                            Host.ClickButton(f, "OK")
-                        End Sub)
-            host.Click("SettingsCommand")
+            TurnOnAutomaticProperties(host)
             host.App.FileLocations.Workspace = Path.Combine(host.Folder, "Work")
             Dim folder = Path.Combine(host.Folder, "Work2", "Parts")
             Directory.CreateDirectory(folder)
@@ -199,28 +198,13 @@ Public Class PropertiesTests
             NewPart(host)
             Dim menuOpen As Boolean
             Dim shown As String() = Nothing
-            Dim fault As Exception = Nothing
-            host.Answer(Sub(f)
-                            Host.FindControls(Of Button)(Page(f, "Set Properties")).First(Function(b) b.Text = "Edit...").PerformClick()
-                            Host.ClickButton(f, "OK")
-                        End Sub)
-            host.Answer(Sub(editor)
-                            Try
-                                Page(editor, "Properties")
-                                Dim grid = Host.FindControl(Of DataGridView)(editor, "DataGridProperties")
-                                ' The user right-clicks the third row's header and picks Move Up.
-                                Dim header = grid.GetCellDisplayRectangle(-1, 2, False)
-                                GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(grid,
-                                    {New MouseEventArgs(MouseButtons.Right, 1, header.X + 2, header.Y + 2, 0)})
-                                menuOpen = grid.ContextMenuStrip.Visible
-                                grid.ContextMenuStrip.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "Move Up").PerformClick()
-                                shown = grid.Rows.Cast(Of DataGridViewRow)().Take(4).Select(Function(r) CStr(r.Cells(0).Value)).ToArray()
-                            Catch ex As Exception
-                                fault = ex
-                            End Try
-                            Host.ClickButton(editor, "OK")
-                        End Sub)
-            host.Click("SettingsCommand")
+            Dim fault = InEditorGrid(host, Sub(grid)
+                                               ' The user right-clicks the third row's header and picks Move Up.
+                                               ClickRowHeader(grid, 2, MouseButtons.Right)
+                                               menuOpen = grid.ContextMenuStrip.Visible
+                                               grid.ContextMenuStrip.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "Move Up").PerformClick()
+                                               shown = grid.Rows.Cast(Of DataGridViewRow)().Take(4).Select(Function(r) CStr(r.Cells(0).Value)).ToArray()
+                                           End Sub)
 
             Assert.Null(fault)
             Assert.True(menuOpen)
@@ -236,30 +220,15 @@ Public Class PropertiesTests
     Public Sub EditorClonesARowAfterADeleteWithAnOrderNoOtherRowHas()
         Using host As New Host()
             NewPart(host)
-            Dim fault As Exception = Nothing
-            host.Answer(Sub(f)
-                            Host.FindControls(Of Button)(Page(f, "Set Properties")).First(Function(b) b.Text = "Edit...").PerformClick()
-                            Host.ClickButton(f, "OK")
-                        End Sub)
-            host.Answer(Sub(editor)
-                            Try
-                                Page(editor, "Properties")
-                                Dim grid = Host.FindControl(Of DataGridView)(editor, "DataGridProperties")
-                                Dim press = GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-                                Dim header = Function(row As Integer) grid.GetCellDisplayRectangle(-1, row, False)
-                                ' The user clicks the second row's header and presses Delete, leaving orders 0, 2, 3.
-                                press.Invoke(grid, {New MouseEventArgs(MouseButtons.Left, 1, header(1).X + 2, header(1).Y + 2, 0)})
-                                GetType(DataGridView).GetMethod("ProcessDataGridViewKey", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(grid,
-                                    {New KeyEventArgs(Keys.Delete)})
-                                ' Then right-clicks the first row's header and picks Clone.
-                                press.Invoke(grid, {New MouseEventArgs(MouseButtons.Right, 1, header(0).X + 2, header(0).Y + 2, 0)})
-                                grid.ContextMenuStrip.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "Clone").PerformClick()
-                            Catch ex As Exception
-                                fault = ex
-                            End Try
-                            Host.ClickButton(editor, "OK")
-                        End Sub)
-            host.Click("SettingsCommand")
+            Dim fault = InEditorGrid(host, Sub(grid)
+                                               ' The user clicks the second row's header and presses Delete, leaving orders 0, 2, 3.
+                                               ClickRowHeader(grid, 1, MouseButtons.Left)
+                                               GetType(DataGridView).GetMethod("ProcessDataGridViewKey", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(grid,
+                                                   {New KeyEventArgs(Keys.Delete)})
+                                               ' Then right-clicks the first row's header and picks Clone.
+                                               ClickRowHeader(grid, 0, MouseButtons.Right)
+                                               grid.ContextMenuStrip.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "Clone").PerformClick()
+                                           End Sub)
 
             Assert.Null(fault)
             Dim written As New PropertyDef()
@@ -268,6 +237,33 @@ Public Class PropertiesTests
             Assert.Equal(4, orders.Length)
             Assert.Equal(orders.Distinct(), orders)
         End Using
+    End Sub
+
+    ''' <summary>Opens the property-definition editor from the settings, does the user's work in its Properties grid and clicks OK; the error that work threw, if any.</summary>
+    Private Shared Function InEditorGrid(host As Host, work As Action(Of DataGridView)) As Exception
+        Dim fault As Exception = Nothing
+        host.Answer(Sub(f)
+                        Host.FindControls(Of Button)(Page(f, "Set Properties")).First(Function(b) b.Text = "Edit...").PerformClick()
+                        Host.ClickButton(f, "OK")
+                    End Sub)
+        host.Answer(Sub(editor)
+                        Try
+                            Page(editor, "Properties")
+                            work(Host.FindControl(Of DataGridView)(editor, "DataGridProperties"))
+                        Catch ex As Exception
+                            fault = ex
+                        End Try
+                        Host.ClickButton(editor, "OK")
+                    End Sub)
+        host.Click("SettingsCommand")
+        Return fault
+    End Function
+
+    ''' <summary>Clicks a row's header with that mouse button, as the user does.</summary>
+    Private Shared Sub ClickRowHeader(grid As DataGridView, row As Integer, button As MouseButtons)
+        Dim header = grid.GetCellDisplayRectangle(-1, row, False)
+        GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(grid,
+            {New MouseEventArgs(button, 1, header.X + 2, header.Y + 2, 0)})
     End Sub
 
 End Class
