@@ -134,14 +134,8 @@ Public Class ExportBOMTests
             RegistryUtils.WriteRegistry(RegPath, "Include Costing Link", True)
             RegistryUtils.WriteRegistry(RegPath, "Costing Spreadhseet", Path.Combine(host.Folder, "Gone.xlsx"))
 
-            host.Answer(Sub(f)
-                            Host.ClickButton(f, "Export")
-                            f.Close()
-                        End Sub)
-            host.Answer("OK")
-            host.Click("ExportBOMCommand")
-            Assert.Equal("Please correct the entries in red before continuing...", host.Messages.Last())
-            Assert.False(System.IO.File.Exists(Path.ChangeExtension(topFile, ".xlsx")))
+            AssertExportRefused(host, topFile, Sub(f)
+                                               End Sub)
         End Using
     End Sub
 
@@ -153,17 +147,24 @@ Public Class ExportBOMTests
             RegistryUtils.WriteRegistry(RegPath, "Include Costing Link", False)
             RegistryUtils.WriteRegistry(RegPath, "Costing Spreadhseet", "")
 
-            host.Answer(Sub(f)
-                            Host.FindControl(Of CheckBox)(f, "CheckBoxIncludeCostingLink").Checked = True
-                            Host.FindControl(Of TextBox)(f, "TextBoxPriceColumn").Text = "3"
-                            Host.ClickButton(f, "Export")
-                            f.Close()
-                        End Sub)
-            host.Answer("OK")
-            host.Click("ExportBOMCommand")
-            Assert.Equal("Please correct the entries in red before continuing...", host.Messages.Last())
-            Assert.False(System.IO.File.Exists(Path.ChangeExtension(topFile, ".xlsx")))
+            AssertExportRefused(host, topFile, Sub(f)
+                                                   Host.FindControl(Of CheckBox)(f, "CheckBoxIncludeCostingLink").Checked = True
+                                                   Host.FindControl(Of TextBox)(f, "TextBoxPriceColumn").Text = "3"
+                                               End Sub)
         End Using
+    End Sub
+
+    ''' <summary>Makes the user's changes in the export dialog and clicks Export: refused with the red-entries message, and no workbook written.</summary>
+    Private Shared Sub AssertExportRefused(host As Host, topFile As String, change As Action(Of Form))
+        host.Answer(Sub(f)
+                        change(f)
+                        Host.ClickButton(f, "Export")
+                        f.Close()
+                    End Sub)
+        host.Answer("OK")
+        host.Click("ExportBOMCommand")
+        Assert.Equal("Please correct the entries in red before continuing...", host.Messages.Last())
+        Assert.False(System.IO.File.Exists(Path.ChangeExtension(topFile, ".xlsx")))
     End Sub
 
 End Class
