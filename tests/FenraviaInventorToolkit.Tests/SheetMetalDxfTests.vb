@@ -112,11 +112,16 @@ Public Class SheetMetalDxfTests
         End Using
     End Sub
 
-    ''' <summary>Saves Frame.iam holding one unfolded sheet-metal part and exports it with the settings stored.</summary>
-    Private Shared Sub ExportFrame(host As Host, partName As String, thickness As Double)
+    ''' <summary>Saves Frame.iam holding one unfolded sheet-metal part.</summary>
+    Private Shared Sub SaveFrame(host As Host, partName As String, Optional thickness As Double = 0.1)
         Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
         asm.ComponentDefinition.Occurrences.Add(SheetMetalPart(host, partName, 1, True, thickness), host.App.TransientGeometry.CreateMatrix())
         asm.SaveAs(Path.Combine(host.Folder, "Frame.iam"), False)
+    End Sub
+
+    ''' <summary>Saves Frame.iam holding one unfolded sheet-metal part and exports it with the settings stored.</summary>
+    Private Shared Sub ExportFrame(host As Host, partName As String, thickness As Double)
+        SaveFrame(host, partName, thickness)
         host.Answer(Sub(f)
                         Host.ClickButton(f, "Export")
                         Host.ClickButton(f, "Cancel")
@@ -177,9 +182,7 @@ Public Class SheetMetalDxfTests
         Registry.CurrentUser.DeleteSubKeyTree(RegKey, False)
         Using host As New Host()
             host.App.DesignProjectManager.ActiveDesignProject.WorkspacePath = host.Folder
-            Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
-            asm.ComponentDefinition.Occurrences.Add(SheetMetalPart(host, "Plate", 1, True), host.App.TransientGeometry.CreateMatrix())
-            asm.SaveAs(Path.Combine(host.Folder, "Frame.iam"), False)
+            SaveFrame(host, "Plate")
             Dim name As String = Nothing
             host.Answer(Sub(f)
                             Ctl(Of Button)(f, "ButtonLayerSettings").PerformClick()
