@@ -516,13 +516,14 @@ End1st:
                     Cleanup(SourceAsmDoc, GA, GridRefPartDoc)
                     Exit Sub
                 End If
+                Dim OccCountBefore As Integer = GAOccs.Count
                 If PlaceAndConstrain(TargetiCopyAsmDoc, GAOccs, TargetAsmFilename, oTG, _
                                      CopiedLayoutDocumentDescriptor, sourceWPSNames,
                                      GridWorkPoints, targetWPsNames, _
                                      GridOcc, GADef, FilenameCounter, GA, AdaptivityInitiallyOff, PlacementLOD, _
                                      PlacementViewRep) = "Failed" Then
-                    ' Stays False so the loop asks for new target points. The occurrence
-                    ' deleted is the last one in GA, expected to be the copy just added.
+                    ' Stays False so the loop asks for new target points. The last occurrence
+                    ' in GA is deleted only when the placement above added it.
                     BadConstraintRetry = False
                     If MsgBox("Unable to constrain the iCopy template using the workpoints you selected. Please check the following:" & vbLf & vbLf & _
                               "1) Have you selected the points in the correct order?" & vbLf & vbLf & _
@@ -530,7 +531,7 @@ End1st:
                               "3) Can the assembly be placed using the standard Inventor iCopy placement tool? If not please ensure that is has been modelled " & _
                               "correctly - please contact Fenravia for training assistance if required." & vbLf & vbLf & "Delete this placed assembly and try again?", _
                               MsgBoxStyle.YesNo + MsgBoxStyle.Question, Title.Replace("_", " ")) = MsgBoxResult.Yes Then
-                        GAOccs.Item(GAOccs.Count).Delete()
+                        If GAOccs.Count > OccCountBefore Then GAOccs.Item(GAOccs.Count).Delete()
                         GA.Update()
                     Else
                         Cleanup(SourceAsmDoc, GA, GridRefPartDoc)
