@@ -652,6 +652,7 @@ End1st:
                     Exit Sub
                 End If
 
+                Dim OccCountBefore As Integer = GAOccs.Count
                 Dim CheckForConstraintBad As String = PlaceAndConstrain(TargetiCopyAsmDoc, GAOccs, TargetAsmFilename, oTG, _
                                                     CopiedLayoutDocumentDescriptor, sourceWPSNames, _
                                                     GridWorkPoints, TargetWPNames, GridOcc, GADef, _
@@ -668,9 +669,9 @@ End1st:
                               "correctly - please contact Fenravia for training assistance if required." & vbLf & vbLf & _
                               "Delete this placed assembly and try again?", _
                               MsgBoxStyle.YesNo + MsgBoxStyle.Question, Title.Replace("_", " ")) = MsgBoxResult.Yes Then
-                        ' Deletes the last occurrence in GA, expected to be the copy just
-                        ' added.
-                        GAOccs.Item(GAOccs.Count).Delete()
+                        ' Deletes the last occurrence in GA only when the placement above
+                        ' added it.
+                        If GAOccs.Count > OccCountBefore Then GAOccs.Item(GAOccs.Count).Delete()
                         CheckConstraints = True
                     Else
                         Cleanup(SourceAsmDoc, GA, GridRefPartDoc)
