@@ -1558,7 +1558,7 @@ End6th:
         While CheckConstraints
             'Pick the workpoints for attachment
             Do While TargetWPs.Count < SourceWPs.Count
-                WP = ThisApplication.CommandManager.Pick(SelectionFilterEnum.kAllPointEntities, "Picking target work points for the " & _
+                WP = ThisApplication.CommandManager.Pick(SelectionFilterEnum.kWorkPointFilter, "Picking target work points for the " & _
                                                          OperationText & " template - Please select work point number " & CStr(TargetWPs.Count + 1) & " of " & CStr(SourceWPs.Count) & " or hit ESC to cancel")
                 If WP Is Nothing Then
                     ' With nothing picked, the first Escape only restarts picking, and the
