@@ -65,6 +65,8 @@ Public Class MidMateSelectionCommand
         Dim faceProxyArray(3) As FaceProxy
         Dim sPromptArray(3) As String
         Dim oHighlightSet As HighlightSet = Nothing
+        ' Every pick gets its own set, kept here so that all of them are deleted when picking ends.
+        Dim oHighlightSets As New List(Of HighlightSet)
         Dim I As Integer
         Dim myPlane1 As WorkPlane
         Dim myPlane2 As WorkPlane
@@ -79,15 +81,18 @@ Public Class MidMateSelectionCommand
         For I = 0 To 3
             faceProxyArray(I) = m_application.CommandManager.Pick(SelectionFilterEnum.kPartFaceFilter, sPromptArray(I))
             oHighlightSet = m_application.ActiveDocument.CreateHighlightSet
+            oHighlightSets.Add(oHighlightSet)
             ' The first pair is highlighted in one colour and the second pair in another, so the
             ' user can tell which component is being picked.
             If I < 2 Then oHighlightSet.Color = m_application.TransientObjects.CreateColor(0, 185, 198, 1) Else oHighlightSet.Color = m_application.TransientObjects.CreateColor(253, 185, 0, 1)
 
-            ' A Nothing pick means the user backed out. The highlight is removed before leaving so
+            ' A Nothing pick means the user backed out. The highlights are removed before leaving so
             ' no coloured faces remain.
             If faceProxyArray(I) Is Nothing Then
-                oHighlightSet.Clear()
-                oHighlightSet.Delete()
+                For Each oHighlightSet In oHighlightSets
+                    oHighlightSet.Clear()
+                    oHighlightSet.Delete()
+                Next
                 m_application.ActiveDocument.Update()
                 oTransaction.Abort()
                 Exit Sub
@@ -96,8 +101,10 @@ Public Class MidMateSelectionCommand
             oHighlightSet.AddItem(faceProxyArray(I))
         Next I
 
-        oHighlightSet.Clear()
-        oHighlightSet.Delete()
+        For Each oHighlightSet In oHighlightSets
+            oHighlightSet.Clear()
+            oHighlightSet.Delete()
+        Next
         m_application.ActiveDocument.Update()
 
         ' This rejects pairs whose faces lie on different occurrences, and two pairs that share an

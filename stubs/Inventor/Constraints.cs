@@ -178,7 +178,7 @@ namespace Inventor
     public abstract partial class Document
     {
         [NonSerialized] internal List<HighlightSet> highlightSets;
-        internal List<HighlightSet> HighlightSets => highlightSets ?? (highlightSets = new List<HighlightSet>());
+        public List<HighlightSet> HighlightSets => highlightSets ?? (highlightSets = new List<HighlightSet>());
         public HighlightSet CreateHighlightSet() { var h = new HighlightSet(this); HighlightSets.Add(h); return h; }
     }
 

@@ -183,6 +183,22 @@ Public Class ConstraintToolsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub MidMateClearsTheHighlightOfEveryPickedFace()
+        Using host As New Host()
+            Dim block As PartDocument = Nothing
+            Dim asm = TwoBlocks(host, block)
+            PickFaces(host, asm, block, 1, 1, 1, 2, 2, 1, 2, 2)
+            host.Answer("No")   ' don't flip
+            host.Click("MidMateSelectionCommand")
+            PickFaces(host, asm, block, 1, 1, 1, 2)   ' then Esc at the third face
+            host.Click("MidMateSelectionCommand")
+
+            Assert.Empty(asm.HighlightSets)
+            Assert.Null(host.App.TransactionManager.CurrentTransaction)
+        End Using
+    End Sub
+
     ''' <summary>Ticks the form's boxes as given and clicks its OK button.</summary>
     Private Shared Sub AnswerForm(host As Host, lines As Boolean, points As Boolean, Optional checkPlace As Action(Of Windows.Forms.Form) = Nothing)
         host.Answer(Sub(f)
