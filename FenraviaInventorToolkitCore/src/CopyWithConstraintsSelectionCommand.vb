@@ -155,6 +155,7 @@ Public Class CopyWithConstraintsSelectionCommand
                 Next
             Catch ex As Exception
                 CWCExit(True)
+                Exit Sub
             End Try
             ' Commits the occurrence and all re-created constraints as one undo step.
             CWCExit(False)
