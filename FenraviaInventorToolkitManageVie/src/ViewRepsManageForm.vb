@@ -854,13 +854,13 @@ Public Class ViewRepsManageForm
             ' multiple-value rows (those containing "^Representation^") clash.
             If AddMultipleClashCheck(ComboProperty2.Text, True) Then
                 MsgBox("This entry is not allowed - view representations are already being " + Chr(10) + "managed for the '" + ComboProperty2.Text + "' property." + Chr(10) + "Please either: " + Chr(10) + Chr(10) + "a) Delete existing rows that reference this property and try again..." + Chr(10) + Chr(10) + "Or..." + Chr(10) + Chr(10) + "b) Choose another property to create view representations for...", , Title)
-                AttrStringBuilder.Clear()
+                ClearSecondLineForReEntry()
                 Exit Sub
             End If
         Else
             If AddMultipleClashCheck(ComboProperty2.Text, False) Then
                 MsgBox("This entry is not allowed - view representations are already being " + Chr(10) + "managed for the '" + ComboProperty2.Text + "' property." + Chr(10) + "Please either: " + Chr(10) + Chr(10) + "a) Delete existing rows that reference the '" + ComboProperty2.Text + "' property and try again..." + Chr(10) + Chr(10) + "Or..." + Chr(10) + Chr(10) + "b) Choose another property to create view representations for...", , Title)
-                AttrStringBuilder.Clear()
+                ClearSecondLineForReEntry()
                 Exit Sub
             End If
         End If

@@ -184,6 +184,34 @@ Public Class ViewRepsTests
     End Sub
 
     <Fact>
+    Public Sub ASecondLineRefusedForAManagedPropertyKeepsTheFirstLine()
+        Using host As New Host()
+            NewAssembly(host)
+            Dim f = OpenForm(host)
+            Click(f, "ButtonMainAddMultiple")
+            Host.FindControl(Of ComboBox)(f, "ComboProperty1").SelectedItem = "Vendor"
+            Click(f, "ButtonDoneLine1")
+            Click(f, "ButtonMainAddSingle")
+            Host.FindControl(Of ComboBox)(f, "ComboProperty1").SelectedItem = "Material"
+            Host.FindControl(Of ComboBox)(f, "ComboContBegins1").SelectedItem = "Equals"
+            Host.FindControl(Of TextBox)(f, "TextValueEntry1").Text = "Steel"
+            Click(f, "ButtonOr")
+            host.Answer("OK")   ' Vendor is managed by the multiple-value row: line two is refused
+            For Each line In {"Vendor Acme", "Material Brass"}
+                Host.FindControl(Of ComboBox)(f, "ComboProperty2").SelectedItem = line.Split(" "c)(0)
+                Host.FindControl(Of TextBox)(f, "TextValueEntry2").Text = line.Split(" "c)(1)
+                Click(f, "ButtonDoneLine2")
+            Next
+            Assert.Contains(host.Messages, Function(m) m.StartsWith("This entry is not allowed"))
+            Dim grid = Host.FindControl(Of DataGridView)(f, "DataGridView1")
+            Assert.Equal(2, grid.Rows.Count)
+            Assert.Equal("Material Equals Steel Or Material Equals Brass", grid.Rows(1).Cells("Description").Value)
+            host.Answer("Yes")   ' close, losing the ungenerated rows
+            Click(f, "ButtonCancel")
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub QuickUpdateReappliesTheStoredRuleOfEveryManagedRep()
         Using host As New Host()
             Dim asm = NewAssembly(host)
