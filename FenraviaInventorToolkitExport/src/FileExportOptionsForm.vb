@@ -723,9 +723,9 @@ Public Class FileExportOptionsForm
             Dim StartFolder As String = ""
 
             ' FileSaveCounter above zero means the document has been saved at least once, so its
-            ' full file name has a folder to start from.
-            If m_application.ActiveEditDocument.FileSaveCounter > 0 Then
-                StartFolder = Path.GetDirectoryName(m_application.ActiveDocument.FullFileName)
+            ' full file name has a folder to start from. With no document open, the workspace is used.
+            If m_application.ActiveEditDocument IsNot Nothing AndAlso m_application.ActiveEditDocument.FileSaveCounter > 0 Then
+                StartFolder = Path.GetDirectoryName(m_application.ActiveEditDocument.FullFileName)
             Else
                 StartFolder = m_application.DesignProjectManager.ActiveDesignProject.WorkspacePath
             End If

@@ -131,6 +131,33 @@ Public Class ExportTests
         End Using
     End Sub
 
+    ''' <summary>Browsing for the ini file opens the file browser while a saved part is edited in place in an unsaved assembly, and with no document open.</summary>
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Public Sub BrowsingForTheIniFileOpensTheBrowser(partInPlace As Boolean)
+        Directory.CreateDirectory(Path.GetDirectoryName(IniFile))
+        IO.File.WriteAllText(IniFile, "[acad]")
+        Using host = NewHost("AUTODWG", "SpecifiedIniFile", IniFile)
+            If partInPlace Then
+                Dim part = NewDocument(host, "ipt", "Plate")
+                Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+                asm.ComponentDefinition.Occurrences.Add(part.FullFileName, host.App.TransientGeometry.CreateMatrix()).Edit()
+            End If
+            Dim fault As Exception = Nothing
+            Configure(host, "ButtonOptionsDWG", Sub(f)
+                                                    host.Answer("Cancel")
+                                                    Try
+                                                        Host.FindControl(Of Button)(f, "ButtonBrowseForDWGIniFile").PerformClick()
+                                                    Catch ex As Exception
+                                                        fault = ex
+                                                    End Try
+                                                End Sub)
+
+            Assert.Null(fault)
+        End Using
+    End Sub
+
     ''' <summary>Saving exports the saved document (not the active one), for DWG drawings by the DWG flag, before the save when attaching, replacing the earlier attachment.</summary>
     <Fact>
     Public Sub SavingADocumentOfAnIncludedTypeExportsAndAttachesIt()
