@@ -735,11 +735,12 @@ Public Class FileExportOptionsForm
                 StartFolder = "C:\"
             End If
 
-            ' Cancelling the dialog returns "", which replaces any ini file chosen before.
-            Me.SpecifiedIniFile = BrowseForFile(StartFolder, "Please select .ini configuration file", "Ini files (*.ini)|*.ini")
+            ' Cancelling the dialog returns "", which keeps any ini file chosen before.
+            Dim ChosenIniFile As String = BrowseForFile(StartFolder, "Please select .ini configuration file", "Ini files (*.ini)|*.ini")
+            If ChosenIniFile <> "" Then Me.SpecifiedIniFile = ChosenIniFile
 
-            ' An empty path comes from a cancelled dialog. The label then asks for a file and
-            ' keeps its current colour.
+            ' An empty path means no ini file was ever chosen and the dialog was cancelled. The
+            ' label then asks for a file and keeps its current colour.
             If Me.SpecifiedIniFile <> "" Then
 
                 If System.IO.File.Exists(Me.SpecifiedIniFile) Then
