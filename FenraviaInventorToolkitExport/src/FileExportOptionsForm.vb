@@ -949,8 +949,9 @@ Public Class FileExportOptionsForm
         If FolderBrowser.ShowDialog = DialogResult.OK Then
 
             'If the user has chosen the workspace itself, then ensure they understand the issues with doing this.
-
-            If FolderBrowser.SelectedPath.Contains(m_application.DesignProjectManager.ActiveDesignProject.WorkspacePath) OrElse FolderBrowser.SelectedPath.Contains(m_application.DesignProjectManager.ActiveDesignProject.ContentCenterPath) Then
+            ' A folder is inside a root when it is the root or lies below it; an empty root holds nothing.
+            Dim IsInside = Function(Root As String) Root <> "" AndAlso InStr(FolderBrowser.SelectedPath & Path.DirectorySeparatorChar, Root.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar) = 1
+            If IsInside(m_application.DesignProjectManager.ActiveDesignProject.WorkspacePath) OrElse IsInside(m_application.DesignProjectManager.ActiveDesignProject.ContentCenterPath) Then
                 MsgBox("The selected folder is within the current project workspace - this will create problems with resolving links - cancelling and exiting now...", MsgBoxStyle.OkOnly, Me.Title)
             Else
                 SetMirrorFolderLocationLabel(FolderBrowser.SelectedPath)

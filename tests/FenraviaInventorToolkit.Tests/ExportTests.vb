@@ -131,6 +131,31 @@ Public Class ExportTests
         End Using
     End Sub
 
+    ''' <summary>A mirror folder browsed for outside the workspace and the content center is taken: beside the workspace with a name that begins as the workspace's, or with no content center path in the project.</summary>
+    <Theory>
+    <InlineData("Work-Exports", "Content")>
+    <InlineData("Exports", "")>
+    Public Sub ABrowsedMirrorFolderOutsideTheWorkspaceIsTaken(folder As String, contentCenter As String)
+        Using host = NewHost("AUTODWF", "SameFolderAsFile", "False", "AUTODWF", "MirrorFolder", Path.Combine(Path.GetTempPath(), "fenravia-tests", "mirror-old"))
+            Dim project = host.App.DesignProjectManager.ActiveDesignProject
+            project.WorkspacePath = Directory.CreateDirectory(Path.Combine(host.Folder, "Work")).FullName
+            project.ContentCenterPath = If(contentCenter = "", "", Path.Combine(host.Folder, contentCenter))
+            Dim mirror = Directory.CreateDirectory(Path.Combine(host.Folder, folder)).FullName
+            Configure(host, "ButtonDWF", Sub(f)
+                                             host.Answer(Sub(browser)
+                                                             Dim tree = Host.FindControls(Of TreeView)(browser)(0)
+                                                             ' the user picks the folder: Mono's browser holds it in its dialog
+                                                             CType(tree.GetType().GetField("parentDialog", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(tree), FolderBrowserDialog).SelectedPath = mirror
+                                                             Host.ClickButton(browser, "OK")
+                                                         End Sub)
+                                             host.Answer("OK")   ' the refusal, should it come
+                                             Host.FindControl(Of Button)(f, "ButtonMirrorFolderBrowse").PerformClick()
+                                         End Sub)
+
+            Assert.Equal(mirror, Registry.CurrentUser.OpenSubKey(RegRoot & "AUTODWF").GetValue("MirrorFolder"))
+        End Using
+    End Sub
+
     ''' <summary>The user cancels browsing for another ini file: the one chosen before is kept.</summary>
     <Fact>
     Public Sub CancellingTheIniBrowseKeepsTheChosenIniFile()
