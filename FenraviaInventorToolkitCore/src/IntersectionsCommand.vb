@@ -180,10 +180,11 @@ Public Class IntersectionsCommand
 					dict.Add("Intersection-" & strWPName, oWP)
 				Next
 
-				For Each oS3D In oS3Ds
-					' Every 3D sketch not named "Intersection-" plus a selected plane name is
-					' deleted, including sketches this command did not make.
-					If dict.ContainsKey(oS3D.Name) = False Then
+				For Each oS3D In oS3Ds.Cast(Of Sketch3D).ToList()
+					' Only this command's sketches ("Intersection-" plus a plane name) whose plane is
+					' not selected now are deleted; other 3D sketches are the user's and stay. The
+					' list is copied first, as deleting while enumerating can skip sketches.
+					If oS3D.Name.StartsWith("Intersection-") AndAlso dict.ContainsKey(oS3D.Name) = False Then
 						oS3D.Delete()
 					End If
 				Next

@@ -258,4 +258,21 @@ Public Class ConstraintToolsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub IntersectionsDeletesOnlyItsOwnStaleSketches()
+        Using host As New Host()
+            Dim part As PartDocument = host.App.Documents.Add(DocumentTypeEnum.kPartDocumentObject)
+            Dim defn = part.ComponentDefinition
+            defn.WorkSurfaces.AddByFaces(New Face(P(0, 0, 5), New Vector(20, 0, 0), New Vector(0, 30, 0)))
+            defn.WorkPlanes.AddFixed(P(1, 0, 0), V(0, 1, 0), V(0, 0, 1)).Name = "A"
+            defn.Sketches3D.Add().Name = "My sketch"                  ' the user's own
+            defn.Sketches3D.Add().Name = "Intersection-Removed plane" ' left from an earlier run
+            AnswerForm(host, True, False)
+
+            host.Click("IntersectionsCommand")
+
+            Assert.Equal({"Intersection-A", "My sketch"}, defn.Sketches3D.Cast(Of Sketch3D).Select(Function(s) s.Name).OrderBy(Function(n) n))
+        End Using
+    End Sub
+
 End Class
