@@ -161,10 +161,11 @@ Public Class CreateIntersectionWorkPoints
             Next
 
             'Delete sketches for planes which aren't being used
-            For Each oSketch3D In oSketches3D
-                ' Every 3D sketch whose name is not "Intersection-" plus a collected plane name is
-                ' deleted, including 3D sketches that were not made by this tool.
-                If PrbIntersectPlanes.ContainsKey(oSketch3D.Name) = False Then
+            For Each oSketch3D In oSketches3D.Cast(Of Inventor.Sketch3D).ToList()
+                ' Only this tool's sketches ("Intersection-" plus a plane name) whose plane is not
+                ' collected now are deleted; other 3D sketches are the user's and stay. The list is
+                ' copied first, as deleting while enumerating can skip sketches.
+                If oSketch3D.Name.StartsWith("Intersection-") AndAlso PrbIntersectPlanes.ContainsKey(oSketch3D.Name) = False Then
                     oSketch3D.Delete()
                 End If
             Next
