@@ -38,6 +38,10 @@ Public Class IntersectionsCommand
 			End If
 			frm.Dispose()
 		Catch ex As Exception
+			' An error inside CreateIntersections can leave its transaction open and user input
+			' disabled: the transaction is aborted and input given back before the message.
+			If m_application.TransactionManager.CurrentTransaction IsNot Nothing Then m_application.TransactionManager.CurrentTransaction.Abort()
+			m_application.UserInterfaceManager.UserInteractionDisabled = False
 			MsgBox("Unexpected error. Please check your inputs and contact developer if necessary." & vbLf & vbLf & "Error message:" & vbLf & vbLf & If(ex.InnerException IsNot Nothing, ex.InnerException.ToString, ex.ToString), MsgBoxStyle.Exclamation, "Intersections")
 		Finally
 			frm = Nothing
