@@ -101,10 +101,10 @@ Public Class CreateIntersectionWorkPoints
 
         If CreatePoints Then
             For Each oPoint In oPts
-                ' The key joins the three 0.1-grid coordinates with no separator. Points falling
-                ' in the same grid cell count as one point, and the first point seen for a key is
-                ' the one kept.
-                Dim PointString As String = TruncateDoubletoDecimals(oPoint.Point.X, 1).ToString & TruncateDoubletoDecimals(oPoint.Point.Y, 1).ToString & TruncateDoubletoDecimals(oPoint.Point.Z, 1).ToString
+                ' The key joins the three 0.1-grid coordinates with ";" between them, so (1, 23.4)
+                ' and (12, 3.4) keep apart. Points falling in the same grid cell count as one point,
+                ' and the first point seen for a key is the one kept.
+                Dim PointString As String = TruncateDoubletoDecimals(oPoint.Point.X, 1).ToString & ";" & TruncateDoubletoDecimals(oPoint.Point.Y, 1).ToString & ";" & TruncateDoubletoDecimals(oPoint.Point.Z, 1).ToString
                 If PointStrings.ContainsKey(PointString) = False Then 'Adds string and value
                     PointStrings.Add(PointString, oPoint)
                 Else 'we already have this key (point string) and should delete it.
@@ -274,7 +274,7 @@ Public Class CreateIntersectionWorkPoints
 
                                     'The following ensures duplicates are deleted and points on the same location on line edges are combined/deleted
                                     'New work point has been added, check for duplicate string:
-                                    Dim PointString As String = TruncateDoubletoDecimals(oPoint.Point.X, 1).ToString & TruncateDoubletoDecimals(oPoint.Point.Y, 1).ToString & TruncateDoubletoDecimals(oPoint.Point.Z, 1).ToString
+                                    Dim PointString As String = TruncateDoubletoDecimals(oPoint.Point.X, 1).ToString & ";" & TruncateDoubletoDecimals(oPoint.Point.Y, 1).ToString & ";" & TruncateDoubletoDecimals(oPoint.Point.Z, 1).ToString
                                     ' When the new point repeats an existing key, it is deleted
                                     ' and the existing point is kept in its place, so each
                                     ' location ends up with one point.
