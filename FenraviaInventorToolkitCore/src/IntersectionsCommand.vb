@@ -77,12 +77,12 @@ Public Class IntersectionsCommand
 			Exit Sub
 		End Try
 		' With more than one surface the user picks a planar face, and the surface that owns
-		' its body is used instead.
+		' its body is used instead. A cancelled pick leaves none, and nothing is done.
 		If oCompDef.WorkSurfaces.Count > 1 Then
 
 
 			Dim oSelectedFace As Face = CType(m_application.CommandManager.Pick(SelectionFilterEnum.kPartFacePlanarFilter, "Please select the 'guide surface'..."), Face)
-			oSurfDoc = CType(oSelectedFace.SurfaceBody.Parent, WorkSurface)
+			oSurfDoc = If(oSelectedFace Is Nothing, Nothing, CType(oSelectedFace.SurfaceBody.Parent, WorkSurface))
 
 
 		End If

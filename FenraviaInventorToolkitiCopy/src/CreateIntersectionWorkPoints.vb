@@ -39,8 +39,10 @@ Public Class CreateIntersectionWorkPoints
 
         '' Check for more than 1 worksurface (quick check)
         If partCompDef.WorkSurfaces.Count > 1 Then
-            ' Default to first surface.. now let the user pick the guide surface
-            oSurf = CType(ThisApplication.CommandManager.Pick(Inventor.SelectionFilterEnum.kPartFacePlanarFilter, "Please select the 'guide surface'..."), Inventor.Face).SurfaceBody.Parent
+            ' Default to first surface.. now let the user pick the guide surface; a cancelled pick
+            ' leaves none, and the tool exits below.
+            Dim PickedFace As Inventor.Face = CType(ThisApplication.CommandManager.Pick(Inventor.SelectionFilterEnum.kPartFacePlanarFilter, "Please select the 'guide surface'..."), Inventor.Face)
+            oSurf = If(PickedFace Is Nothing, Nothing, PickedFace.SurfaceBody.Parent)
         End If
 
         'Get the surface

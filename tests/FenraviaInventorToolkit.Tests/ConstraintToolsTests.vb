@@ -275,4 +275,23 @@ Public Class ConstraintToolsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub IntersectionsDoesNothingWhenTheSurfacePickIsCancelled()
+        Using host As New Host()
+            Dim part As PartDocument = host.App.Documents.Add(DocumentTypeEnum.kPartDocumentObject)
+            Dim defn = part.ComponentDefinition
+            defn.WorkSurfaces.AddByFaces(New Face(P(0, 0, 5), New Vector(20, 0, 0), New Vector(0, 30, 0)))
+            defn.WorkSurfaces.AddByFaces(New Face(P(0, 0, 9), New Vector(20, 0, 0), New Vector(0, 30, 0)))
+            defn.WorkPlanes.AddFixed(P(1, 0, 0), V(0, 1, 0), V(0, 0, 1)).Name = "A"
+            AnswerForm(host, True, False)
+            host.Answer("OK")   ' for an error message, should one come
+
+            host.Click("IntersectionsCommand")   ' no pick queued: the user presses Esc
+
+            Assert.Equal({"Please select the 'guide surface'..."}, host.App.CommandManager.Prompts)
+            Assert.Equal({"Create / Update Intersections"}, host.Messages)
+            Assert.Equal(0, defn.Sketches3D.Count)
+        End Using
+    End Sub
+
 End Class
