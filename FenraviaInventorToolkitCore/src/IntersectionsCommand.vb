@@ -449,8 +449,9 @@ Public Class IntersectionsCommand
 
 	''' <summary>
 	''' Returns True when the closest point on any face has the same one-decimal key as the
-	''' input point. Two points very close to each other can still fall into different keys
-	''' across a rounding boundary.
+	''' input point (coordinates joined with ";", so (1, 23.4) and (12, 3.4) differ). Two
+	''' points very close to each other can still fall into different keys across a rounding
+	''' boundary.
 	''' </summary>
 	Shared Function PointLiesonSurfaceBody(ByVal Surf As SurfaceBody, ByVal InputPoint As Inventor.Point) As Boolean
 
@@ -468,18 +469,18 @@ Public Class IntersectionsCommand
 		Num = TruncateDoubletoDecimals(InputPoint.X, 1)
 		TestPointstring = Num.ToString
 		Num = TruncateDoubletoDecimals(InputPoint.Y, 1)
-		TestPointstring = TestPointstring + Num.ToString
+		TestPointstring = TestPointstring + ";" + Num.ToString
 		Num = TruncateDoubletoDecimals(InputPoint.Z, 1)
-		TestPointstring = TestPointstring + Num.ToString
+		TestPointstring = TestPointstring + ";" + Num.ToString
 
 		For Each oFace In oFaces
 			Closestpoint = oFace.GetClosestPointTo(InputPoint)
 			Num = TruncateDoubletoDecimals(Closestpoint.X, 1)
 			ClosestPointString = Num.ToString
 			Num = TruncateDoubletoDecimals(Closestpoint.Y, 1)
-			ClosestPointString = ClosestPointString + Num.ToString
+			ClosestPointString = ClosestPointString + ";" + Num.ToString
 			Num = TruncateDoubletoDecimals(Closestpoint.Z, 1)
-			ClosestPointString = ClosestPointString + Num.ToString
+			ClosestPointString = ClosestPointString + ";" + Num.ToString
 			If ClosestPointString = TestPointstring Then
 				ReturnValue = True
 				Exit For

@@ -442,11 +442,11 @@ Public Class CreateIntersectionWorkPoints
         Dim fcs As Inventor.Faces = Surf.Faces
         Dim FaceFound As Boolean = False
         Dim ClosestWP As Inventor.Point = Nothing
-        Dim InputPointAsString As String = TruncateDoubletoDecimals(InputPoint.X, 1).ToString & TruncateDoubletoDecimals(InputPoint.Y, 1).ToString & TruncateDoubletoDecimals(InputPoint.Z, 1).ToString
+        Dim InputPointAsString As String = TruncateDoubletoDecimals(InputPoint.X, 1).ToString & ";" & TruncateDoubletoDecimals(InputPoint.Y, 1).ToString & ";" & TruncateDoubletoDecimals(InputPoint.Z, 1).ToString
 
         For Each f As Inventor.Face In fcs
             ClosestWP = f.GetClosestPointTo(InputPoint)
-            Dim CurrentPointAsString As String = TruncateDoubletoDecimals(ClosestWP.X, 1).ToString & TruncateDoubletoDecimals(ClosestWP.Y, 1).ToString & TruncateDoubletoDecimals(ClosestWP.Z, 1).ToString
+            Dim CurrentPointAsString As String = TruncateDoubletoDecimals(ClosestWP.X, 1).ToString & ";" & TruncateDoubletoDecimals(ClosestWP.Y, 1).ToString & ";" & TruncateDoubletoDecimals(ClosestWP.Z, 1).ToString
 
             If CurrentPointAsString = InputPointAsString Then 'We are inside or outside by as little as a point which is invisible to us.
                 FaceFound = True
