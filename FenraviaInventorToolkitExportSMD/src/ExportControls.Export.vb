@@ -404,13 +404,16 @@ Partial Public Class ExportControls
                         logfile = logfile & LKString.PadLeft(170) & vbNewLine
 
                     Catch
+                        ' No file was written: the part counts as failed, and no text is added.
                         ExportCountFailure += 1
+                        RowFailed(FileNameCounter - 2)
+                        PerformExport = False
                         Dim LKString As String = "DXF Export Failed - Reason Unknown."
                         logfile = logfile & LKString.PadLeft(170) & vbNewLine
                     End Try
 
                     ' Need to add to text on this section
-                    If AddTextInsideDXF = True Then
+                    If PerformExport AndAlso AddTextInsideDXF = True Then
                         Dim OperationSuccess As Boolean = True
                         ' First show the label to indicate the changed status...
                         InfoAddText = "Adding DXF Text..."
@@ -431,7 +434,7 @@ Partial Public Class ExportControls
 
                     End If
 
-                    ExportCounterSuccess += 1
+                    If PerformExport Then ExportCounterSuccess += 1
 
                 End If
 

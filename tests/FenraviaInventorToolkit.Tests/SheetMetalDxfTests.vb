@@ -204,4 +204,32 @@ Public Class SheetMetalDxfTests
         End Using
     End Sub
 
+    ''' <summary>A DXF that can't be written (a folder has its name) counts as failed only, and its row is marked failed.</summary>
+    <Fact>
+    Public Sub AFailedDxfWriteCountsAsFailedOnly()
+        Registry.CurrentUser.DeleteSubKeyTree(RegKey, False)
+        Registry.CurrentUser.CreateSubKey(RegKey).SetValue("AddTextInsideDXF", "True")
+        Using host As New Host()
+            host.App.DesignProjectManager.ActiveDesignProject.WorkspacePath = host.Folder
+            Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
+            asm.ComponentDefinition.Occurrences.Add(SheetMetalPart(host, "Plate", 1, True), host.App.TransientGeometry.CreateMatrix())
+            asm.ComponentDefinition.Occurrences.Add(SheetMetalPart(host, "Bracket", 1, True), host.App.TransientGeometry.CreateMatrix())
+            asm.SaveAs(Path.Combine(host.Folder, "Frame.iam"), False)
+            Directory.CreateDirectory(Path.Combine(host.Folder, "PN-Bracket-1-Quantity.dxf", "x"))
+            Dim colours As System.Drawing.Color() = Nothing
+            host.Answer(Sub(f)
+                            Host.ClickButton(f, "Export")
+                            colours = Ctl(Of DataGridView)(f, "DGV").Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Style.BackColor).ToArray()
+                            Host.ClickButton(f, "Cancel")
+                        End Sub)
+            host.Answer("No")    ' don't show the list of files
+            host.Answer("No")    ' don't open the export folder
+            host.Answer("No")    ' don't view the log
+            host.Click("ExportSheetMetalDXFCommand")
+
+            Assert.Contains(host.Messages, Function(t) t.StartsWith("1 file(s) successfully exported") AndAlso t.Contains("1 file(s) failed"))
+            Assert.Equal({False, True}, colours.Select(Function(c) c = System.Drawing.Color.Salmon))
+        End Using
+    End Sub
+
 End Class
