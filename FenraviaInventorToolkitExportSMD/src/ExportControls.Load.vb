@@ -33,6 +33,8 @@ Partial Public Class ExportControls
 	'Translator Property Variables - use these below in the actual export function...
 
 	Public RowFailure As Boolean = False
+	' Set when PopulateDictDefs closes the form because collection failed, so Load stops there.
+	Dim CollectionFailed As Boolean = False
 
 	''' <summary>
 	''' Holds one entry per sheet-metal definition. Its value maps "&lt;name&gt;PROP" keys to
@@ -173,6 +175,12 @@ Partial Public Class ExportControls
 		oDictFoundFullFNs.Clear()
 
 		PopulateDictDefs(oAssDoc, oAsmCompDef, oRefDoc, AnyUnresolved)
+
+		' A failed collection has told the user and closed the form already.
+		If CollectionFailed Then
+			m_application.UserInterfaceManager.UserInteractionDisabled = False
+			Exit Sub
+		End If
 
 		' With nothing to export, the user is told and the form is closed.
 		If oDictDefs.Count = 0 Then
@@ -333,6 +341,7 @@ Partial Public Class ExportControls
 
 			' A False result means collection failed. The form is closed and the scan stops.
 			If Not GetDocumentDescriptorInfo(oDD, oRefDoc, oOccs, PromptedForSaveReq, CT) Then
+				CollectionFailed = True
 				Me.Close()
 				Exit Sub
 			End If
@@ -357,6 +366,7 @@ Partial Public Class ExportControls
 					oicOccs = oRefDef.Occurrences
 				Catch
 					MsgBox("Unable to retrieve the assembly occurrences for the following assembly - please contact developer..." & vbLf & vbLf & oRefAssyDoc.FullFileName, MsgBoxStyle.OkOnly, Title)
+					CollectionFailed = True
 					Me.Close()
 					Exit Sub
 				End Try
@@ -364,6 +374,7 @@ Partial Public Class ExportControls
 				If oDDE.Count > 0 Then
 					For Each oDD In oDDE
 						If Not GetDocumentDescriptorInfo(oDD, oRefDoc, oOccs, PromptedForSaveReq, CT) Then
+							CollectionFailed = True
 							Me.Close()
 							Exit Sub
 						End If
