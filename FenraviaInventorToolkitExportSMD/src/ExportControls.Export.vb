@@ -72,9 +72,9 @@ Partial Public Class ExportControls
                 If x > LongestFN Then LongestFN = x
                 ' Add to the dictionary
                 Try
-                    ' A name is stored only if none exists yet. On a later click the name stored
-                    ' on the first run is the one used for export, even though FN is rebuilt here.
-                    If Not item.Value.ContainsKey("CYVORAFN") Then item.Value.Add(key:="CYVORAFN", value:=FN)
+                    ' The name is stored afresh on every click, so a format saved since an
+                    ' earlier click names the files.
+                    item.Value("CYVORAFN") = FN
                 Catch
                 End Try
                 PartQTY += 1

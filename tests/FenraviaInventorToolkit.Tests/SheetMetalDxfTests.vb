@@ -257,4 +257,31 @@ Public Class SheetMetalDxfTests
         End Using
     End Sub
 
+    ''' <summary>A file-name format saved after a cancelled export names the files of the next export.</summary>
+    <Fact>
+    Public Sub ANameFormatSavedAfterACancelledExportNamesTheFiles()
+        Registry.CurrentUser.DeleteSubKeyTree(RegKey, False)
+        Using host As New Host()
+            host.App.DesignProjectManager.ActiveDesignProject.WorkspacePath = host.Folder
+            SaveFrame(host, "Plate")
+            host.Answer(Sub(f)
+                            Host.ClickButton(f, "Export")
+                            Ctl(Of Button)(f, "ButtonBuildFilename").PerformClick()
+                            Ctl(Of ComboBox)(f, "ComboBoxFilenameProps").Text = "Part Number"
+                            Ctl(Of Button)(f, "ButtonAddProp").PerformClick()
+                            Ctl(Of Button)(f, "ButtonSaveFileNameFormat").PerformClick()
+                            Host.ClickButton(f, "Export")
+                            Host.ClickButton(f, "Cancel")
+                        End Sub)
+            host.Answer("Cancel")    ' the first export, at the question about the list of files
+            host.Answer("OK")        ' the naming format saved
+            host.Answer("No")        ' don't show the list of files
+            host.Answer("No")        ' don't open the export folder
+            host.Answer("No")        ' don't view the log
+            host.Click("ExportSheetMetalDXFCommand")
+
+            Assert.Equal({"PN-Plate.dxf"}, Directory.GetFiles(host.Folder, "*.dxf").Select(Function(x) Path.GetFileName(x)))
+        End Using
+    End Sub
+
 End Class
