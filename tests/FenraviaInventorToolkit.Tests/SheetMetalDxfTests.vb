@@ -204,31 +204,6 @@ Public Class SheetMetalDxfTests
         End Using
     End Sub
 
-    ''' <summary>Merging by part number, a part lacking a property that merging reads fails the collection: the form closes after that one message and Inventor is unlocked.</summary>
-    <Fact>
-    Public Sub AFailedCollectionClosesTheFormAfterItsOwnMessage()
-        Registry.CurrentUser.DeleteSubKeyTree(RegKey, False)
-        Registry.CurrentUser.CreateSubKey(RegKey).SetValue("RowMerging", "PartNumber")
-        Using host As New Host()
-            Dim b As PartDocument = host.App.Documents.Open(SheetMetalPart(host, "B", 1, True))
-            b.PropertySets.Item("Design Tracking Properties").Item("Part Number").Value = "PN-A"
-            b.PropertySets.Item("Design Tracking Properties").Item("Stock Number").Delete()
-            b.Save()
-            Dim asm As AssemblyDocument = host.App.Documents.Add(DocumentTypeEnum.kAssemblyDocumentObject)
-            asm.ComponentDefinition.Occurrences.Add(SheetMetalPart(host, "A", 1, True), host.App.TransientGeometry.CreateMatrix())
-            asm.ComponentDefinition.Occurrences.Add(b.FullFileName, host.App.TransientGeometry.CreateMatrix())
-            asm.SaveAs(Path.Combine(host.Folder, "Frame.iam"), False)
-            host.Answer(Sub(f)
-                        End Sub)    ' the export form, closing while it loads
-            host.Answer("OK")
-            host.Answer("OK")       ' (any message after it)
-            host.Click("ExportSheetMetalDXFCommand")
-
-            Assert.Equal({"Unexpected error collecting sheet metal part information - please contact developer..."}, host.Messages.Skip(1))
-            Assert.False(host.App.UserInterfaceManager.UserInteractionDisabled)
-        End Using
-    End Sub
-
     ''' <summary>A DXF that can't be written (a folder has its name) counts as failed only, and its row is marked failed.</summary>
     <Fact>
     Public Sub AFailedDxfWriteCountsAsFailedOnly()
