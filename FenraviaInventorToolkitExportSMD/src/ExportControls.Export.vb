@@ -70,13 +70,9 @@ Partial Public Class ExportControls
                 ' name is 20 characters, every entry is padded to 25, so the "Already exists"
                 ' notes line up.
                 If x > LongestFN Then LongestFN = x
-                ' Add to the dictionary
-                Try
-                    ' The name is stored afresh on every click, so a format saved since an
-                    ' earlier click names the files.
-                    item.Value("CYVORAFN") = FN
-                Catch
-                End Try
+                ' Add to the dictionary. The name is stored afresh on every click, so a format
+                ' saved since an earlier click names the files.
+                item.Value("CYVORAFN") = FN
                 PartQTY += 1
             End If
         Next item
