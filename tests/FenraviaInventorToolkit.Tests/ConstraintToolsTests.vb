@@ -164,6 +164,7 @@ Public Class ConstraintToolsTests
             Assert.Equal({"Would you like to flip the constraint?"}, host.Messages)
             Dim t = host.App.TransactionManager.Ended.Last()
             Assert.True(t.DisplayName = "Mid Mate Selection" AndAlso Not t.Aborted)
+            Assert.Empty(asm.HighlightSets)
         End Using
     End Sub
 
@@ -184,14 +185,12 @@ Public Class ConstraintToolsTests
     End Sub
 
     <Fact>
-    Public Sub MidMateClearsTheHighlightOfEveryPickedFace()
+    Public Sub MidMateBackedOutAtTheThirdFaceClearsEveryHighlightAndItsTransaction()
         Using host As New Host()
             Dim block As PartDocument = Nothing
             Dim asm = TwoBlocks(host, block)
-            PickFaces(host, asm, block, 1, 1, 1, 2, 2, 1, 2, 2)
-            host.Answer("No")   ' don't flip
-            host.Click("MidMateSelectionCommand")
             PickFaces(host, asm, block, 1, 1, 1, 2)   ' then Esc at the third face
+
             host.Click("MidMateSelectionCommand")
 
             Assert.Empty(asm.HighlightSets)

@@ -156,27 +156,11 @@ Public Class ExportTests
         End Using
     End Sub
 
-    ''' <summary>The user cancels browsing for another ini file: the one chosen before is kept.</summary>
-    <Fact>
-    Public Sub CancellingTheIniBrowseKeepsTheChosenIniFile()
-        Directory.CreateDirectory(Path.GetDirectoryName(IniFile))
-        IO.File.WriteAllText(IniFile, "[acad]")
-        Using host = NewHost("AUTODWG", "SpecifiedIniFile", IniFile)
-            NewDocument(host, "idw", "Bracket")
-            Configure(host, "ButtonOptionsDWG", Sub(f)
-                                                    host.Answer("Cancel")
-                                                    Host.FindControl(Of Button)(f, "ButtonBrowseForDWGIniFile").PerformClick()
-                                                End Sub)
-
-            Assert.Equal(IniFile, Registry.CurrentUser.OpenSubKey(RegRoot & "AUTODWG").GetValue("SpecifiedIniFile"))
-        End Using
-    End Sub
-
-    ''' <summary>Browsing for the ini file opens the file browser while a saved part is edited in place in an unsaved assembly, and with no document open.</summary>
+    ''' <summary>Browsing for the ini file opens the file browser while a saved part is edited in place in an unsaved assembly, and with no document open; cancelling it keeps the ini file chosen before.</summary>
     <Theory>
     <InlineData(True)>
     <InlineData(False)>
-    Public Sub BrowsingForTheIniFileOpensTheBrowser(partInPlace As Boolean)
+    Public Sub CancellingTheIniBrowseKeepsTheChosenIniFile(partInPlace As Boolean)
         Directory.CreateDirectory(Path.GetDirectoryName(IniFile))
         IO.File.WriteAllText(IniFile, "[acad]")
         Using host = NewHost("AUTODWG", "SpecifiedIniFile", IniFile)
@@ -196,6 +180,7 @@ Public Class ExportTests
                                                 End Sub)
 
             Assert.Null(fault)
+            Assert.Equal(IniFile, Registry.CurrentUser.OpenSubKey(RegRoot & "AUTODWG").GetValue("SpecifiedIniFile"))
         End Using
     End Sub
 

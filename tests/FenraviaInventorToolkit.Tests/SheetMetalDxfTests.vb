@@ -122,8 +122,14 @@ Public Class SheetMetalDxfTests
     ''' <summary>Saves Frame.iam holding one unfolded sheet-metal part and exports it with the settings stored.</summary>
     Private Shared Sub ExportFrame(host As Host, partName As String, thickness As Double)
         SaveFrame(host, partName, thickness)
+        Export(host)
+    End Sub
+
+    ''' <summary>Exports the open assembly with the settings stored, handing the form to afterExport once the export has run.</summary>
+    Private Shared Sub Export(host As Host, Optional afterExport As Action(Of Form) = Nothing)
         host.Answer(Sub(f)
                         Host.ClickButton(f, "Export")
+                        If afterExport IsNot Nothing Then afterExport(f)
                         Host.ClickButton(f, "Cancel")
                     End Sub)
         host.Answer("No")    ' don't show the list of files
@@ -217,15 +223,7 @@ Public Class SheetMetalDxfTests
             asm.SaveAs(Path.Combine(host.Folder, "Frame.iam"), False)
             Directory.CreateDirectory(Path.Combine(host.Folder, "PN-Bracket-1-Quantity.dxf", "x"))
             Dim colours As System.Drawing.Color() = Nothing
-            host.Answer(Sub(f)
-                            Host.ClickButton(f, "Export")
-                            colours = Ctl(Of DataGridView)(f, "DGV").Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Style.BackColor).ToArray()
-                            Host.ClickButton(f, "Cancel")
-                        End Sub)
-            host.Answer("No")    ' don't show the list of files
-            host.Answer("No")    ' don't open the export folder
-            host.Answer("No")    ' don't view the log
-            host.Click("ExportSheetMetalDXFCommand")
+            Export(host, Sub(f) colours = Ctl(Of DataGridView)(f, "DGV").Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Style.BackColor).ToArray())
 
             Assert.Contains(host.Messages, Function(t) t.StartsWith("1 file(s) successfully exported") AndAlso t.Contains("1 file(s) failed"))
             Assert.Equal({False, True}, colours.Select(Function(c) c = System.Drawing.Color.Salmon))
