@@ -486,6 +486,7 @@ End1st:
                     oGeneralInstructionsForm.Close()
                     oGeneralInstructionsForm.Dispose()
                     Cleanup(SourceAsmDoc, GA, GridRefPartDoc)
+                    Throw
                 End Try
 
                 Dim linecounter2 As Integer = 0
@@ -532,6 +533,7 @@ End1st:
                               "correctly - please contact Fenravia for training assistance if required." & vbLf & vbLf & "Delete this placed assembly and try again?", _
                               MsgBoxStyle.YesNo + MsgBoxStyle.Question, Title.Replace("_", " ")) = MsgBoxResult.Yes Then
                         If GAOccs.Count > OccCountBefore Then GAOccs.Item(GAOccs.Count).Delete()
+                        TargetiCopyAsmDoc.Close(True)
                         GA.Update()
                     Else
                         Cleanup(SourceAsmDoc, GA, GridRefPartDoc)
@@ -672,6 +674,7 @@ End1st:
                         ' Deletes the last occurrence in GA only when the placement above
                         ' added it.
                         If GAOccs.Count > OccCountBefore Then GAOccs.Item(GAOccs.Count).Delete()
+                        TargetiCopyAsmDoc.Close(True)
                         CheckConstraints = True
                     Else
                         Cleanup(SourceAsmDoc, GA, GridRefPartDoc)
@@ -1166,6 +1169,7 @@ End6th:
                 End If
 
                 Dim Counter5 As Integer = 1
+                Dim FailedCount As Integer = 0
                 For Counter1 As Integer = 1 To oOutputWPArraySecond.Count
                     For Counter2 As Integer = 1 To oOutputWPArraySecond(Counter1).Count
                         If Counter1 > 1 OrElse Counter2 > 1 Then
@@ -1211,9 +1215,16 @@ End6th:
                                         TargetWPNamesList.Add(WP.Name)
                                     End If
 
-                                    PlaceAndConstrain(TargetiCopyAsmDoc, GAOccs, TargetAsmFilename, oTG, _
+                                    Dim OccCountBefore As Integer = GAOccs.Count
+                                    ' A copy that can't be constrained is removed, its document
+                                    ' closed, and the count reported after the grid.
+                                    If PlaceAndConstrain(TargetiCopyAsmDoc, GAOccs, TargetAsmFilename, oTG, _
                                                         CopiedLayoutDocumentDescriptor, sourceWPSNames, GridWorkPoints, TargetWPNamesList, GridOcc, GADef, _
-                                                        FilenameCounter, GA, AdaptivityInitiallyOff, PlacementLOD, PlacementViewRep)
+                                                        FilenameCounter, GA, AdaptivityInitiallyOff, PlacementLOD, PlacementViewRep) = "Failed" Then
+                                        If GAOccs.Count > OccCountBefore Then GAOccs.Item(GAOccs.Count).Delete()
+                                        TargetiCopyAsmDoc.Close(True)
+                                        FailedCount += 1
+                                    End If
                                     PerformanceFinish(oTrans, False)
 
                                     Counter5 += 1
@@ -1222,6 +1233,9 @@ End6th:
                         End If
                     Next
                 Next
+                If FailedCount > 0 Then
+                    MsgBox(FailedCount & " of the " & (Counter5 - 1) & " assemblies could not be constrained to their grid points and were removed.", MsgBoxStyle.Exclamation, Title)
+                End If
             End If
         End If
 
@@ -1519,8 +1533,8 @@ End6th:
 
 
         For Each Constraint As MateConstraint In Constraints
-            ' Any constraint not up to date counts as a failed placement. The callers that
-            ' check the result then offer to delete the last occurrence in GA and retry.
+            ' Any constraint not up to date counts as a failed placement. The picking callers
+            ' then offer to delete the last occurrence in GA and retry; the grid removes it.
             If Not Constraint.HealthStatus = HealthStatusEnum.kUpToDateHealth Then
                 Return "Failed"
             End If

@@ -244,6 +244,22 @@ Public Class ICopyTests
     End Sub
 
     <Fact>
+    Public Sub ICopyStopsWithTheErrorWhenTheFirstTargetPickIsTheLayoutsOwnPoint()
+        Using host As New Host()
+            Dim layout As PartDocument = Nothing
+            Workspace(host, layout)
+            Dim ga = CType(host.App.ActiveDocument, AssemblyDocument)
+            host.App.CommandManager.Picks.Enqueue(ga.ComponentDefinition.WorkPoints("Center Point"))
+            host.Answer("OK")    ' Unexpected error
+            host.Click("iCopySingleCommand")
+
+            Assert.StartsWith("Unexpected error.", host.Messages.Last())
+            Assert.False(Directory.Exists(Path.Combine(host.Folder, "Templates", "Bay-1")))
+            Assert.Equal(1, ga.ComponentDefinition.Occurrences.Count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ICopyStripsForbiddenCharactersFromTheProjectNumber()
         Using host As New Host()
             host.App.DesignProjectManager.ActiveDesignProject.WorkspacePath = host.Folder
